@@ -1,0 +1,198 @@
+Partial Public Class frmWizard
+    Inherits FenbeNix.Net.frmMasterWizardForm
+
+    Private Sub EditItemInExcel()
+        ' Any failure below, including a non-numeric line number or an unreadable date, ends at
+        ' the NotFound message.
+        On Error GoTo NotFound
+
+        'Almost exactly the inverse of Sub AddToGrid
+        Dim strEditLineNo As String, lngEditRowNo As Integer, lngItemRowNo As Integer
+        Dim xlApp As Microsoft.Office.Interop.Excel.Application
+
+        xlApp = Globals.ThisAddIn.Application
+
+        If Me.btnEditItem.Text = "Edit" Then
+            ' mintRow is the next free row, so a value of 9 or less means there are no lines yet.
+            If mintRow <= 9 Then Exit Sub
+
+            strEditLineNo = InputBox("Enter the Line number of the item you want to edit (as shown in column A)", gdl.AppAndVersion(2), mintRow - 9)
+            If strEditLineNo = "" Then Exit Sub
+            lngEditRowNo = Convert.ToInt16(strEditLineNo)
+
+            'Check that the row is not blank
+            lngItemRowNo = 8
+            ' Column A holds the line numbers. The scan stops at the first blank row, so it finds
+            ' the row just past the last line.
+            While xlApp.Cells(lngItemRowNo, 1).Text <> ""
+                lngItemRowNo = lngItemRowNo + 1
+            End While
+
+            If lngItemRowNo <= lngEditRowNo + 8 Then
+                MessageBox.Show("There is nothing to edit on Line " & lngEditRowNo, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
+            End If
+
+            mintRow = lngEditRowNo + 8
+
+            UnLockWorksheet()
+
+            'Update the running total
+            mdblRunningTotal -= xlApp.Cells(mintRow, 8).Value
+            xlApp.Cells(4, 11) = mdblRunningTotal
+            Me.txtRunTot.Text = Format(mdblRunningTotal, "£0.00")
+
+            ' The flag is raised only while the combo is set. The readback is then run explicitly.
+            mblnPopping = True
+            ssControls.SetComboValueFromColumn(Me.cboItems, 1, xlApp.Cells(mintRow, 2).Text, False)
+            mblnPopping = False
+            Call cboItemsReadBack()
+
+            If gcRWS.CatalogueNoMandatory = "Y" Then
+                'Make sure that Item is readback is run
+            Else
+                Me.txtDescription.Text = xlApp.Cells(mintRow, 3).Text
+            End If
+            Me.txtQty.Text = xlApp.Cells(mintRow, 4).Text
+
+            ssControls.SetComboValueFromColumn(Me.cboUoM1, 1, xlApp.Cells(mintRow, 21).Text, False)
+
+            Me.txtPrice.Text = xlApp.Cells(mintRow, 6).Text
+
+            If gcRWS.AllowPriceUom = "Y" Then
+                ssControls.SetComboValueFromColumn(Me.cboUoM2, 1, xlApp.Cells(mintRow, 21).Text, False)
+            End If
+
+            Me.dtpItemDelDate.Value = Convert.ToDateTime(xlApp.Cells(mintRow, 9).Text)
+            Me.txtItemComments.Text = xlApp.Cells(mintRow, 10).Text
+            Me.txtItemRef.Text = xlApp.Cells(mintRow, 11).Text
+            Me.txtNominal.Text = xlApp.Cells(mintRow, 12).Text
+            Me.txt1Acc.Text = xlApp.Cells(mintRow, 13).Text
+            Me.txt2Acc.Text = xlApp.Cells(mintRow, 14).Text
+
+            LockWorksheet()
+
+            ' mintRow now points at the edited line, not the next free row. Adding, deleting and
+            ' changing the item stay disabled until Update.
+            Me.cboItems.Enabled = False
+            Me.btnAddItem.Enabled = False
+            Me.btnDeleteItem.Enabled = False
+            Me.btnEditItem.Text = "Update"
+        Else
+            Call AddItemToExcel(True)
+            'Update the item count and drop out of edit mode
+            lngItemRowNo = 8
+            While xlApp.Cells(lngItemRowNo, 1).Text <> ""
+                lngItemRowNo = lngItemRowNo + 1
+            End While
+            gintItemCount = lngItemRowNo - 9
+            mintRow = lngItemRowNo
+            Me.btnAddItem.Enabled = True
+            Me.btnDeleteItem.Enabled = True
+            Me.btnEditItem.Text = "Edit"
+
+        End If
+
+        xlApp = Nothing
+
+        Exit Sub
+NotFound:
+        MessageBox.Show("Can't retrieve item for editing. The item on this line might not be in the items drop-down for some reason.", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+    End Sub
+    Private Sub DeleteItemFromExcel()
+        Dim strDeleteLineNo As String, lngDeleteRowNo As Integer, lngItemRowNo As Integer, lngBlankRowNo As Integer, i As Integer
+        Dim xlApp As Microsoft.Office.Interop.Excel.Application
+
+        If MessageBox.Show("This will delete the item on line " & gintItemCount & ". Are you sure?", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+            ' Same next-free-row rule as in EditItemInExcel. Here a non-numeric entry is not
+            ' caught.
+            If mintRow <= 9 Then Exit Sub
+            strDeleteLineNo = InputBox("Enter the Line number of the item you want to remove from the requisition (as shown in column A)", gdl.AppAndVersion(2), mintRow - 9)
+
+            If strDeleteLineNo = "" Then Exit Sub
+
+            lngDeleteRowNo = Convert.ToInt16(strDeleteLineNo)
+
+            xlApp = Globals.ThisAddIn.Application
+            'Check that the row is not blank
+            lngItemRowNo = 8
+            While xlApp.Cells(lngItemRowNo, 1).Text <> ""
+                lngItemRowNo = lngItemRowNo + 1
+            End While
+
+            If lngItemRowNo <= lngDeleteRowNo + 8 Then
+                MessageBox.Show("There is nothing to delete on Line " & lngDeleteRowNo, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Exit Sub
+            End If
+
+            UnLockWorksheet()
+
+            'Update the running total
+            If rbTransfer.Checked = False Then
+                mdblRunningTotal -= xlApp.Cells(lngDeleteRowNo + 8, 8).Value
+                xlApp.Cells(4, 11) = mdblRunningTotal
+                Me.txtRunTot.Text = Format(mdblRunningTotal, "£0.00")
+            End If
+
+            xlApp.Rows(lngDeleteRowNo + 8).Select()
+            ' Rows below move up, so every later line drops one row and is renumbered below.
+            xlApp.Selection.Delete(shift:=Microsoft.Office.Interop.Excel.XlDirection.xlUp)
+            xlApp.Cells(lngDeleteRowNo + 8, 1).Select()
+
+            If rbTransfer.Checked = False Then
+                If Me.chkDefItem.Checked = True Then Me.chkDefItem.Checked = False
+                Me.cboItems.Focus()
+                ssControls.SelectComboBoxContents(cboItems)
+            End If
+
+            ' renumber rows
+            lngBlankRowNo = 8
+            i = 1
+            While xlApp.Cells(lngBlankRowNo, 1).Text <> ""
+                xlApp.Cells(lngBlankRowNo, 1) = i
+                lngBlankRowNo = lngBlankRowNo + 1
+                i = i + 1
+            End While
+
+            xlApp = Nothing
+
+            LockWorksheet()
+
+            ' Keeps mintRow on the next free row now that there is one line fewer.
+            mintRow -= 1
+
+            'Update the item count
+            gintItemCount -= 1
+            Me.txtQty.Text = ""
+            Me.txtQtyTF.Text = ""
+
+        End If
+
+    End Sub
+
+    Public Property FormMode() As String
+        Get
+            Return mstrFormMode
+        End Get
+        Set(ByVal value As String)
+            mstrFormMode = value
+        End Set
+    End Property
+    Public Property DocumentNo() As String
+        Get
+            Return mstrDocumentNo
+        End Get
+        Set(ByVal value As String)
+            mstrDocumentNo = value
+        End Set
+    End Property
+
+    Public Property AllDone() As Boolean
+        Get
+            Return mblnAllDone
+        End Get
+        Set(ByVal value As Boolean)
+            mblnAllDone = value
+        End Set
+    End Property
+End Class

@@ -1,0 +1,465 @@
+Imports System.Data.SqlClient
+Imports FenbeNix.Common
+Imports clsGlobals = FenbeNix.Hospitality.clsGlobals
+Imports Excel = Microsoft.Office.Interop.Excel
+Partial Public Class frmWizard
+    Inherits FenbeNix.Net.frmMasterWizardForm
+
+    '*** Access modes
+    '*** Document No.
+
+    '*** Access classes
+
+#Region " Windows Form Designer generated code "
+#End Region
+
+#Region " General Procedures "
+    Private Function LoadDocument() As Boolean
+
+        Dim strComments As String
+        Dim strExtComments As String
+        Dim dblReqValue As Double
+
+        Dim objWksheet As Excel.Application
+
+        Dim intSubRow As Integer
+
+        Dim intLineNo As Integer = 9
+        Dim intUserRefNo As Integer
+
+        '*** Item uom parameters
+        Dim atrUoM(2) As String
+        Dim adblConv(2) As Double
+        '*** Item uom parameters
+        Dim arrUoMs() As String
+
+        LoadDocument = False
+
+        objWksheet = Globals.ThisAddIn.Application
+
+        '*** If user is Requisitioner, ensure only short name is displayed
+        '****************************************************************
+        '*** Load current user name
+        objWksheet.Cells(1, 4) = "User:"
+        ' Requisitioners get an "R:" prefix and their requisition user name only. Other users get
+        ' "P:" and their title alongside the name.
+        If clsGlobals.gdl.UserName = "REQUISITIONER" Then
+            objWksheet.Cells(1, 5) = "R:" & clsGlobals.gdl.ReqUserName
+            objWksheet.Cells(1, 11) = clsGlobals.gdl.ReqUserName
+        Else
+            objWksheet.Cells(1, 5) = "P:" & clsGlobals.gdl.UserName
+            objWksheet.Cells(1, 11) = clsGlobals.gdl.UserName & ": " & clsGlobals.gdl.UserTitle
+        End If
+        objWksheet.Cells(1, 11).HorizontalAlignment = Excel.Constants.xlRight
+
+        '*** Load current date if creating new document
+        objWksheet.Cells(2, 10) = "Doc Date:"
+        If mstrFormMode = "Edit" Then
+            ' The leading apostrophe stores the date as text, so Excel keeps the dd/MM/yyyy form
+            ' instead of reinterpreting it.
+            objWksheet.Cells(2, 11) = "'" & Format$(cDoc.DocumentDate, "dd/MM/yyyy")
+        Else
+            objWksheet.Cells(2, 11) = "'" & Format$(Date.Today, "dd/MM/yyyy")
+        End If
+        objWksheet.Cells(2, 11).HorizontalAlignment = Excel.Constants.xlRight
+
+        objWksheet.Cells(2, 4) = "Temp:"
+        ' This shows the prototype number and the first four characters of the document number.
+        objWksheet.Cells(2, 5) = CStr(CInt(cDoc.Prototype)) & " : " & Microsoft.VisualBasic.Left(mstrDocumentNo, 4)
+
+        objWksheet.Cells(3, 4) = "Dept:"
+        objWksheet.Cells(3, 5) = "'" & cDoc.Department
+        objWksheet.Cells(1, 6) = "Ref 1:"
+        objWksheet.Cells(1, 7) = cDoc.Reference1
+        objWksheet.Cells(2, 6) = "Ref 2:"
+        objWksheet.Cells(2, 7) = cDoc.Reference2
+        objWksheet.Cells(3, 6) = "Ref 3:"
+        objWksheet.Cells(3, 7) = cDoc.Reference3
+        objWksheet.Cells(4, 6) = "Ref 4:"
+        objWksheet.Cells(4, 7) = cDoc.Reference4
+        objWksheet.Cells(5, 6) = "Ref 5:"
+        objWksheet.Cells(5, 7) = cDoc.Reference5
+        objWksheet.Cells(6, 6) = "Ref 6:"
+        objWksheet.Cells(6, 7) = cDoc.Reference6
+        objWksheet.Cells(7, 6) = "Comment:"
+        ' Test mode writes fixed comment text and skips all prompting.
+        If gdl.TestMode Then
+            objWksheet.Cells(7, 7) = "New comments for copied requisition."
+        Else
+            If mstrFormMode = "Edit" Then
+                objWksheet.Cells(7, 7) = cDoc.ExtComments
+            Else
+                strComments = cDoc.ExtComments
+                ' This loop ends only through Exit Do. A reply over 250 characters, or No to the
+                ' blank-comments question, shows the prompt again.
+                Do Until 1 = 2
+GetExtCommentsNew:
+                    '*** Get External Comments for new document
+
+                    strExtComments = InputBox("Please amend comments for the new requisition.", "Requisition Comments " & gdl.AppAndVersion(2), strComments)
+                    If Len(strExtComments) > 250 Then
+                        MessageBox.Show("Comments can only be 250 characters long.", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Else
+                        If strExtComments = "" Then
+                            Select Case MessageBox.Show("Your comments for the new requisition are blank. " & _
+                            "Is this what you want?" & _
+                            "Click 'Yes' to leave comments blank, " & _
+                            "'No' to try again or 'Cancel' to enter comments from copied requisition.", gdl.AppAndVersion(2), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+                                ' Cancel keeps the comments of the copied document unchanged.
+                                Case Windows.Forms.DialogResult.Cancel
+                                    '*** Use copied PO comments
+                                    objWksheet.Cells(7, 7) = strComments
+                                    Exit Do
+                                Case Windows.Forms.DialogResult.Yes
+                                    objWksheet.Cells(7, 7) = strExtComments
+                                    Exit Do
+                                Case Windows.Forms.DialogResult.No
+                                    GoTo GetExtCommentsNew
+                            End Select
+                        Else
+                            objWksheet.Cells(7, 7) = strExtComments
+                            Exit Do
+                        End If
+
+                    End If
+
+                Loop
+            End If
+        End If
+
+        objWksheet.Cells(1, 8) = "Account:"
+        objWksheet.Cells(2, 8) = cDoc.Ledger & ":" & cDoc.Account
+        objWksheet.Cells(3, 8) = cDoc.AccountTitle
+
+        objWksheet.Cells(5, 4) = "Del Add:"
+        objWksheet.Cells(5, 5) = cDoc.DelAddressID
+        objWksheet.Cells(6, 4) = "Inv Add:"
+        objWksheet.Cells(6, 5) = cDoc.InvAddressID
+
+        objWksheet.Cells(3, 10) = "Delivery Date:"
+        ' Test mode writes strDelyDateShort as a formula and skips the date prompt and the
+        ' lead-time rule.
+        If gdl.TestMode Then
+            objWksheet.Cells(3, 11).Formula = strDelyDateShort
+        Else
+            ' A default lead time of 0 means the user must supply the date. Otherwise it is today
+            ' plus the lead time, for example today plus 7 days.
+            If clsGlobals.gcRWS.DefLeadTime = 0 Then
+                strComments = ""
+                ' The prompt reappears until the entry parses as a date, so cancelling cannot skip
+                ' it.
+                Do Until IsDate(strComments)
+                    strComments = InputBox("Please enter a delivery date for the new requisition.", "Delivery Date " & gdl.AppAndVersion(2))
+
+                    '*** Ensure delivery date is using correct format
+                    strComments = Replace(strComments, ".", "/")
+                Loop
+                objWksheet.Cells(3, 11).Formula = "'" & Format$(strComments, "dd/MM/yyyy")
+            Else
+                objWksheet.Cells(3, 11).Formula = "'" & Format$(DateAdd(DateInterval.Day, clsGlobals.gcRWS.DefLeadTime, Date.Today), "dd/MM/yyyy")
+            End If
+        End If
+        objWksheet.Cells(3, 11).HorizontalAlignment = Excel.Constants.xlRight
+
+        objWksheet.Cells(4, 10) = "Req Value:"
+        If mstrFormMode = "Edit" Then
+            '*** Load value of current document
+            objWksheet.Cells(4, 11) = cDoc.HomeNetValue
+        Else
+            objWksheet.Cells(4, 11) = 0
+        End If
+        'Temporarily force format to be higher precision and appropriate currency
+        objWksheet.Cells(4, 11).NumberFormat = gdl.Currency & "0.00"
+
+        objWksheet.Cells(4, 11).HorizontalAlignment = Excel.Constants.xlRight
+
+        objWksheet.Cells(5, 10) = "User's Ref:"
+
+        If mstrFormMode = "Edit" Then
+            '*** Load value of current document
+            If IsNumeric(clsGlobals.gcRWS.RefForUserRef) Then
+                intUserRefNo = Convert.ToInt16(clsGlobals.gcRWS.RefForUserRef)
+                ' Only values 1 to 6 pick a reference. Any other number leaves this cell as it
+                ' was.
+                Select Case intUserRefNo
+                    Case 1 : objWksheet.Cells(5, 11) = cDoc.Reference1
+                    Case 2 : objWksheet.Cells(5, 11) = cDoc.Reference2
+                    Case 3 : objWksheet.Cells(5, 11) = cDoc.Reference3
+                    Case 4 : objWksheet.Cells(5, 11) = cDoc.Reference4
+                    Case 5 : objWksheet.Cells(5, 11) = cDoc.Reference5
+                    Case 6 : objWksheet.Cells(5, 11) = cDoc.Reference6
+                End Select
+            End If
+            objWksheet.Cells(5, 11) = cDoc.Reference5
+        Else
+            objWksheet.Cells(5, 11) = gintMyReqNo
+        End If
+        objWksheet.Cells(5, 11).HorizontalAlignment = Excel.Constants.xlRight
+
+        objWksheet.Cells(6, 10) = "Reference:"
+        objWksheet.Cells(6, 11) = cDoc.DocumentReference
+
+        objWksheet.Cells(7, 4) = "WSID:"
+        objWksheet.Cells(7, 5) = My.Computer.Name
+
+        '*** Is document allocated to default account
+        '*** Load document address if so
+        '*****************************************
+        If cDoc.Account = clsGlobals.gcRWS.DefaultAccount Then
+            objWksheet.Cells(4, 8) = cDoc.DocAddress.AddressName
+
+            ' Non-empty address parts are packed downward from row 1 in column 9, so blank parts
+            ' leave no gaps. At most seven rows are used.
+            intSubRow = 1
+            If cDoc.DocAddress.Address1 <> "" Then
+                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Address1
+                intSubRow += 1
+            End If
+            If cDoc.DocAddress.Address2 <> "" Then
+                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Address2
+                intSubRow += 1
+            End If
+            If cDoc.DocAddress.Address3 <> "" Then
+                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Address3
+                intSubRow += 1
+            End If
+            If cDoc.DocAddress.PostTown <> "" Then
+                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.PostTown
+                intSubRow += 1
+            End If
+            If cDoc.DocAddress.County <> "" Then
+                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.County
+                intSubRow += 1
+            End If
+            If cDoc.DocAddress.Postcode <> "" Then
+                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Postcode
+                intSubRow += 1
+            End If
+            If cDoc.DocAddress.Country <> "" Then
+                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Country
+                intSubRow += 1
+            End If
+
+        End If
+
+        '*** Load 'Form Mode' and 'Doc No'
+        '**********************************
+        objWksheet.Cells(1, 12) = mstrFormMode
+        ' The document number is written only in Edit mode. Other modes leave the cell empty.
+        If mstrFormMode = "Edit" Then
+            objWksheet.Cells(2, 12) = mstrDocumentNo
+        End If
+
+        '*** Load options
+        '*****************
+
+        objWksheet.Cells(4, 3) = chkRouteToBuyer.Checked
+        objWksheet.Cells(4, 4) = chkLgeFormat.Checked
+        objWksheet.Cells(4, 5) = chkCheckStk.Checked
+
+        objWksheet.Cells(5, 3) = chkShowPrintOptions.Checked
+        objWksheet.Cells(6, 3) = chkShowReferences.Checked
+
+        ' On failure the function returns False with the header already written to the sheet.
+        If Not cDoc.LoadItemsFromDatabase(False, False, False) Then Exit Function
+
+        intLineNo = gcFirstItemLine
+        dblReqValue = 0
+        For Each cDocItem In cDoc.DocumentItems
+
+            '*** Store every item uom information
+            '*************************************
+            arrUoMs = clsTaltavelLookups.GetItemUoMInfo(gdl, cDocItem.ItemID, gPUUomCode)
+            atrUoM(0) = arrUoMs(0)
+            adblConv(0) = GetUoMConv(arrUoMs(0))
+
+            objWksheet.Cells(intLineNo, mgcLineNo) = intLineNo - gintHeaderRow
+            intSubRow = 2
+            objWksheet.Cells(intLineNo, mgcItemID) = cDocItem.ItemID
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcDescription) = cDocItem.Description
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcQty) = cDocItem.Quantity
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcUoMDesc) = cDocItem.UoMName
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcPrice) = cDocItem.Price
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcPPUoMDesc) = cDocItem.PPUoMName
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcValue) = cDocItem.Quantity * cDocItem.Price
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcDelyDate) = Format$(cDocItem.DeliveryDate, "dd/MM/yyyy")
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcExtComments) = cDocItem.ExtComments
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcReference) = cDocItem.Reference
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcNominal) = cDocItem.ItemNominal
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgcAccount) = cDocItem.ItemAccount
+            intSubRow += 1
+            objWksheet.Cells(intLineNo, mgc2Account) = cDocItem.Item2Account
+
+            '*** Write uom factors
+            '*****************************
+            atrUoM(1) = cDocItem.UoMCode
+            ' The apostrophe keeps unit codes as text, so codes that look numeric are not
+            ' converted by Excel.
+            objWksheet.Cells(intLineNo, mgcUomCodeX) = "'" & atrUoM(1)
+            adblConv(1) = GetUoMConv(atrUoM(1))
+            atrUoM(2) = cDocItem.PricePerUomCode
+            ' "none" marks an item with no separate price-per unit. Its code cell is then left
+            ' unwritten.
+            If atrUoM(2) <> "none" Then
+                objWksheet.Cells(intLineNo, mgcPPUomCodeX) = "'" & atrUoM(2)
+                adblConv(2) = GetUoMConv(atrUoM(2))
+            End If
+
+            '*** Reset UOM Conv to lowest level
+            '***************************************
+            objWksheet.Cells(intLineNo, 4).Value = (objWksheet.Cells(intLineNo, 4).Value / adblConv(1)) * adblConv(0)
+            ' With no separate price-per unit ("none"), column 6 is rescaled by the line unit's
+            ' conversion. Otherwise it uses the price-per unit's conversion.
+            If atrUoM(2) = "none" Then
+                objWksheet.Cells(intLineNo, 6).Value = (objWksheet.Cells(intLineNo, 6).Value / adblConv(1)) * adblConv(0)
+            Else
+                objWksheet.Cells(intLineNo, 6).Value = (objWksheet.Cells(intLineNo, 6).Value / adblConv(2)) * adblConv(0)
+            End If
+
+            '*** Add item value to requisition value
+            '****************************************
+            dblReqValue += cDocItem.Quantity * cDocItem.Price
+
+            intLineNo += 1
+        Next
+
+        LoadDocument = True
+
+        objWksheet = Nothing
+
+    End Function
+
+    Private Function ValidAccount(ByVal strTest As String, ByVal strLedger As String, ByVal blnAc As Boolean) As String
+
+        Dim strSQL As String
+        Dim objSQLConn As New SqlConnection
+        Dim objSQLComm As SqlCommand
+        Dim objSQLDatasetComm As SqlDataAdapter
+        Dim objDS As DataSet
+        Dim objRow As DataRow
+
+        ValidAccount = ""
+
+        '*** Connect to database
+        '************************
+        objSQLConn.ConnectionString = gdl.ConnectString
+        objSQLConn.Open()
+
+        '*** Get live account based on entered A/C No
+        '*********************************************
+        If gdl.DreamVersion > 0 Then
+            strSQL = "SELECT A.ACCOUNT," & vbNewLine
+            strSQL &= " A.TITLE" & vbNewLine
+            strSQL &= " FROM SQSDBA.M_ACCOUNT A" & vbNewLine
+            strSQL &= " INNER JOIN SQSDBA.M_LEDGER L" & vbNewLine
+            strSQL &= " ON A.LEDGER = L.LEDGER" & vbNewLine
+            strSQL &= " WHERE ISNULL(A.INPUTALLOWED,'N') = 'Y'" & vbNewLine
+        Else
+            strSQL = "SELECT A.ACCOUNT," & vbNewLine
+            strSQL &= " A.TITLE" & vbNewLine
+            strSQL &= " FROM DSDBA.ACCOUNTS A" & vbNewLine
+            strSQL &= " INNER JOIN DSDBA.LEDGERS L" & vbNewLine
+            strSQL &= " ON A.LEDGER = L.LEDGER" & vbNewLine
+            strSQL &= " WHERE L.COMPANY = @COMPANY" & vbNewLine
+            strSQL &= " AND A.STATUS = 'A'" & vbNewLine
+        End If
+        strSQL &= " AND L.LEDGER = @LEDGER" & vbNewLine
+
+        ' blnAc chooses a prefix match on the account code or on the title. The matching column is
+        ' then returned.
+        If blnAc Then
+            strSQL &= " AND A.ACCOUNT LIKE @TEST + '%'" & vbNewLine
+        Else
+            strSQL &= " AND A.TITLE LIKE @TEST + '%'"
+        End If
+        strSQL &= " ORDER BY A.ACCOUNT"
+
+        objSQLComm = New SqlCommand(strSQL, objSQLConn)
+        ' @COMPANY is always supplied, though only the older query refers to it. Null arguments
+        ' are sent as empty strings.
+        objSQLComm.Parameters.AddWithValue("@COMPANY", If(gdl.CompanyCode, ""))
+        objSQLComm.Parameters.AddWithValue("@LEDGER", If(strLedger, ""))
+        objSQLComm.Parameters.AddWithValue("@TEST", If(strTest, ""))
+        objSQLDatasetComm = New SqlDataAdapter
+        objDS = New DataSet("dsLookup")
+        objSQLDatasetComm.SelectCommand = objSQLComm
+        objSQLDatasetComm.Fill(objDS, "Lookup")
+
+        ' The first match in account order is returned, and no match returns "".
+        If objDS.Tables(0).Rows.Count > 0 Then
+            objRow = objDS.Tables(0).Rows(0)
+            If blnAc Then
+                ValidAccount = objRow(0)
+            Else
+                ValidAccount = objRow(1)
+            End If
+        End If
+
+        objSQLConn.Close()
+
+    End Function
+
+    Private Function ValidItem(ByVal dl As clsDatabaseLogon, ByVal strItemID As String, ByVal blnDescription As Boolean, ByVal strModule As String) As String
+
+        Dim strNewInput As String
+
+        strNewInput = clsTaltavelLookups.CheckValidItem(clsGlobals.gdl, strItemID, strModule, False, False, , , blnDescription)
+        ' The item counts as valid only when the lookup returns exactly the ID that was passed in.
+        ' Anything else gives "".
+        If strNewInput = strItemID Then
+            ValidItem = strNewInput
+        Else
+            ValidItem = ""
+        End If
+
+    End Function
+
+    Private Function CanEditDescription() As Boolean
+
+        Dim strGeneralItem As String
+        Dim blnGeneral As Boolean
+        Dim cUP As clsTaltavelUserPrototype
+
+        strGeneralItem = mcI.GenericItem
+        If strGeneralItem = "Y" Then blnGeneral = True
+
+        '*** Check to see if user can edit actual description
+        '*****************************************************
+        cUP = New clsTaltavelUserPrototype
+        cUP.ConnectString = gdl.ConnectString
+        cUP.Usergroup = gdl.UserGroup
+        cUP.PrototypeNo = mcPT.PrototypeNo
+        ' A failed prototype lookup is reported and denies editing.
+        If Not cUP.Retrieve Then
+            MessageBox.Show("Error retrieving user prototype:" & vbNewLine & cUP.ErrorMessage, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return False
+        Else
+            ' "N" lets the user edit any description. Any other value allows editing only for
+            ' generic items, those whose GenericItem is exactly "Y".
+            If cUP.EditGenericOnly = "N" Then
+                Return True
+            Else
+                If blnGeneral Then
+                    Return True
+                Else
+                    Return False
+                End If
+            End If
+        End If
+
+    End Function
+
+#End Region
+
+End Class
