@@ -55,7 +55,7 @@ Partial Public Class frmWizard
             End If
             Me.txtQty.Text = xlApp.Cells(mintRow, 4).Text
 
-            ssControls.SetComboValueFromColumn(Me.cboUoM1, 1, xlApp.Cells(mintRow, 21).Text, False)
+            ssControls.SetComboValueFromColumn(Me.cboUoM1, 1, xlApp.Cells(mintRow, 20).Text, False)
 
             Me.txtPrice.Text = xlApp.Cells(mintRow, 6).Text
 

@@ -306,13 +306,13 @@ GetExtCommentsNew:
             atrUoM(1) = cDocItem.UoMCode
             ' The apostrophe keeps unit codes as text, so codes that look numeric are not
             ' converted by Excel.
-            objWksheet.Cells(intLineNo, mgcUomCodeX) = "'" & atrUoM(1)
+            objWksheet.Cells(intLineNo, mgcUoMCode) = "'" & atrUoM(1)
             adblConv(1) = GetUoMConv(atrUoM(1))
             atrUoM(2) = cDocItem.PricePerUomCode
             ' "none" marks an item with no separate price-per unit. Its code cell is then left
             ' unwritten.
             If atrUoM(2) <> "none" Then
-                objWksheet.Cells(intLineNo, mgcPPUomCodeX) = "'" & atrUoM(2)
+                objWksheet.Cells(intLineNo, mgcPPUoMCode) = "'" & atrUoM(2)
                 adblConv(2) = GetUoMConv(atrUoM(2))
             End If
 

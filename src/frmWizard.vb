@@ -147,6 +147,28 @@ Partial Public Class frmWizard
     Private mcPT As clsPrototype
     Private mblnRefsPopped As Boolean
 
+    'Item line columns (rows from gcFirstItemLine down; row gintHeaderRow holds the headings)
+    Private mgcLineNo As Integer = 1
+    Private mgcItemID As Integer = 2
+    Private mgcDescription As Integer = 3
+    Private mgcQty As Integer = 4
+    Private mgcUoMDesc As Integer = 5
+    Private mgcPrice As Integer = 6
+    Private mgcPPUoMDesc As Integer = 7
+    Private mgcValue As Integer = 8
+    Private mgcDelyDate As Integer = 9
+    Private mgcExtComments As Integer = 10
+    Private mgcReference As Integer = 11
+    Private mgcNominal As Integer = 12
+    Private mgcAccount As Integer = 13
+    Private mgc2Account As Integer = 14
+    ''' <summary>
+    ''' Unit codes kept beside the line, read back by EditItemInExcel from the same columns
+    ''' (20 = quantity unit, 21 = price-per unit).
+    ''' </summary>
+    Private mgcUoMCode As Integer = 20
+    Private mgcPPUoMCode As Integer = 21
+
 
 #Region "Required by Newinstance - cDoc"
     ''' <summary>

@@ -1,0 +1,56 @@
+' Stand-in for the maker's framework (FenbeNix.Common): a supplier's item record (DSDBA.ACCOUNT_ITEMS).
+Namespace FenbeNix.Common
+
+    ''' <summary>The ACCOUNT_ITEMS row of (Company, ItemId, Ledger, Account) in force today.</summary>
+    Public Class clsAccountItem
+
+#Region "Properties"
+        Public Property ConnectString As String = ""
+        Public Property Company As String = ""
+        Public Property ItemId As String = ""
+        Public Property Ledger As String = ""
+        Public Property Account As String = ""
+        Public Property ErrorMessage As String = ""
+
+        Public ReadOnly Property Description As String = ""
+        Public ReadOnly Property ItemPrice As Double
+        Public ReadOnly Property EffectiveFrom As Date
+#End Region
+
+#Region "Database"
+        ''' <summary>Reads the row with the latest EFFECTIVE_FROM not after now (rows with a blank LEDGER serve
+        ''' every ledger). False with ErrorMessage when there is none.</summary>
+        Public Function RetrieveCurrent() As Boolean
+            ErrorMessage = ""
+            Try
+                Using cn As New SqlConnection(ConnectString)
+                    cn.Open()
+                    Dim cmd As New SqlCommand("SELECT DESCRIPTION, PRICE, EFFECTIVE_FROM FROM DSDBA.ACCOUNT_ITEMS" &
+                        " WHERE COMPANY = @COMPANY AND ITEM_ID = @ITEM_ID AND (LEDGER = @LEDGER OR LEDGER = '')" &
+                        " AND ACCOUNT = @ACCOUNT AND EFFECTIVE_FROM <= @NOW ORDER BY EFFECTIVE_FROM DESC", cn)
+                    cmd.Parameters.AddWithValue("@COMPANY", If(Company, ""))
+                    cmd.Parameters.AddWithValue("@ITEM_ID", If(ItemId, ""))
+                    cmd.Parameters.AddWithValue("@LEDGER", If(Ledger, ""))
+                    cmd.Parameters.AddWithValue("@ACCOUNT", If(Account, ""))
+                    cmd.Parameters.Add("@NOW", SqlDbType.DateTime).Value = Date.Now
+                    Using rdr = cmd.ExecuteReader()
+                        If Not rdr.Read() Then
+                            ErrorMessage = "No current record of item " & ItemId & " for account " & Account & "."
+                            Return False
+                        End If
+                        _Description = NzStr(rdr(0))
+                        _ItemPrice = NzDbl(rdr(1))
+                        _EffectiveFrom = NzDate(rdr(2))
+                    End Using
+                End Using
+                Return True
+            Catch ex As Exception
+                ErrorMessage = ex.Message
+                Return False
+            End Try
+        End Function
+#End Region
+
+    End Class
+
+End Namespace

@@ -1,0 +1,63 @@
+' Stand-in for the maker's framework (FenbeNix.Common): a requisition template / prototype (DSDBA.PROTOTYPES).
+Namespace FenbeNix.Common
+
+    ''' <summary>A PROTOTYPES row read by PrototypeNo. DocumentLabel prefixes the numbers of its documents.</summary>
+    Public Class clsPrototype
+
+#Region "Properties"
+        Public Property ConnectString As String = ""
+        Public Property PrototypeNo As Integer
+        Public Property ErrorMessage As String = ""
+
+        Public ReadOnly Property Description As String = ""
+        Public ReadOnly Property DocumentLabel As String = ""
+        Public ReadOnly Property [Module] As String = ""
+        Public ReadOnly Property DocumentType As String = ""
+        ''' <summary>"T" template or "P" prototype.</summary>
+        Public ReadOnly Property TemplatePrototype As String = ""
+        Public ReadOnly Property Priced As String = ""
+        ''' <summary>"" when not set.</summary>
+        Public ReadOnly Property TransfFromLoc As String = ""
+        ''' <summary>Nothing when not set.</summary>
+        Public ReadOnly Property TransfFromSubloc As String
+        ''' <summary>Nothing when not set.</summary>
+        Public ReadOnly Property StockSublocation As String
+#End Region
+
+#Region "Database"
+        ''' <summary>Reads the prototype; False with ErrorMessage when absent.</summary>
+        Public Function Retrieve() As Boolean
+            ErrorMessage = ""
+            Try
+                Using cn As New SqlConnection(ConnectString)
+                    cn.Open()
+                    Dim cmd As New SqlCommand("SELECT DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE, PRICED," &
+                        " TRANSF_FROM_LOC, TRANSF_FROM_SUBLOC, STOCK_SUBLOCATION FROM DSDBA.PROTOTYPES WHERE PROTOTYPE_NO = @PROTOTYPE_NO", cn)
+                    cmd.Parameters.Add("@PROTOTYPE_NO", SqlDbType.Int).Value = PrototypeNo
+                    Using rdr = cmd.ExecuteReader()
+                        If Not rdr.Read() Then
+                            ErrorMessage = "Prototype " & PrototypeNo & " not found."
+                            Return False
+                        End If
+                        _Description = NzStr(rdr(0))
+                        _DocumentLabel = NzStr(rdr(1))
+                        _Module = NzStr(rdr(2))
+                        _DocumentType = NzStr(rdr(3))
+                        _TemplatePrototype = NzStr(rdr(4))
+                        _Priced = NzStr(rdr(5))
+                        _TransfFromLoc = NzStr(rdr(6))
+                        _TransfFromSubloc = If(IsDBNull(rdr(7)), Nothing, NzStr(rdr(7)))
+                        _StockSublocation = If(IsDBNull(rdr(8)), Nothing, NzStr(rdr(8)))
+                    End Using
+                End Using
+                Return True
+            Catch ex As Exception
+                ErrorMessage = ex.Message
+                Return False
+            End Try
+        End Function
+#End Region
+
+    End Class
+
+End Namespace
