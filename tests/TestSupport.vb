@@ -88,6 +88,17 @@ Public Class DialogAnswerer
                End Function
     End Function
 
+    ''' <summary>Runs an action once, after the current modal work has settled.</summary>
+    Public Shared Sub Later(action As Action, Optional intMilliseconds As Integer = 300)
+        Dim tmr As New Timer With {.Interval = intMilliseconds}
+        AddHandler tmr.Tick, Sub()
+                                 tmr.Stop()
+                                 tmr.Dispose()
+                                 action()
+                             End Sub
+        tmr.Start()
+    End Sub
+
     ''' <summary>The text of a message box (Mono keeps it in a private field).</summary>
     Public Shared Function MessageText(frm As Form) As String
         Dim fld As FieldInfo = frm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
