@@ -548,11 +548,63 @@ Public Class frmOLEFix
 
     End Sub
 
+    Private Sub Me_TakeActionNow() Handles MyBase.TakeActionNow
+        FixRequisition()
+    End Sub
+
     ''' <summary>
-    ''' Reruns the search with the current filters. btnSearch_Click does not use sender or e, so
-    ''' Nothing is passed.
+    ''' Makes the header attachments of each selected requisition's purchase order the same as the
+    ''' requisition's and records the requisition in DSDBA.PRW_FIXED, then reruns the search with
+    ''' the current filters. btnSearch_Click does not use sender or e, so Nothing is passed.
     ''' </summary>
     Private Sub FixRequisition()
+        Dim strRQ As String, strPO As String
+        Dim lstDescriptions As New List(Of String)
+        Dim cDO As Pro.clsDocumentObject
+
+        If lvwDocuments.SelectedItems.Count = 0 Then
+            MessageBox.Show("Select a requisition to fix.", clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+
+        For Each lvwItem As ListViewItem In lvwDocuments.SelectedItems
+            strRQ = lvwItem.Text
+            strPO = lvwItem.SubItems(2).Text
+            Using cnn As New SqlConnection(clsGlobals.gdl.ConnectString)
+                cnn.Open()
+                lstDescriptions.Clear()
+                Dim cmd As New SqlCommand("SELECT DESCRIPTION FROM DSDBA.DOCUMENT_OBJECTS WHERE DOCUMENT_NO = @RQ", cnn)
+                cmd.Parameters.AddWithValue("@RQ", strRQ)
+                Using rdr As SqlDataReader = cmd.ExecuteReader()
+                    While rdr.Read()
+                        lstDescriptions.Add(rdr.GetString(0))
+                    End While
+                End Using
+
+                ' Each of the requisition's attachments is copied, bytes and all, onto the order.
+                For Each strDescription As String In lstDescriptions
+                    cDO = New Pro.clsDocumentObject With {.ConnectString = clsGlobals.gdl.ConnectString, .DocumentNo = strRQ, .Description = strDescription}
+                    If cDO.Retrieve() Then cDO.DocumentNo = strPO
+                    If cDO.DocumentNo <> strPO OrElse Not cDO.Save() Then
+                        MessageBox.Show("Error copying '" & strDescription & "' of " & strRQ & ": " & cDO.ErrorMessage, clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        Exit Sub
+                    End If
+                Next
+
+                ' The order keeps no attachment the requisition lacks.
+                cmd = New SqlCommand("DELETE FROM DSDBA.DOCUMENT_OBJECTS WHERE DOCUMENT_NO = @PO" &
+                    " AND DESCRIPTION NOT IN (SELECT DESCRIPTION FROM DSDBA.DOCUMENT_OBJECTS WHERE DOCUMENT_NO = @RQ)", cnn)
+                cmd.Parameters.AddWithValue("@PO", strPO)
+                cmd.Parameters.AddWithValue("@RQ", strRQ)
+                cmd.ExecuteNonQuery()
+
+                cmd = New SqlCommand("INSERT INTO DSDBA.PRW_FIXED (DOCUMENT_NO, PO_DOCUMENT_NO, FIXED_AT) VALUES (@RQ, @PO, @FixedAt)", cnn)
+                cmd.Parameters.AddWithValue("@RQ", strRQ)
+                cmd.Parameters.AddWithValue("@PO", strPO)
+                cmd.Parameters.AddWithValue("@FixedAt", Now)
+                cmd.ExecuteNonQuery()
+            End Using
+        Next
 
         MessageBox.Show("Documents fixed.", clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Information)
 

@@ -64,6 +64,13 @@ Public Class frmOLEList
                 Exit Sub
             End If
 
+            ' "Delete items not ticked": the listed files left unticked are removed from the folder.
+            If chkDelete.Checked Then
+                For Each strName As String In lstWordfiles.Items
+                    If Not mstrSelectedDocuments.Contains(strName) Then File.Delete(Path.Combine(mstrPath, strName))
+                Next
+            End If
+
         Else
             'nothing picked so do nothing
             Exit Sub

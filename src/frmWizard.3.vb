@@ -136,15 +136,9 @@ Partial Public Class frmWizard
 
                 Select Case mstrFormMode
                     Case "New", "Copy"
-                        ' A blank stored value counts as 0, and the next number is one higher, so
-                        ' a stored 41 gives 42. Convert.ToInt16 throws for anything outside -32768
-                        ' to 32767.
-                        If ssReadKeyInHKCU(mstrMyRegistryKey, "Last Req Ref", "0", False) = "" Then
-                            gintMyReqNo = 0
-                        Else
-                            gintMyReqNo = Convert.ToInt16(ssReadKeyInHKCU(mstrMyRegistryKey, "Last Req Ref", "0", False))
-                        End If
-                        gintMyReqNo = gintMyReqNo + 1
+                        ' The next number is one higher than the user's last personal reference
+                        ' (the one Options and the search dialog show), so a last 41 gives 42.
+                        gintMyReqNo = gcRWUO.LastPersonalRequisitionRef + 1
                 End Select
 
                 Select Case mstrFormMode
@@ -241,8 +235,9 @@ Partial Public Class frmWizard
                 Exit Sub
             End If
         Else
-            ' Any result other than OK takes the cancel path.
+            ' Any result other than OK takes the cancel path; a close it calls off keeps the form open.
             CloseRoutine()
+            If Me.DialogResult = System.Windows.Forms.DialogResult.None Then e.Cancel = True : Exit Sub
         End If
 
         With Globals.ThisAddIn.Application

@@ -68,7 +68,8 @@ Partial Public Class frmWizard
                         End Select
                         .DisplayAlerts = True
                     Case DialogResult.No
-                        ' No returns without closing, so the wizard stays open.
+                        ' No calls off the close in progress, so the wizard stays open.
+                        Me.DialogResult = DialogResult.None
                         Exit Sub
                 End Select
                 .StatusBar = "Ready"
@@ -211,10 +212,11 @@ Partial Public Class frmWizard
                 End Select
 
                 ' Only the No and Yes answers reach this point, because Cancel has already
-                ' returned. Last Req Ref stores gintMyReqNo after any add.
+                ' returned. The last personal reference becomes gintMyReqNo after any add.
                 ssWriteKeyInHKCU(mstrMyRegistryKey, "Large Format Print", chkLgeFormat.Checked.ToString)
                 ssWriteKeyInHKCU(mstrMyRegistryKey, "Check Stock", chkCheckStk.Checked.ToString)
-                ssWriteKeyInHKCU(mstrMyRegistryKey, "Last Req Ref", gintMyReqNo.ToString)
+                gcRWUO.LastPersonalRequisitionRef = gintMyReqNo
+                gcRWUO.SaveLastRef()
 
             End If
         End If

@@ -139,7 +139,8 @@ Public Module modExcelHelpers
         Next
         ws.Cells(4, 11).NumberFormat = gdl.Currency & "0.00"
 
-        ws.Range(ws.Cells(gcFirstItemLine, 1), ws.Cells(gcFirstItemLine + 499, mcLastItemColumn)).Locked = False
+        ' Whole rows, so no cell is created and the last used cell stays the last one written.
+        ws.Range(gcFirstItemLine & ":" & (gcFirstItemLine + 499)).Locked = False
 
         LockWorksheet()
 

@@ -578,9 +578,17 @@ NotTestMode:
         If blnAmending Then
             xlApp.ActiveWorkbook.Save()
         Else
+            ' A new requisition goes into the requisition folder as "Requisition Number <n> - <prefix>".
+            strFileName = gcRWUO.RequisitionOutputFolder & "Requisition Number " & gintMyReqNo & " - " & strPrefix & ".xlsx"
             Try
 
                 xlWorksheet = xlApp.ActiveSheet
+                ' Large format prints on A3; a stock check puts a line for the stores' check in the footer.
+                xlWorksheet.PageSetup.PaperSize = If(blnLgeFmt, Excel.XlPaperSize.xlPaperA3, Excel.XlPaperSize.xlPaperA4)
+                xlWorksheet.PageSetup.CenterFooter = If(blnCheckStk, "Stock checked by: ____________", "")
+                IO.Directory.CreateDirectory(gcRWUO.RequisitionOutputFolder)
+                xlApp.ActiveWorkbook.SaveAs(strFileName)
+                If blnShowPrintDialog Then xlApp.Dialogs(Excel.XlBuiltInDialog.xlDialogPrint).Show()
 
             Catch ex As Exception
                 MessageBox.Show(
@@ -592,7 +600,25 @@ NotTestMode:
 
     End Sub
 
+    ''' <summary>
+    ''' Mails the saved requisition workbook to the purchasing department (gcRWS.PurchEmail), sent
+    ''' as the user's "Send from" address, then closes it.
+    ''' </summary>
     Public Sub RouteToBuyer()
+
+        Dim xlApp As Excel.Application = Globals.ThisAddIn.Application
+        Dim strUserName As String = xlApp.UserName
+
+        ' Excel mails as its user, so the user's e-mail address stands in for the name while sending.
+        If gcRWUO.MyEmailAddress <> "" Then xlApp.UserName = gcRWUO.MyEmailAddress
+        Try
+            xlApp.ActiveWorkbook.SendMail(gcRWS.PurchEmail, "Requisition for pricing: " & xlApp.ActiveWorkbook.Name)
+            xlApp.ActiveWorkbook.Close(False)
+        Catch ex As Exception
+            MessageBox.Show("Cannot email the requisition to " & gcRWS.PurchEmail & ":" & vbCrLf & ex.Message,
+                            gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
+        xlApp.UserName = strUserName
 
     End Sub
 

@@ -172,16 +172,23 @@ Namespace FenbeNix.Common
                 ErrorMessage = cPT.ErrorMessage
                 Return ""
             End If
+            Return NewDocumentNumber(cPT.DocumentLabel)
+        End Function
+
+        ''' <summary>A new number with the given label (e.g. "GR"): the label followed by the next value of the
+        ''' DSDBA.SEQUENCES row named after it (advanced; created at 1 when absent). "" with ErrorMessage on failure.</summary>
+        Public Function NewDocumentNumber(strLabel As String) As String
+            ErrorMessage = ""
             Try
                 Using cn = OpenConnection()
                     Dim cmd As New SqlCommand("UPDATE DSDBA.SEQUENCES SET NEXT_VALUE = NEXT_VALUE + 1 WHERE SEQUENCE_NAME = @NAME", cn)
-                    cmd.Parameters.AddWithValue("@NAME", cPT.DocumentLabel)
+                    cmd.Parameters.AddWithValue("@NAME", strLabel)
                     If cmd.ExecuteNonQuery() = 0 Then
                         cmd.CommandText = "INSERT INTO DSDBA.SEQUENCES (SEQUENCE_NAME, NEXT_VALUE) VALUES (@NAME, 2)"
                         cmd.ExecuteNonQuery()
                     End If
                     cmd.CommandText = "SELECT NEXT_VALUE - 1 FROM DSDBA.SEQUENCES WHERE SEQUENCE_NAME = @NAME"
-                    Return cPT.DocumentLabel & CStr(CInt(cmd.ExecuteScalar()))
+                    Return strLabel & CStr(CInt(cmd.ExecuteScalar()))
                 End Using
             Catch ex As Exception
                 ErrorMessage = ex.Message

@@ -89,10 +89,44 @@ Namespace FenbeNix.Net
         ''' <summary>Adds a button to the bar; buttons are laid out from the right in the order added.</summary>
         Protected Function AddBarButton(strName As String, strText As String, hdlClick As EventHandler) As Button
             Dim btn As New Button With {.Name = strName, .Text = strText, .Size = New Size(75, 25), .Margin = New Padding(3, 0, 3, 0)}
-            AddHandler btn.Click, hdlClick
+            AddHandler btn.Click, Sub(s, e)
+                                      CommitGridEdits(Me)
+                                      hdlClick(s, e)
+                                  End Sub
             flpButtons.Controls.Add(btn)
             Return btn
         End Function
+
+        ''' <summary>Commits a grid cell still being edited (a ticked check box), as leaving the grid does on Windows but not under Mono.</summary>
+        Private Shared Sub CommitGridEdits(ctlParent As Control)
+            For Each ctl As Control In ctlParent.Controls
+                Dim dgv As DataGridView = TryCast(ctl, DataGridView)
+                If dgv IsNot Nothing AndAlso dgv.IsCurrentCellInEditMode Then dgv.EndEdit()
+                CommitGridEdits(ctl)
+            Next
+        End Sub
+
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            HookGrids(Me)
+            MyBase.OnLoad(e)
+        End Sub
+
+        Private Sub HookGrids(ctlParent As Control)
+            For Each ctl As Control In ctlParent.Controls
+                If TypeOf ctl Is DataGridView Then AddHandler CType(ctl, DataGridView).CellValueChanged, AddressOf Grid_CellValueChanged
+                HookGrids(ctl)
+            Next
+        End Sub
+
+        ''' <summary>Windows stores a ticked box as the column's TrueValue ("1") and Mono as True, which VB does not
+        ''' take as equal to 1; a Boolean becomes CheckState.Checked / Unchecked, equal to "1" / "0" and painted by Mono.</summary>
+        Private Sub Grid_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs)
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
+            Dim cell As DataGridViewCheckBoxCell = TryCast(CType(sender, DataGridView).Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewCheckBoxCell)
+            If cell IsNot Nothing AndAlso TypeOf cell.Value Is Boolean AndAlso cell.TrueValue IsNot Nothing Then
+                cell.Value = If(CBool(cell.Value), CheckState.Checked, CheckState.Unchecked)
+            End If
+        End Sub
 
         ''' <summary>Closes with the given result; a close cancelled by FormClosing leaves the form open with no result.</summary>
         Protected Sub CloseWith(eResult As DialogResult)

@@ -69,6 +69,11 @@ Namespace Microsoft.Office.Interop.Excel
         xlLandscape = 2
     End Enum
 
+    Public Enum XlPaperSize
+        xlPaperA3 = 8
+        xlPaperA4 = 9
+    End Enum
+
     Public Enum XlFileFormat
         xlWorkbookNormal = -4143
         xlOpenXMLWorkbook = 51

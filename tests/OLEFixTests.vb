@@ -1,0 +1,78 @@
+''' <summary>Fix Requisition Attachments (frmOLEFix): search for requisition/order pairs and fix one.</summary>
+<TestFixture>
+Public Class OLEFixTests
+
+    <SetUp>
+    Public Sub FreshDatabase()
+        ClearTables()
+        EnsureLogin("REQUISITIONER", "req-pw")
+        Scalar("INSERT INTO DSDBA.SYSTEM_SETTINGS (COMPANY, CURRENCY, PROACTIS_VERSION, DREAM_VERSION) VALUES ('C1', '£', 2101, 0)")
+        Scalar("INSERT INTO DSDBA.USERGROUPS (USERGROUP, DESCRIPTION) VALUES ('STAFF', 'Staff')")
+        Scalar("INSERT INTO DSDBA.PRW_USERS (USERNAME, USERGROUP, FULL_NAME, LOGGED_ON_AT) VALUES ('ANNE', 'STAFF', 'Anne Smith', 'NONE')")
+        Scalar("INSERT INTO DSDBA.PROTOTYPES (PROTOTYPE_NO, DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE) VALUES (10, 'Kitchen', 'RQ', 'PU', 'RQ', 'T')")
+        Scalar("INSERT INTO DSDBA.USER_PROTOTYPES (USERGROUP, PROTOTYPE_NO) VALUES ('STAFF', 10)")
+        For Each strPair In {"1", "2"}
+            Scalar("INSERT INTO DSDBA.DOCUMENTS (DOCUMENT_NO, COMPANY, DOCUMENT_TYPE, STATUS, PROTOTYPE_NO, DOCUMENT_DATE, ACCOUNT_TITLE) VALUES (@p0, 'C1', 'RQ', 'AU', 10, GETDATE(), 'Zenith Foods'), (@p1, 'C1', 'PO', 'AU', 10, GETDATE(), 'Zenith Foods')", "RQ" & strPair, "PO" & strPair)
+            Scalar("INSERT INTO DSDBA.DOCUMENT_XREF (MATCH_NO, DOCUMENT_NO, DOCUMENT_TYPE) VALUES (@p0, @p1, 'RQ'), (@p0, @p2, 'PO')", CInt(strPair), "RQ" & strPair, "PO" & strPair)
+            Scalar("INSERT INTO DSDBA.DOCUMENT_OBJECTS (DOCUMENT_NO, DESCRIPTION, CLASS_NAME, OLE_OBJECT) VALUES (@p0, 'Spec', 'Word.Document', @p1), (@p2, 'Spec', 'Word.Document', @p3), (@p2, 'Old note', 'Word.Document', @p3)",
+                   "RQ" & strPair, New Byte() {1, 2, CByte(strPair)}, "PO" & strPair, New Byte() {9})
+        Next
+    End Sub
+
+    <TearDown>
+    Public Sub CloseAndLogOff()
+        For Each frm In Application.OpenForms.OfType(Of frmOLEFix).ToList
+            frm.Close()
+        Next
+        If gdl IsNot Nothing Then DisconnectFromDatabase()
+    End Sub
+
+    ''' <summary>Logs on and opens the form as the Fix Attachments button does, all requisitions of today chosen.</summary>
+    Private Shared Function OpenForToday() As frmOLEFix
+        StartAddIn("ANNE", False)
+        Assert.That(ConnectToDatabase(Server, Database, "ANNE", "req-pw", False, False), [Is].True)
+        ShowOLEFix()
+        Dim frmFix As frmOLEFix = Application.OpenForms.OfType(Of frmOLEFix).Single
+        frmFix.chkAllReqs.Checked = True
+        frmFix.txtDateFrom.Text = Format(Date.Today, "yyyy-MM-dd")
+        frmFix.txtDateTo.Text = Format(Date.Today, "yyyy-MM-dd")
+        Return frmFix
+    End Function
+
+    Private Shared Function Listed(frmFix As frmOLEFix) As String()
+        Return frmFix.lvwDocuments.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "/" & i.SubItems(2).Text).ToArray
+    End Function
+
+    <Test>
+    Public Sub SearchListsThePairsAndFixMakesTheOrdersAttachmentsTheRequisitions()
+        Dim frmFix As frmOLEFix = OpenForToday()
+        frmFix.btnSearch.PerformClick()
+        Assert.That(Listed(frmFix), [Is].EquivalentTo({"RQ1/PO1", "RQ2/PO2"}))
+
+        frmFix.lvwDocuments.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "RQ1").Selected = True
+        Using dlg As New DialogAnswerer(DialogAnswerer.Press(DialogResult.OK))
+            CType(frmFix.Controls.Find("btnAction", True)(0), Button).PerformClick()
+            Assert.That(dlg.Messages, [Is].EqualTo({"Documents fixed."}))
+        End Using
+        Assert.That(Scalar("SELECT OLE_OBJECT FROM DSDBA.DOCUMENT_OBJECTS WHERE DOCUMENT_NO = 'PO1' AND DESCRIPTION = 'Spec'"), [Is].EqualTo(New Byte() {1, 2, 1}))
+        Assert.That(CInt(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENT_OBJECTS WHERE DOCUMENT_NO = 'PO1'")), [Is].EqualTo(1))
+        Assert.That(Scalar("SELECT PO_DOCUMENT_NO FROM DSDBA.PRW_FIXED WHERE DOCUMENT_NO = 'RQ1'"), [Is].EqualTo("PO1"))
+        Assert.That(Scalar("SELECT OLE_OBJECT FROM DSDBA.DOCUMENT_OBJECTS WHERE DOCUMENT_NO = 'PO2' AND DESCRIPTION = 'Spec'"), [Is].EqualTo(New Byte() {9}))
+        Assert.That(Listed(frmFix), [Is].EqualTo({"RQ2/PO2"}))
+    End Sub
+
+    <TestCase("", "2020-01-31", "The FROM date is invalid.")>
+    <TestCase("2020-01-01", "31st", "The TO date is invalid.")>
+    <TestCase("2020-02-01", "2020-01-31", "The date range is invalid.")>
+    Public Sub BadDatesGiveTheirMessageAndNoSearch(strFrom As String, strTo As String, strMessage As String)
+        Dim frmFix As frmOLEFix = OpenForToday()
+        frmFix.txtDateFrom.Text = strFrom
+        frmFix.txtDateTo.Text = strTo
+        Using dlg As New DialogAnswerer(DialogAnswerer.Press(DialogResult.OK))
+            frmFix.btnSearch.PerformClick()
+            Assert.That(dlg.Messages, [Is].EqualTo({strMessage}))
+        End Using
+        Assert.That(frmFix.lvwDocuments.Items.Count, [Is].EqualTo(0))
+    End Sub
+
+End Class
