@@ -5,4 +5,4 @@ set -uo pipefail
 cd "$(dirname "$0")/.." && mkdir -p run
 dotnet build stubs/ExcelHost/ExcelHost.vbproj -v q -nologo || exit 1
 bash db/dbside.sh start || exit 1
-MONO_IOMAP=all mono stubs/ExcelHost/bin/Debug/net48/ExcelHost.exe
+LANG=en_GB.UTF-8 MONO_IOMAP=all mono stubs/ExcelHost/bin/Debug/net48/ExcelHost.exe

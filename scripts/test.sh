@@ -4,7 +4,7 @@ set -uo pipefail
 cd "$(dirname "$0")/.." && mkdir -p run
 dotnet build FenbeNixHospitality.slnx -v q -nologo || exit 1
 [ -f db/dbside.sh ] && { bash db/dbside.sh start || exit 1; }
-export HOME=$(mktemp -d) MONO_IOMAP=all
+export HOME=$(mktemp -d) MONO_IOMAP=all LANG=en_GB.UTF-8
 xvfb-run -a -s "-noreset -screen 0 1280x1024x24" timeout 1500 \
   dotnet test tests/FenbeNixHospitality.Tests.vbproj --no-build 2>&1 | tee run/test.log
 rc=${PIPESTATUS[0]}

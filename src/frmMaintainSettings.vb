@@ -407,6 +407,9 @@ Partial Public Class frmMaintainSettings
             ' If that reload fails, False is returned and the dialog stays open even though the
             ' save itself succeeded.
             If clsGlobals.gcRWS.Retrieve Then
+                ' The session's supplier list follows the saved ledger, so the saved default account
+                ' is found in it when the dialog is next opened.
+                clsGlobals.gdtSuppliers = mdtSuppliers
                 SaveSettings = True
             Else
                 MessageBox.Show("Error reloading settings:" & vbCrLf & clsGlobals.gcRWS.ErrorMessage, clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

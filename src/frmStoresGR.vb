@@ -310,7 +310,6 @@ Public Class frmStoresGR
         Dim objQty As Object
         Dim dblLeft As Double
 
-        dgvData.EndEdit()
         For Each dgvRow As DataGridViewRow In dgvData.Rows
             cItem = mcParentDoc.DocumentItems(dgvRow.Index)
             objQty = dgvRow.Cells(5).Value

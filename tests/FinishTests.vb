@@ -26,16 +26,9 @@ Public Class FinishTests
 
     ''' <summary>A new priced requisition of 2 boxes of flour at 18.00 from ZEN001, left on the last page.</summary>
     Private Shared Sub TwoBoxesOfFlour(frm As frmWizard)
-        Try
         ToItems(frm)
-        IO.File.AppendAllText("/tmp/fin_dbg.txt", "page " & Page(frm) & vbLf)
         AddItem(frm, "FLOUR", "2")
-        IO.File.AppendAllText("/tmp/fin_dbg.txt", "page " & Page(frm) & " " & Sheet.Cells(9, 2).Text & vbLf)
         Press(frm, "btnNext")
-        IO.File.AppendAllText("/tmp/fin_dbg.txt", "page " & Page(frm) & vbLf)
-        Catch ex As Exception
-        IO.File.AppendAllText("/tmp/fin_dbg.txt", ex.ToString & vbLf)
-        End Try
     End Sub
 
     ''' <summary>Ticks one file in the OLE list, sets its Delete box and presses Select.</summary>

@@ -66,22 +66,26 @@ Public Module WizardDriver
     ''' </summary>
     Public Function Run(strMode As String, script As Action(Of frmWizard), ParamArray answers() As Func(Of Form, Boolean)) As Boolean
         Messages.Clear()
+        Dim exScript As Exception = Nothing
         Dim lstAnswers As New List(Of Func(Of Form, Boolean)) From {
             Function(frm As Form)
                 If TypeOf frm IsNot frmWizard Then Return False
                 frm.BeginInvoke(Sub()
-                                    script(CType(frm, frmWizard))
+                                    Try
+                                        script(CType(frm, frmWizard))
+                                    Catch ex As Exception
+                                        exScript = ex
+                                        frm.DialogResult = DialogResult.Abort
+                                    End Try
                                 End Sub)
                 Return True
             End Function}
         lstAnswers.AddRange(answers)
         Using dlg As New DialogAnswerer(lstAnswers.ToArray)
-            Try
-                Return ShowWizardForm(strMode, "")
-            Finally
-                Messages.AddRange(dlg.Messages)
-            End Try
+            Run = ShowWizardForm(strMode, "")
+            Messages.AddRange(dlg.Messages)
         End Using
+        If exScript IsNot Nothing Then Throw New Exception("Wizard script failed; messages: " & String.Join(" | ", Messages), exScript)
     End Function
 
     Public ReadOnly Messages As New List(Of String)
@@ -119,6 +123,7 @@ Public Module WizardDriver
 
     ''' <summary>Clicks a button (btnNext, btnBack, btnFinish, btnCancel, btnAddItem ...).</summary>
     Public Sub Press(frm As frmWizard, strName As String)
+        IO.File.AppendAllText("/tmp/wiz.log", "Press " & strName & " on " & Page(frm) & vbLf) 'DEBUG
         Ctl(Of Button)(frm, strName).PerformClick()
     End Sub
 
