@@ -257,7 +257,7 @@ Partial Public Class frmMaintainSettings
             Return False
         End If
 
-        ssControls.CheckValidNumberInTextBox(txtDefLeadTime, lblDefLeadTime.Text, clsGlobals.gdl.AppAndVersion(2), False, False, True)
+        If ssControls.CheckValidNumberInTextBox(txtDefLeadTime, lblDefLeadTime.Text, clsGlobals.gdl.AppAndVersion(2), False, False, True) = False Then Return False
 
         ' Index 0 is a real choice here (field 1), so only -1 means no selection. The delivery
         ' class reference is optional and saves as "" when none is chosen.

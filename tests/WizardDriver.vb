@@ -14,6 +14,7 @@ Public Module WizardDriver
     ''' periods a year ahead, units EA / BOX (12 EA), items FLOUR (box, 18.00, nominal 4000 without
     ''' ledger) and EGGS (each, 0.25, nominal 4100 on ledger P1, account ZEN001), settings for C1.</summary>
     Public Sub InsertReferenceData()
+        If Environment.GetEnvironmentVariable("WIZ_DB") <> "" Then GetType(TestDb).GetField("AdminConnectString").SetValue(Nothing, AdminConnectString.Replace("purchasing", Environment.GetEnvironmentVariable("WIZ_DB"))) 'DEBUG
         ClearTables()
         EnsureLogin("REQUISITIONER", "req-pw")
         For Each strSQL As String In {
@@ -22,6 +23,7 @@ Public Module WizardDriver
             "INSERT INTO DSDBA.PRW_USERS (USERNAME, USERGROUP, FULL_NAME, LOGGED_ON_AT) VALUES ('ANNE', 'STAFF', 'Anne Smith', 'NONE')",
             "INSERT INTO DSDBA.PRW_SETTINGS (COMPANY, LEDGER, TEMPLATE_NO_P, REF_FOR_REQUISITIONER) VALUES ('C1', 'P1', 10, '1')",
             "INSERT INTO SQSDBA.M_ACCOUNT (LEDGER, ACCOUNT, TITLE, INPUTALLOWED) VALUES ('P1', 'ZEN001', 'Zenith Foods', 'Y'), ('P1', 'ACM001', 'Acme Supplies', 'Y'), ('P1', 'OLD001', 'Old Supplier', 'N')",
+            "INSERT INTO DSDBA.ACCOUNTS (LEDGER, ACCOUNT, TITLE, STATUS) VALUES ('P1', 'ZEN001', 'Zenith Foods', 'A'), ('P1', 'ACM001', 'Acme Supplies', 'A')",
             "INSERT INTO DSDBA.LEDGERS (COMPANY, LEDGER, LEDGER_TYPE, TITLE) VALUES ('C1', 'P1', 'P', 'Purchase Ledger')",
             "INSERT INTO DSDBA.PROTOTYPES (PROTOTYPE_NO, DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE, PRICED) VALUES (10, 'Kitchen Priced', 'KREQ', 'PU', 'RQ', 'T', 'Y')",
             "INSERT INTO DSDBA.USER_PROTOTYPES (USERGROUP, PROTOTYPE_NO, EDIT_GENERIC_ONLY) VALUES ('STAFF', 10, 'N')",
@@ -41,6 +43,7 @@ Public Module WizardDriver
     Public Function StartAndLogOn() As ThisAddIn
         Dim cAddIn As ThisAddIn = StartAddIn("ANNE", False)
         gcRWUO.MyRequisitionerName = "Anne Smith"
+        If Environment.GetEnvironmentVariable("WIZ_DB") <> "" Then gcRWUO.DatabaseName = Environment.GetEnvironmentVariable("WIZ_DB") 'DEBUG
         gcRWUO.RequisitionOutputFolder = Path.Combine(Path.GetTempPath, "wizreqs-" & Guid.NewGuid.ToString("N")) & Path.DirectorySeparatorChar
         Using New DialogAnswerer(Function(frm As Form)
                                      frm.Controls.Find("txtPassword", True)(0).Text = "req-pw"
@@ -82,6 +85,9 @@ Public Module WizardDriver
             End Function}
         lstAnswers.AddRange(answers)
         Using dlg As New DialogAnswerer(lstAnswers.ToArray)
+        Dim tmrDbg As New Timer With {.Interval = 2000} 'DEBUG
+        AddHandler tmrDbg.Tick, Sub() IO.File.AppendAllText("/tmp/wiz.log", "Forms: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & "/" & f.Text & "/" & f.Modal & "/" & DialogAnswerer.MessageText(f))) & " MSGS " & String.Join(" | ", dlg.Messages) & vbLf) 'DEBUG
+        If Environment.GetEnvironmentVariable("WIZ_DB") <> "" Then tmrDbg.Start() 'DEBUG
             Run = ShowWizardForm(strMode, "")
             Messages.AddRange(dlg.Messages)
         End Using
@@ -93,9 +99,9 @@ Public Module WizardDriver
     ''' <summary>An answer that types into the dialog's text box (an InputBox) and presses OK.</summary>
     Public Function Type(strText As String) As Func(Of Form, Boolean)
         Return Function(frm As Form)
-                   For Each txt As TextBox In AllControls(frm).OfType(Of TextBox)()
-                       txt.Text = strText
-                   Next
+                   Dim txts = AllControls(frm).OfType(Of TextBox)().ToList
+                   If txts.Count = 0 Then Return False
+                   txts.ForEach(Sub(txt) txt.Text = strText)
                    frm.DialogResult = DialogResult.OK
                    Return True
                End Function
@@ -104,6 +110,7 @@ Public Module WizardDriver
     ''' <summary>An answer that picks the row whose first column is strCode in a search dialog and presses OK.</summary>
     Public Function Choose(strCode As String) As Func(Of Form, Boolean)
         Return Function(frm As Form)
+                   If frm.Controls.Find("lvwResults", True).Length = 0 Then Return False
                    Dim lvw As ListView = CType(frm.Controls.Find("lvwResults", True)(0), ListView)
                    lvw.Items.Cast(Of ListViewItem).First(Function(lvi) lvi.Text = strCode).Selected = True
                    frm.DialogResult = DialogResult.OK
@@ -123,7 +130,7 @@ Public Module WizardDriver
 
     ''' <summary>Clicks a button (btnNext, btnBack, btnFinish, btnCancel, btnAddItem ...).</summary>
     Public Sub Press(frm As frmWizard, strName As String)
-        IO.File.AppendAllText("/tmp/wiz.log", "Press " & strName & " on " & Page(frm) & vbLf) 'DEBUG
+        If Environment.GetEnvironmentVariable("WIZ_DB") <> "" Then IO.File.AppendAllText("/tmp/wiz.log", "Press " & strName & " on " & Page(frm) & vbLf) 'DEBUG
         Ctl(Of Button)(frm, strName).PerformClick()
     End Sub
 

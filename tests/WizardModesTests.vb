@@ -61,8 +61,9 @@ Public Class WizardModesTests
         Dim astrFound() As String = Nothing
         Dim astrLines() As String = Nothing
 
-        Using New DialogAnswerer(
+        Using dlg As New DialogAnswerer(
             Function(frm As Form)
+                If Not TypeOf frm Is frmSelectReq Then Return False
                 Find(Of TextBox)(frm, "txtRequisitioner").Text = "Anne Smith"
                 Find(Of TextBox)(frm, "txtUserReference").Text = "7"
                 ssControls.SetComboValueFromColumn(Find(Of ComboBox)(frm, "cboSupplier"), 1, "ZEN001", False)
@@ -75,7 +76,7 @@ Public Class WizardModesTests
                 frm.BeginInvoke(Sub() Click(frm, "btnOK"))
                 Return True
             End Function)
-            Assert.That(ShowSelectReq("Edit"), [Is].EqualTo("XREQ1"))
+            Assert.That(ShowSelectReq("Edit"), [Is].EqualTo("XREQ1"), String.Join("|", dlg.Messages))
         End Using
         Assert.That(astrFound, [Is].EqualTo({"XREQ1"}))
         Assert.That(astrLines, [Is].EqualTo({"CHEESE 2 Box of 12", "MILK 3 Each"}))

@@ -117,10 +117,15 @@ Namespace FenbeNix.Net
             Return lst.SelectedIndices.Count
         End Function
 
-        ''' <summary>Selects the first item whose displayed text equals strItem (case-insensitive).</summary>
+        ''' <summary>Selects the first item whose displayed text equals strItem (case-insensitive), or else
+        ''' whose value (ValueMember) does, so a code or a title both find their row.</summary>
         Public Sub SelectParticularItemInListBox(lst As ListBox, strItem As String)
             Dim intIndex As Integer = lst.FindStringExact(If(strItem, ""))
-            If intIndex >= 0 Then SelectOnly(lst, intIndex)
+            If intIndex < 0 AndAlso lst.ValueMember <> "" Then
+                SelectParticularValueInListBox(lst, strItem, lst.ValueMember)
+            ElseIf intIndex >= 0 Then
+                SelectOnly(lst, intIndex)
+            End If
         End Sub
 
         ''' <summary>Selects the first row whose column strColumn (e.g. "CODE") equals strValue.</summary>
