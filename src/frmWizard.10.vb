@@ -298,8 +298,8 @@ Partial Public Class frmWizard
         Select Case ValidateMasks()
             Case -1                                                                 'No bad combinations (i.e. No Issue)
             Case 0 : strError = "a General Check Failure"                           'From Here (000)
-            Case 1 : strError = "a Non-posting Nominal"                             'Nominal Codes (100)
-            Case 2 : strError = "an Invalid Nominal"
+            Case 1 : strError = "an Invalid Nominal"                                'Nominal Codes (100)
+            Case 2 : strError = "a Non-posting Nominal"
             Case 3 : strError = "an Unnecessary 2nd Account"
             Case 4 : strError = "an Unnecessary Account"                            '1st Ledger (200)
             Case 5 : strError = "a Non-posting Ledger"

@@ -63,7 +63,8 @@ Partial Public Class frmWizard
                 ssControls.SetComboValueFromColumn(Me.cboUoM2, 1, xlApp.Cells(mintRow, 21).Text, False)
             End If
 
-            Me.dtpItemDelDate.Value = Convert.ToDateTime(xlApp.Cells(mintRow, 9).Text)
+            ' A line without its own delivery date leaves the date box as it is.
+            If xlApp.Cells(mintRow, 9).Text <> "" Then Me.dtpItemDelDate.Value = Convert.ToDateTime(xlApp.Cells(mintRow, 9).Text)
             Me.txtItemComments.Text = xlApp.Cells(mintRow, 10).Text
             Me.txtItemRef.Text = xlApp.Cells(mintRow, 11).Text
             Me.txtNominal.Text = xlApp.Cells(mintRow, 12).Text
@@ -145,8 +146,8 @@ NotFound:
                 ssControls.SelectComboBoxContents(cboItems)
             End If
 
-            ' renumber rows
-            lngBlankRowNo = 8
+            ' renumber rows (from the first item row; row 8 holds the headings)
+            lngBlankRowNo = 9
             i = 1
             While xlApp.Cells(lngBlankRowNo, 1).Text <> ""
                 xlApp.Cells(lngBlankRowNo, 1) = i

@@ -604,9 +604,9 @@ Partial Public Class frmWizard
         ' Physical quantity UoM changed, so change the quantity to that being
         ' dispalyed in the UoM
         Dim dblOConv As Double, dblNConv As Double
-        ' Only entries from index 2 on trigger conversion. Choosing index 0 or 1 leaves the
+        ' Only real units (index 1 on) trigger conversion. Choosing the placeholder leaves the
         ' quantity, price and remembered unit unchanged.
-        If cboUoM1.SelectedIndex > 1 Then
+        If cboUoM1.SelectedIndex > 0 Then
             ' With an empty quantity the remembered unit is not updated, so the next change
             ' converts from the older unit.
             If txtQty.Text <> "" Then
@@ -625,7 +625,7 @@ Partial Public Class frmWizard
                         ' With no separate price unit, price moves inversely to quantity so the
                         ' line total is kept, e.g. 2 at 24.00 becomes 24 at 2.00, both totalling
                         ' 48.
-                        If gcRWS.AllowPriceUom = "N" Then
+                        If gcRWS.AllowPriceUom <> "Y" Then
                             ' Price is linked to physical quantity UoM
                             If txtPrice.Text <> "" And IsNumeric(txtPrice.Text) Then
                                 txtPrice.Text = Convert.ToDouble(txtPrice.Text) / dblOConv * dblNConv
@@ -652,7 +652,7 @@ Partial Public Class frmWizard
 
         ' Price UoM changed, so change the price to that being
         ' dispalyed in the UoM
-        If cboUoM2.SelectedIndex > 1 Then
+        If cboUoM2.SelectedIndex > 0 Then
             Dim dblOConv As Double, dblNConv As Double
             ' As with quantity, the remembered price unit changes only when a price is present and
             ' a conversion was made.

@@ -384,7 +384,7 @@ Partial Public Class frmWizard
 
         ' An empty result means the item was not accepted, and the unit combos and saved units are
         ' left as they were.
-        mstrItemID = ValidItem(gdl, cboItems.SelectedValue, "PU", False)
+        mstrItemID = ValidItem(gdl, cboItems.SelectedValue, False, "PU")
 
         If mstrItemID <> "" Then
 

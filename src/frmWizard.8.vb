@@ -190,7 +190,6 @@ GetExtCommentsNew:
                     Case 6 : objWksheet.Cells(5, 11) = cDoc.Reference6
                 End Select
             End If
-            objWksheet.Cells(5, 11) = cDoc.Reference5
         Else
             objWksheet.Cells(5, 11) = gintMyReqNo
         End If

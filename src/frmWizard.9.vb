@@ -416,9 +416,9 @@ Done:
     ''' found. 1 means the nominal is missing and 2 that it is closed. 4 means a first account was
     ''' entered for a nominal with no ledger. 3 means a second account was entered while its ledger,
     ''' or the first, is "None". 5 and 9 mean the first or second ledger is closed. 7 and 11 mean
-    ''' the first or second account is missing. 8 means the first account is closed. 10 means the
-    ''' second account is blank where its ledger needs one. The order of the checks decides which
-    ''' code comes back.
+    ''' the first or second account is missing. 8 and 12 mean the first or second account is closed.
+    ''' 6 and 10 mean the first or second account is blank where its ledger needs one. The order of
+    ''' the checks decides which code comes back.
     ''' </summary>
     Private Function ValidateMasks() As Integer
 
@@ -530,7 +530,7 @@ Done:
             'Then the account.
 
             If strAcc1 = "" Then
-                Return 12
+                Return 6
             End If
 
             'Get the validation information from the database.

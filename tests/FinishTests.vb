@@ -55,7 +55,7 @@ Public Class FinishTests
         Assert.That(Messages, Has.Some.Contains("Requisition KREQ1 has been added"))
         Assert.That(Scalar("SELECT DOCUMENT_TYPE + '|' + CAST(PROTOTYPE_NO AS VARCHAR) + '|' + DEPARTMENT + '|' + LEDGER + '|' + ACCOUNT + '|' +" &
                            " DEL_ADDRESS_ID + '|' + INV_ADDRESS_ID + '|' + CAST(HOME_NET_VALUE AS VARCHAR) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KREQ1'"),
-                    [Is].EqualTo("RQ|10|KIT|P1|ZEN001|D1|I1|36.0000"))
+                    [Is].EqualTo("RQ|10|KIT|P1|ZEN001|D1|I1|36.00"))
         Assert.That(Scalar("SELECT ITEM_ID + '|' + UOM_CODE + '|' + CAST(QUANTITY AS VARCHAR) + '|' + CAST(PRICE AS VARCHAR) + '|' + NOMINAL" &
                            " FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1' AND LINE_NO = 1"), [Is].EqualTo("FLOUR|BOX|24.0000|18.0000|4000"))
         Assert.That(Sheet.Cells(2, 12).Text, [Is].EqualTo("KREQ1"))

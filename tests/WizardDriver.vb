@@ -14,7 +14,6 @@ Public Module WizardDriver
     ''' periods a year ahead, units EA / BOX (12 EA), items FLOUR (box, 18.00, nominal 4000 without
     ''' ledger) and EGGS (each, 0.25, nominal 4100 on ledger P1, account ZEN001), settings for C1.</summary>
     Public Sub InsertReferenceData()
-        If Environment.GetEnvironmentVariable("WIZ_DB") <> "" Then GetType(TestDb).GetField("AdminConnectString").SetValue(Nothing, AdminConnectString.Replace("purchasing", Environment.GetEnvironmentVariable("WIZ_DB"))) 'DEBUG
         ClearTables()
         EnsureLogin("REQUISITIONER", "req-pw")
         For Each strSQL As String In {
@@ -43,7 +42,6 @@ Public Module WizardDriver
     Public Function StartAndLogOn() As ThisAddIn
         Dim cAddIn As ThisAddIn = StartAddIn("ANNE", False)
         gcRWUO.MyRequisitionerName = "Anne Smith"
-        If Environment.GetEnvironmentVariable("WIZ_DB") <> "" Then gcRWUO.DatabaseName = Environment.GetEnvironmentVariable("WIZ_DB") 'DEBUG
         gcRWUO.RequisitionOutputFolder = Path.Combine(Path.GetTempPath, "wizreqs-" & Guid.NewGuid.ToString("N")) & Path.DirectorySeparatorChar
         Using New DialogAnswerer(Function(frm As Form)
                                      frm.Controls.Find("txtPassword", True)(0).Text = "req-pw"
@@ -85,9 +83,6 @@ Public Module WizardDriver
             End Function}
         lstAnswers.AddRange(answers)
         Using dlg As New DialogAnswerer(lstAnswers.ToArray)
-        Dim tmrDbg As New Timer With {.Interval = 2000} 'DEBUG
-        AddHandler tmrDbg.Tick, Sub() IO.File.AppendAllText("/tmp/wiz.log", "Forms: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & "/" & f.Text & "/" & f.Modal & "/" & DialogAnswerer.MessageText(f))) & " MSGS " & String.Join(" | ", dlg.Messages) & vbLf) 'DEBUG
-        If Environment.GetEnvironmentVariable("WIZ_DB") <> "" Then tmrDbg.Start() 'DEBUG
             Run = ShowWizardForm(strMode, "")
             Messages.AddRange(dlg.Messages)
         End Using
@@ -130,7 +125,6 @@ Public Module WizardDriver
 
     ''' <summary>Clicks a button (btnNext, btnBack, btnFinish, btnCancel, btnAddItem ...).</summary>
     Public Sub Press(frm As frmWizard, strName As String)
-        If Environment.GetEnvironmentVariable("WIZ_DB") <> "" Then IO.File.AppendAllText("/tmp/wiz.log", "Press " & strName & " on " & Page(frm) & vbLf) 'DEBUG
         Ctl(Of Button)(frm, strName).PerformClick()
     End Sub
 
@@ -157,8 +151,8 @@ Public Module WizardDriver
 
 #Region "The priced path"
 
-    ''' <summary>Step 0 to the Items page: priced, ledger P1, template 10, department KIT, supplier ZEN001 found by code, addresses, delivery tomorrow.</summary>
-    Public Sub ToItems(frm As frmWizard)
+    ''' <summary>Step 0 to the Supplier page: priced, ledger P1, template 10, department KIT, no references.</summary>
+    Public Sub ToSupplier(frm As frmWizard)
         Tick(frm, "rbPriced")
         Press(frm, "btnNext")
         Pick(frm, "cboLedgers", "P1")
@@ -166,6 +160,11 @@ Public Module WizardDriver
         Pick(frm, "cboDepts", "KIT")
         Tick(frm, "chkShowReferences", False)
         Press(frm, "btnNext")
+    End Sub
+
+    ''' <summary>Step 0 to the Items page (generic items only unticked): ToSupplier, then supplier ZEN001 found by code, addresses D1 / I1, delivery tomorrow.</summary>
+    Public Sub ToItems(frm As frmWizard)
+        ToSupplier(frm)
         Tick(frm, "rbFindCode")
         SetText(frm, "txtFindAC", "ZEN001")
         Pick(frm, "cboDelAdd", "D1")

@@ -31,6 +31,7 @@ Public Class WizardTests
                 Press(frm, "btnDeleteItem")                 ' line 2 goes
                 strTotal = Ctl(Of TextBox)(frm, "txtRunTot").Text
                 Press(frm, "btnNext")
+                Tick(frm, "chkShowPrintOptions")
                 Press(frm, "btnFinish")                     ' No: leave it in Excel
             End Sub,
             Choose("EGGS"), Type("1"), DialogAnswerer.Press(DialogResult.Yes), Type("2"), DialogAnswerer.Press(DialogResult.No))
@@ -48,13 +49,134 @@ Public Class WizardTests
             Assert.That(.Cells(5, 11).Value, [Is].EqualTo(2))
             Assert.That({ .Cells(9, 1).Text, .Cells(9, 2).Text, .Cells(9, 4).Text, .Cells(9, 8).Value}, [Is].EqualTo({"1", "FLOUR", "3", 54}))
             Assert.That(.Cells(10, 1).Text, [Is].Empty)
+            Assert.That(.Cells.SpecialCells(Excel.XlCellType.xlCellTypeLastCell).Row, [Is].EqualTo(9))
         End With
         Dim wb As Excel.Workbook = Globals.ThisAddIn.Application.ActiveWorkbook
         Assert.That(File.Exists(wb.FullName), [Is].True)
         Assert.That(Path.GetDirectoryName(wb.FullName) & Path.DirectorySeparatorChar, [Is].EqualTo(gcRWUO.RequisitionOutputFolder))
         Assert.That(wb.Name, Does.StartWith("Requisition Number 2"))
+        Assert.That(Sheet.PageSetup.PaperSize, [Is].EqualTo(Excel.XlPaperSize.xlPaperA3))
+        Assert.That(Globals.ThisAddIn.Application.PrintLog, Has.Some.StartsWith("xlDialogPrint"))
         Assert.That(Globals.Ribbons.ribMain.btnSave.Enabled, [Is].True)
         Assert.That(gcRWUO.LastPersonalRequisitionRef, [Is].EqualTo(2))
+
+        File.Delete(wb.FullName)
+        Globals.Ribbons.ribMain.btnSave.PerformClick()
+        Assert.That(File.Exists(wb.FullName), [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub CancelAnsweredNoKeepsTheWizardAndYesDiscardsTheSheet()
+        Dim blnOpenAfterNo As Boolean
+        Dim blnDone As Boolean = Run("New",
+            Sub(frm)
+                ToItems(frm)
+                Press(frm, "btnCancel")                     ' No
+                DialogAnswerer.Later(Sub()
+                                         blnOpenAfterNo = frm.Visible
+                                         Press(frm, "btnCancel")     ' Yes
+                                     End Sub, 1500)
+            End Sub,
+            DialogAnswerer.Press(DialogResult.No), DialogAnswerer.Press(DialogResult.Yes))
+
+        Assert.That(Messages, Has.Count.EqualTo(2).And.All.StartsWith("Are you sure you want to cancel this requisition?"))
+        Assert.That(blnOpenAfterNo, [Is].True)
+        Assert.That(blnDone, [Is].False)
+        Assert.That(IsPurchaseReqPresent(), [Is].False)
+    End Sub
+
+    <Test>
+    Public Sub StepChecksStopWithTheirMessages()
+        Dim strAccount As String = Nothing
+        Run("New",
+            Sub(frm)
+                ToSupplier(frm)
+                Press(frm, "btnNext")                       ' no supplier
+                Tick(frm, "rbFindName")
+                SetText(frm, "txtFindAC", "Zenith")
+                Pick(frm, "cboDelAdd", "D1")
+                Pick(frm, "cboInvAdd", "I1")
+                Ctl(Of DateTimePicker)(frm, "dtpDocDelDate").Value = Date.Today.AddDays(-1)
+                Press(frm, "btnNext")                       ' date before today
+                Ctl(Of DateTimePicker)(frm, "dtpDocDelDate").Value = Date.Today
+                Press(frm, "btnNext")
+                Tick(frm, "chkGenOnly", False)
+                Press(frm, "btnNext")                       ' no items
+                Pick(frm, "cboItems", "FLOUR")
+                SetText(frm, "txtDescription", New String("x"c, 101))
+                SetText(frm, "txtQty", "1")
+                Press(frm, "btnAddItem")                    ' description too long
+                strAccount = Sheet.Cells(2, 8).Text
+                Press(frm, "btnCancel")
+            End Sub,
+            DialogAnswerer.Press(DialogResult.OK), DialogAnswerer.Press(DialogResult.OK), DialogAnswerer.Press(DialogResult.OK),
+            DialogAnswerer.Press(DialogResult.OK), DialogAnswerer.Press(DialogResult.Yes))
+
+        Assert.That(Messages.Take(4), [Is].EqualTo({
+            "You must select a supplier.",
+            "Your delivery date cannot be in the past!" & vbCrLf & "Please make the delivery date today or later.",
+            "You must add at least one item to this requisition!",
+            "Description can only be 100 characters long."}))
+        Assert.That(strAccount, [Is].EqualTo("P1: ZEN001"))
+    End Sub
+
+    <Test>
+    Public Sub ItemCodingIsCompletedFromMasksAndCheckedBeforeAdding()
+        Scalar("INSERT INTO SQSDBA.M_NOMINAL (COMPANYCODE, NOMINAL, TITLE, INPUTALLOWED, LEDGER) VALUES ('C1', 'KIT01', 'Kitchen costs', 'Y', NULL)")
+        Scalar("INSERT INTO DSDBA.ITEMS (COMPANY, ITEM_ID, STATUS, STOCK_ITEM, GENERIC_ITEM, PURCH_UOM) VALUES ('C1', 'SALT', 'A', 'N', 'N', 'EA'), ('C1', 'OIL', 'A', 'N', 'N', 'EA'), ('C1', 'ODD', 'A', 'N', 'N', 'EA')")
+        Scalar("INSERT INTO DSDBA.MODULE_ITEMS (COMPANY, ITEM_ID, MODULE, DESCRIPTION, NOMINAL, STANDARD_PRICE) VALUES ('C1', 'SALT', 'PU', 'Salt', 'm01', 1), ('C1', 'OIL', 'PU', 'Oil', '40nn', 1), ('C1', 'ODD', 'PU', 'Odd', '9999', 1)")
+        Dim strNominals As New List(Of String)
+        Run("New",
+            Sub(frm)
+                ToItems(frm)
+                Pick(frm, "cboItems", "SALT")               ' m = department
+                strNominals.Add(Ctl(Of TextBox)(frm, "txtNominal").Text)
+                Pick(frm, "cboItems", "OIL")                ' n = any run: chosen from the search list
+                strNominals.Add(Ctl(Of TextBox)(frm, "txtNominal").Text)
+                Pick(frm, "cboItems", "ODD")                ' no such nominal: item cleared
+                strNominals.Add(Ctl(Of TextBox)(frm, "txtNominal").Text & "|" & Ctl(Of ComboBox)(frm, "cboItems").SelectedIndex)
+                For Each astrCoding In {({"FLOUR", "4999", ""}), ({"FLOUR", "4900", ""}), ({"FLOUR", "4000", "ZEN001"}), ({"EGGS", "4100", ""}), ({"EGGS", "4100", "OLD001"})}
+                    Pick(frm, "cboItems", astrCoding(0))
+                    SetText(frm, "txtNominal", astrCoding(1))
+                    SetText(frm, "txt1Acc", astrCoding(2))
+                    SetText(frm, "txtQty", "1")
+                    Press(frm, "btnAddItem")
+                Next
+                strNominals.Add(Sheet.Cells(9, 1).Text)
+                Press(frm, "btnCancel")
+            End Sub,
+            Choose("4000"), DialogAnswerer.Press(DialogResult.OK))
+
+        Assert.That(strNominals, [Is].EqualTo({"KIT01", "4000", "|0", ""}))
+        Assert.That(Messages(0), Does.StartWith("Your item can't be added because the" & vbNewLine & "expense code" & vbNewLine))
+        Assert.That(Messages.Skip(1).Take(5).Select(Function(m) m.Split(vbNewLine.ToCharArray)(0)), [Is].EqualTo({
+            "Your item can't be added because of an Invalid Nominal",
+            "Your item can't be added because of a Non-posting Nominal",
+            "Your item can't be added because of an Unnecessary Account",
+            "Your item can't be added because of a Missing Account",
+            "Your item can't be added because of a Non-posting Account"}))
+    End Sub
+
+    <Test>
+    Public Sub ChangingTheUnitConvertsQuantityAndPrice()
+        Dim strAfter As New List(Of String)
+        Run("New",
+            Sub(frm)
+                ToItems(frm)
+                Pick(frm, "cboItems", "FLOUR")
+                SetText(frm, "txtQty", "2")
+                Pick(frm, "cboUoM1", "EA")                  ' boxes of 12 to each
+                strAfter.Add(Ctl(Of TextBox)(frm, "txtQty").Text & " @ " & Ctl(Of TextBox)(frm, "txtPrice").Text)
+                Pick(frm, "cboUoM1", "BOX")                 ' and back
+                strAfter.Add(Ctl(Of TextBox)(frm, "txtQty").Text & " @ " & Ctl(Of TextBox)(frm, "txtPrice").Text)
+                Pick(frm, "cboUoM1", "EA")
+                Press(frm, "btnAddItem")
+                strAfter.Add(Sheet.Cells(9, 4).Text & " " & Sheet.Cells(9, 5).Text & " = " & Sheet.Cells(9, 8).Text)
+                Press(frm, "btnCancel")
+            End Sub,
+            DialogAnswerer.Press(DialogResult.Yes))
+
+        Assert.That(strAfter, [Is].EqualTo({"24 @ 1.5", "2 @ 18", "24 Each = 36"}))
     End Sub
 
 End Class

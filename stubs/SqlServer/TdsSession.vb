@@ -398,6 +398,7 @@ Friend Class TdsSession
         Dim aintType(n - 1) As Integer, aintSize(n - 1) As Integer, aintScale(n - 1) As Integer, ablnMax(n - 1) As Boolean
         For c = 0 To n - 1
             Dim t = rd.GetFieldType(c)
+            If t Is GetType(DateOnly) Then t = GetType(DateTime)
             Select Case If(t Is GetType(Guid), TypeCode.Object, Type.GetTypeCode(t))
                 Case TypeCode.Int16 : aintType(c) = &H26 : aintSize(c) = 2
                 Case TypeCode.Int32 : aintType(c) = &H26 : aintSize(c) = 4
@@ -412,6 +413,7 @@ Friend Class TdsSession
             For Each r In lstRows
                 Dim v = r(c)
                 If v Is DBNull.Value Then Continue For
+                If TypeOf v Is DateOnly Then r(c) = DirectCast(v, DateOnly).ToDateTime(TimeOnly.MinValue)
                 Select Case aintType(c)
                     Case &H6A : aintScale(c) = Math.Max(aintScale(c), (Decimal.GetBits(v)(3) >> 16) And 255)
                     Case &HA5 : If DirectCast(v, Byte()).Length > 8000 Then ablnMax(c) = True

@@ -26,6 +26,13 @@ Namespace FenbeNix.Net
             btnBack = AddBarButton("btnBack", "< &Back", Sub() RaiseEvent TakeActionNowBack())
         End Sub
 
+        ''' <summary>A wizard is never made smaller than the size it was shown at: its pages are laid out for that size.</summary>
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            Dim sizShown As Size = Size
+            MyBase.OnLoad(e)
+            Size = New Size(Math.Max(Width, sizShown.Width), Math.Max(Height, sizShown.Height))
+        End Sub
+
 #Region "Button properties"
 
         Public Property BackButtonVisible As Boolean

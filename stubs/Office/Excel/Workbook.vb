@@ -210,7 +210,8 @@ Namespace Microsoft.Office.Interop.Excel
                 Next
                 Dim xp As New XElement("pagesetup")
                 For Each pi In GetType(PageSetup).GetProperties()
-                    xp.SetAttributeValue(pi.Name, Convert.ToString(If(pi.PropertyType.IsEnum, CInt(pi.GetValue(ws.PageSetup)), pi.GetValue(ws.PageSetup)), CultureInfo.InvariantCulture))
+                    Dim v = pi.GetValue(ws.PageSetup)
+                    xp.SetAttributeValue(pi.Name, Convert.ToString(If(TypeOf v Is [Enum], CInt(v), v), CultureInfo.InvariantCulture))
                 Next
                 xs.Add(xp)
                 xwb.Add(xs)
