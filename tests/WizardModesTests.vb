@@ -28,29 +28,33 @@ Public Class WizardModesTests
         Next
     End Sub
 
-    ''' <summary>WizardDriver.Run for a mode that works on a saved document (Edit, Copy).</summary>
-    Private Shared Function RunOn(strMode As String, strDocumentNo As String, script As Action(Of frmWizard), ParamArray answers() As Func(Of Form, Boolean)) As Boolean
-        Dim exScript As Exception = Nothing
-        Dim lstAnswers As New List(Of Func(Of Form, Boolean)) From {
-            Function(frm As Form)
-                If TypeOf frm IsNot frmWizard Then Return False
-                frm.BeginInvoke(Sub()
-                                    Try
-                                        script(CType(frm, frmWizard))
-                                    Catch ex As Exception
-                                        exScript = ex
-                                        frm.DialogResult = DialogResult.Abort
-                                    End Try
-                                End Sub)
-                Return True
-            End Function}
-        lstAnswers.AddRange(answers)
+    Private Shared mexScript As Exception
+
+    ''' <summary>WizardDriver.Run for a mode that works on a saved document: the answers in turn, one of them Wizard(script).</summary>
+    Private Shared Function RunOn(strMode As String, strDocumentNo As String, ParamArray answers() As Func(Of Form, Boolean)) As Boolean
+        mexScript = Nothing
         Messages.Clear()
-        Using dlg As New DialogAnswerer(lstAnswers.ToArray)
+        Using dlg As New DialogAnswerer(answers)
             RunOn = ShowWizardForm(strMode, strDocumentNo)
             Messages.AddRange(dlg.Messages)
         End Using
-        If exScript IsNot Nothing Then Throw New Exception("Wizard script failed; messages: " & String.Join(" | ", Messages), exScript)
+        If mexScript IsNot Nothing Then Throw New Exception("Wizard script failed; messages: " & String.Join(" | ", Messages), mexScript)
+    End Function
+
+    ''' <summary>The answer that runs the script on the wizard once it shows.</summary>
+    Private Shared Function Wizard(script As Action(Of frmWizard)) As Func(Of Form, Boolean)
+        Return Function(frm As Form)
+                   If TypeOf frm IsNot frmWizard Then Return False
+                   frm.BeginInvoke(Sub()
+                                       Try
+                                           script(CType(frm, frmWizard))
+                                       Catch ex As Exception
+                                           mexScript = ex
+                                           frm.DialogResult = DialogResult.Abort
+                                       End Try
+                                   End Sub)
+                   Return True
+               End Function
     End Function
 
     Private Shared Function Doc(strSQL As String, ParamArray objValues() As Object) As Object
@@ -103,7 +107,7 @@ Public Class WizardModesTests
     Public Sub EditChangesAQuantityInTheSameDocument()
         AddDocument("KREQ1", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
         Dim strPage As String = Nothing
-        Dim blnDone As Boolean = RunOn("Edit", "KREQ1",
+        Dim blnDone As Boolean = RunOn("Edit", "KREQ1", Type(Format(Date.Today.AddDays(2), "dd/MM/yyyy")), Wizard(
             Sub(frm)
                 Press(frm, "btnNext")
                 strPage = Page(frm)
@@ -113,8 +117,7 @@ Public Class WizardModesTests
                 Press(frm, "btnEditItem")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
-            End Sub,
-            Type(Format(Date.Today.AddDays(2), "dd/MM/yyyy")), Type("1"), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+            End Sub), Type("1"), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
 
         Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
         Assert.That(strPage, [Is].EqualTo("gbWizItems"))
@@ -127,13 +130,12 @@ Public Class WizardModesTests
     <Test>
     Public Sub CopyMakesANewDocumentWithTheLines()
         AddDocument("KREQ1", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
-        Dim blnDone As Boolean = RunOn("Copy", "KREQ1",
+        Dim blnDone As Boolean = RunOn("Copy", "KREQ1", Type("Copied"), Type(Format(Date.Today.AddDays(2), "dd/MM/yyyy")), Wizard(
             Sub(frm)
                 Press(frm, "btnNext")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
-            End Sub,
-            Type("Copied"), Type(Format(Date.Today.AddDays(2), "dd/MM/yyyy")), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+            End Sub), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
 
         Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
         Dim strNew As String = CStr(Doc("SELECT MAX(DOCUMENT_NO) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO <> 'KREQ1'"))
