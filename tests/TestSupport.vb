@@ -4,7 +4,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 ''' <summary>The database side for tests: the admin login of db/dbside.sh and clean tables.</summary>
 Public Module TestDb
 
-    Public Const Server As String = "127.0.0.1,51433"
+    Public ReadOnly Server As String = "127.0.0.1," & If(Environment.GetEnvironmentVariable("TDSPORT"), "51433")
     Public Const Database As String = "purchasing"
     Public ReadOnly AdminConnectString As String = "Server=" & Server & ";Database=" & Database & ";User ID=fenbenix;Password=fenbenix"
 
