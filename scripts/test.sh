@@ -6,7 +6,7 @@ dotnet build FenbeNixHospitality.slnx -v q -nologo || exit 1
 [ -f db/dbside.sh ] && { bash db/dbside.sh start || exit 1; }
 export HOME=$(mktemp -d) MONO_IOMAP=all LANG=en_GB.UTF-8
 xvfb-run -a -s "-noreset -screen 0 1280x1024x24" timeout 1500 \
-  dotnet test tests/FenbeNixHospitality.Tests.vbproj --no-build 2>&1 | tee run/test.log
+  dotnet test tests/FenbeNixHospitality.Tests.vbproj --no-build --logger "console;verbosity=normal" 2>&1 | tee run/test.log
 rc=${PIPESTATUS[0]}
 [ -f db/dbside.sh ] && bash db/dbside.sh stop
 sed -n 's/.*Failed: *\([0-9]*\), Passed: *\([0-9]*\).*/\2 passed, \1 failed/p' run/test.log | tail -1

@@ -122,8 +122,8 @@ Partial Public Class frmWizard
             With Globals.ThisAddIn.Application
                 If .Workbooks.Count > 0 Then
                     ' Any open requisition workbook is saved and closed first, so the wizard
-                    ' always starts in a different workbook.
-                    If Strings.Left(.ActiveWorkbook.Name, 18) = "Requisition Number" Then
+                    ' always starts in a different workbook; adding an item works on it instead.
+                    If Strings.Left(.ActiveWorkbook.Name, 18) = "Requisition Number" And mstrFormMode <> "AddItem" Then
                         .ActiveWorkbook.Save()
                         .ActiveWorkbook.Close()
                     End If
@@ -141,7 +141,17 @@ Partial Public Class frmWizard
                         gintMyReqNo = gcRWUO.LastPersonalRequisitionRef + 1
                 End Select
 
+                ' Adding an item amends the open requisition sheet, saved in place on Finish.
+                gblnAmending = (mstrFormMode = "AddItem")
+
                 Select Case mstrFormMode
+                    Case "AddItem"
+                        rbPriced.Checked = True
+                        gintMyReqNo = Convert.ToInt16(.Cells(5, 11).Text)
+                        cDoc = New clsDocument(Nothing, "")
+                        cDoc.Ledger = Split(.Cells(2, 8).Text, ":")(0)
+                        cDoc.Department = .Cells(3, 5).Text
+                        cDoc.ExtComments = .Cells(7, 7).Text
                     Case "New"
                         ' Stored values 1, 2 and 3 select priced, unpriced and transfer. Any other
                         ' value leaves the buttons as the designer set them.

@@ -490,8 +490,8 @@ EssentialsChosen:
                                 .chkEnterAddress.Checked = False
                                 .chkEnterAddress.Enabled = False
 
-                                .gbWizTasks.Top = 12
-                                gintWizStep = mgcTask
+                                .gbWizSupplier.Top = 12
+                                gintWizStep = mgcSupplier
 
                             Else
 
@@ -969,11 +969,11 @@ Skip:
                         End If
                     End If
 
-                    ' The step is mgcItems whichever page was shown (tasks, transfer or items).
-                    ' The mgcItems case tells task entry apart by chkTask.
-                    gintWizStep = mgcItems
+                    ' A task goes to its own page; its Next is handled with the items page's, which
+                    ' tells task entry apart by chkTask.
+                    gintWizStep = If(.chkTask.Checked, mgcTask, mgcItems)
 
-                Case mgcItems
+                Case mgcItems, mgcTask
 
 
                     .lblAdvice1.Visible = True

@@ -53,6 +53,9 @@ Partial Public Class frmWizard
             Case mgcTransfer
                 gbWizEssentials.Top = 12 ' go to essentials step
                 gintWizStep = mgcEssentials
+            Case mgcTask
+                gbWizSupplier.Top = 12  ' go to supplier step
+                gintWizStep = mgcSupplier
             Case Else
         End Select
 
@@ -840,12 +843,12 @@ Partial Public Class frmWizard
         End If
 
         ' Transfers finish at mgcTransferComplete, all other types at mgcComplete. Next and Finish
-        ' rely on the step constants being ordered numerically.
+        ' rely on the step constants being ordered numerically; the task page, numbered last, has Next.
         If rbTransfer.Checked Then
             If gintWizStep < mgcTransferComplete Then EnableNextButton()
             If gintWizStep = mgcTransferComplete Then EnableFinishButton()
         Else
-            If gintWizStep < mgcComplete Then EnableNextButton()
+            If gintWizStep < mgcComplete Or gintWizStep = mgcTask Then EnableNextButton()
             If gintWizStep = mgcComplete Then EnableFinishButton()
         End If
 

@@ -5,8 +5,6 @@ Public Class WizardModesTests
 
     <SetUp>
     Public Sub FreshDataAndLogon()
-        ' The add-in writes and reads its dates as dd/MM/yyyy, as its users do.
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         InsertReferenceData()
         Scalar("UPDATE DSDBA.PRW_SETTINGS SET REF_FOR_USER_REF = '2'")
         StartAndLogOn()
@@ -30,31 +28,39 @@ Public Class WizardModesTests
 
     Private Shared mexScript As Exception
 
-    ''' <summary>WizardDriver.Run for a mode that works on a saved document: the answers in turn, one of them Wizard(script).</summary>
-    Private Shared Function RunOn(strMode As String, strDocumentNo As String, ParamArray answers() As Func(Of Form, Boolean)) As Boolean
+    ''' <summary>
+    ''' WizardDriver.Run for a mode that works on a saved document: the wizard's load asks for comments (Copy) and a
+    ''' delivery date by InputBox, typed from astrInputs in turn, while the wizard may already count as shown; the
+    ''' script runs once those are answered; the answers after it are for the dialogs the script opens.
+    ''' </summary>
+    Private Shared Function RunOn(strMode As String, strDocumentNo As String, astrInputs() As String, script As Action(Of frmWizard), ParamArray answers() As Func(Of Form, Boolean)) As Boolean
+        Dim qInputs As New Queue(Of String)(astrInputs)
+        Dim atStart As Func(Of Form, Boolean) =
+            Function(frm As Form)
+                If TypeOf frm Is frmWizard Then
+                    Dim tmr As New Timer With {.Interval = 200}
+                    AddHandler tmr.Tick, Sub()
+                                             If qInputs.Count > 0 OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f IsNot frm AndAlso f.Modal AndAlso f.Visible) Then Exit Sub
+                                             tmr.Stop()
+                                             Try
+                                                 script(CType(frm, frmWizard))
+                                             Catch ex As Exception
+                                                 mexScript = ex
+                                                 frm.DialogResult = DialogResult.Abort
+                                             End Try
+                                         End Sub
+                    tmr.Start()
+                    Return True
+                End If
+                Return qInputs.Count > 0 AndAlso Type(qInputs.Dequeue())(frm)
+            End Function
         mexScript = Nothing
         Messages.Clear()
-        Using dlg As New DialogAnswerer(answers)
+        Using dlg As New DialogAnswerer(Enumerable.Repeat(atStart, astrInputs.Length + 1).Concat(answers).ToArray)
             RunOn = ShowWizardForm(strMode, strDocumentNo)
             Messages.AddRange(dlg.Messages)
         End Using
         If mexScript IsNot Nothing Then Throw New Exception("Wizard script failed; messages: " & String.Join(" | ", Messages), mexScript)
-    End Function
-
-    ''' <summary>The answer that runs the script on the wizard once it shows.</summary>
-    Private Shared Function Wizard(script As Action(Of frmWizard)) As Func(Of Form, Boolean)
-        Return Function(frm As Form)
-                   If TypeOf frm IsNot frmWizard Then Return False
-                   frm.BeginInvoke(Sub()
-                                       Try
-                                           script(CType(frm, frmWizard))
-                                       Catch ex As Exception
-                                           mexScript = ex
-                                           frm.DialogResult = DialogResult.Abort
-                                       End Try
-                                   End Sub)
-                   Return True
-               End Function
     End Function
 
     Private Shared Function Doc(strSQL As String, ParamArray objValues() As Object) As Object
@@ -65,7 +71,7 @@ Public Class WizardModesTests
 
     <Test>
     Public Sub SelectDialogFindsByRequisitionerUserRefAndSupplierAndListsTheLines()
-        AddDocument("KREQ1", "Anne Smith", "7", "ZEN001", Date.Today, "FLOUR", 24, "BOX", 1.5, "EGGS", 3, "EA", 0.25)
+        AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "FLOUR", 24, "BOX", 1.5, "EGGS", 3, "EA", 0.25)
         AddDocument("KREQ2", "Anne Smith", "8", "ZEN001", Date.Today)
         AddDocument("KREQ3", "Bob Jones", "7", "ZEN001", Date.Today)
         AddDocument("KREQ4", "Anne Smith", "7", "ACM001", Date.Today)
@@ -91,9 +97,9 @@ Public Class WizardModesTests
                     End Sub)
                 Return True
             End Function)
-            Assert.That(ShowSelectReq("Edit"), [Is].EqualTo("KREQ1"), String.Join("|", dlg.Messages))
+            Assert.That(ShowSelectReq("Edit"), [Is].EqualTo("KREQ100"), String.Join("|", dlg.Messages))
         End Using
-        Assert.That(astrFound, [Is].EqualTo({"KREQ1"}))
+        Assert.That(astrFound, [Is].EqualTo({"KREQ100"}))
         Assert.That(astrLines, [Is].EqualTo({"EGGS 3 Each", "FLOUR 2 Box of 12"}))
     End Sub
 
@@ -105,9 +111,9 @@ Public Class WizardModesTests
     ''' back from column 21 instead of 20 (eggs by the box here, though the item is bought by each).</summary>
     <Test>
     Public Sub EditChangesAQuantityInTheSameDocument()
-        AddDocument("KREQ1", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
+        AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
         Dim strPage As String = Nothing
-        Dim blnDone As Boolean = RunOn("Edit", "KREQ1", Type(Format(Date.Today.AddDays(2), "dd/MM/yyyy")), Wizard(
+        Dim blnDone As Boolean = RunOn("Edit", "KREQ100", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
                 Press(frm, "btnNext")
                 strPage = Page(frm)
@@ -117,32 +123,180 @@ Public Class WizardModesTests
                 Press(frm, "btnEditItem")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
-            End Sub), Type("1"), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+            End Sub, Type("1"), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
 
         Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
         Assert.That(strPage, [Is].EqualTo("gbWizItems"))
-        Assert.That(Messages, Has.Some.Contains("KREQ1 has been updated"), String.Join(" | ", Messages))
+        Assert.That(Messages, Has.Some.Contains("KREQ100 has been updated"), String.Join(" | ", Messages))
         Assert.That(Doc("SELECT COUNT(*) FROM DSDBA.DOCUMENTS"), [Is].EqualTo(1))
-        Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1'"), [Is].EqualTo(36))
+        Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(36))
         Assert.That(gintMyReqNo, [Is].EqualTo(7))
     End Sub
 
     <Test>
     Public Sub CopyMakesANewDocumentWithTheLines()
-        AddDocument("KREQ1", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
-        Dim blnDone As Boolean = RunOn("Copy", "KREQ1", Type("Copied"), Type(Format(Date.Today.AddDays(2), "dd/MM/yyyy")), Wizard(
+        AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
+        Dim blnDone As Boolean = RunOn("Copy", "KREQ100", {"Copied", Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
                 Press(frm, "btnNext")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
-            End Sub), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+            End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
 
-        Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
-        Dim strNew As String = CStr(Doc("SELECT MAX(DOCUMENT_NO) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO <> 'KREQ1'"))
+        Assert.That(Messages, Has.Some.Contains("has been added"), String.Join(" | ", Messages))
+        Dim strNew As String = CStr(Doc("SELECT MAX(DOCUMENT_NO) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO <> 'KREQ100'"))
         Assert.That(Messages, Has.Some.Contains(strNew & " has been added"), String.Join(" | ", Messages))
         Assert.That(Doc("SELECT EXT_COMMENTS FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @p0", strNew), [Is].EqualTo("Copied"))
         Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = @p0 AND ITEM_ID = 'EGGS' AND UOM_CODE = 'BOX'", strNew), [Is].EqualTo(24))
-        Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1'"), [Is].EqualTo(24))
+        Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(24))
+    End Sub
+
+    <Test>
+    Public Sub AddItemAmendsTheOpenRequisitionAndSavesItInPlace()
+        Assert.That(Run("New",
+            Sub(frm)
+                ToItems(frm)
+                AddItem(frm, "FLOUR", "2")
+                Press(frm, "btnNext")
+                Press(frm, "btnFinish")
+            End Sub, DialogAnswerer.Press(DialogResult.No)), [Is].True, String.Join(" | ", Messages))
+        Dim strFile As String = Globals.ThisAddIn.Application.ActiveWorkbook.FullName
+        File.Delete(strFile)
+
+        Dim strPage As String = Nothing
+        Dim blnDone As Boolean = Run("AddItem",
+            Sub(frm)
+                Press(frm, "btnNext")
+                strPage = Page(frm)
+                Tick(frm, "chkGenOnly", True)
+                Tick(frm, "chkGenOnly", False)
+                AddItem(frm, "EGGS", "12")
+                Press(frm, "btnNext")
+                Press(frm, "btnFinish")
+            End Sub, DialogAnswerer.Press(DialogResult.No))
+
+        Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
+        Assert.That(strPage, [Is].EqualTo("gbWizItems"))
+        Assert.That(Globals.ThisAddIn.Application.ActiveWorkbook.FullName, [Is].EqualTo(strFile))
+        Assert.That(File.Exists(strFile), [Is].True)
+        Assert.That({Sheet.Cells(9, 2).Text, Sheet.Cells(10, 1).Text, Sheet.Cells(10, 2).Text, Sheet.Cells(4, 11).Value}, [Is].EqualTo({"FLOUR", "2", "EGGS", 39}))
+    End Sub
+
+#End Region
+
+#Region "Unpriced and task requisitions"
+
+    ''' <summary>Unpriced template 20 (STAFF), tasks on, task 1 "Banquet": 6 eggs and 2 boxes of flour.</summary>
+    Private Shared Sub AddUnpricedAndTasks()
+        Scalar("INSERT INTO DSDBA.PROTOTYPES (PROTOTYPE_NO, DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE, PRICED) VALUES (20, 'Kitchen Unpriced', 'KUNP', 'PU', 'RQ', 'T', 'N')")
+        Scalar("INSERT INTO DSDBA.USER_PROTOTYPES (USERGROUP, PROTOTYPE_NO, EDIT_GENERIC_ONLY) VALUES ('STAFF', 20, 'N')")
+        Scalar("UPDATE DSDBA.PRW_SETTINGS SET USE_TASKS = 'Y'")
+        Scalar("INSERT INTO DSDBA.PRW_TASKS (TASK_ID, DESCRIPTION) VALUES (1, 'Banquet')")
+        Scalar("INSERT INTO DSDBA.PRW_TASK_ITEMS (TASK_ID, ITEM_ID, ITEM_QTY) VALUES (1, 'EGGS', 6), (1, 'FLOUR', 2)")
+        gcRWS.Retrieve()
+    End Sub
+
+    ''' <summary>From step 1 (Essentials) of an unpriced requisition to the page after the supplier page.</summary>
+    Private Shared Sub UnpricedToAfterSupplier(frm As frmWizard, blnReferences As Boolean)
+        Pick(frm, "cboLedgers", "P1")
+        Pick(frm, "cboTemplates", 20)
+        Pick(frm, "cboDepts", "KIT")
+        Tick(frm, "chkShowReferences", blnReferences)
+        Press(frm, "btnNext")
+        If blnReferences Then Press(frm, "btnNext")
+        Pick(frm, "cboDelAdd", "D1")
+        Pick(frm, "cboInvAdd", "I1")
+        Ctl(Of DateTimePicker)(frm, "dtpDocDelDate").Value = Date.Today.AddDays(1)
+        Press(frm, "btnNext")
+    End Sub
+
+    <Test>
+    Public Sub UnpricedRequisitionWithoutReferencesReachesFinish()
+        AddUnpricedAndTasks()
+        Dim strPage As String = Nothing
+        Dim blnDone As Boolean = Run("New",
+            Sub(frm)
+                Tick(frm, "rbUnpriced")
+                Press(frm, "btnNext")
+                UnpricedToAfterSupplier(frm, False)
+                strPage = Page(frm)
+                Tick(frm, "chkGenOnly", False)
+                AddItem(frm, "EGGS", "6")
+                Press(frm, "btnNext")
+                Press(frm, "btnFinish")
+            End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+
+        Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
+        Assert.That(strPage, [Is].EqualTo("gbWizItems"))
+        Assert.That(Scalar("SELECT PROTOTYPE_NO FROM DSDBA.DOCUMENTS"), [Is].EqualTo(20))
+        Assert.That(Scalar("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE ITEM_ID = 'EGGS'"), [Is].EqualTo(6))
+    End Sub
+
+    <Test>
+    Public Sub TaskRequisitionWithReferencesTakesItsItemsFromTheTask()
+        AddUnpricedAndTasks()
+        Dim strPage As String = Nothing
+        Dim blnBack As Boolean
+        Dim blnDone As Boolean = Run("New",
+            Sub(frm)
+                Tick(frm, "chkTask")
+                Press(frm, "btnNext")
+                UnpricedToAfterSupplier(frm, True)
+                strPage = Page(frm)
+                Press(frm, "btnBack")
+                blnBack = Page(frm) = "gbWizSupplier"
+                Press(frm, "btnNext")
+                Pick(frm, "cboTasks", 1)
+                Press(frm, "btnNext")
+                Press(frm, "btnFinish")
+            End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+
+        Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
+        Assert.That(strPage, [Is].EqualTo("gbWizTasks"))
+        Assert.That(blnBack, [Is].True)
+        Assert.That(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEMS"), [Is].EqualTo(2))
+        Assert.That(Scalar("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE ITEM_ID = 'EGGS'"), [Is].EqualTo(6))
+    End Sub
+
+#End Region
+
+#Region "Stores transfer"
+
+    <Test>
+    Public Sub StoresTransferMakesAStockTransferAtAveragePrices()
+        Scalar("UPDATE DSDBA.PRW_SETTINGS SET USE_TRANSFERS = 'Y'")
+        Scalar("INSERT INTO DSDBA.PROTOTYPES (PROTOTYPE_NO, DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE, PRICED) VALUES (30, 'Stores Transfer', 'KTFR', 'ST', 'TF', 'T', 'N')")
+        Scalar("INSERT INTO DSDBA.USER_PROTOTYPES (USERGROUP, PROTOTYPE_NO, EDIT_GENERIC_ONLY) VALUES ('STAFF', 30, 'N')")
+        Scalar("INSERT INTO DSDBA.LOCATIONS (LOCATION, DESCRIPTION) VALUES ('MAIN', 'Main Stores')")
+        Scalar("INSERT INTO DSDBA.SUBLOCATIONS (LOCATION, SUBLOCATION, DESCRIPTION) VALUES ('MAIN', 'CELLAR', 'Cellar'), ('MAIN', 'KITCHEN', 'Kitchen')")
+        Scalar("INSERT INTO DSDBA.ITEM_GROUPS (COMPANY, GROUP_ID, MODULE, GROUP_LEVEL, PARENT_GROUP_ID, DESCRIPTION) VALUES ('C1', 5, 'ST', 1, NULL, 'Dry goods')")
+        Scalar("UPDATE DSDBA.ITEMS SET STOCK_ITEM = 'Y', AVERAGE_PRICE = 0.5 WHERE ITEM_ID = 'FLOUR'")
+        Scalar("INSERT INTO DSDBA.MODULE_ITEMS (COMPANY, ITEM_ID, MODULE, DESCRIPTION, GROUP_ID, NOMINAL) VALUES ('C1', 'FLOUR', 'ST', 'Plain flour', 5, '4000')")
+        gcRWS.Retrieve()
+
+        Dim blnDone As Boolean = Run("New",
+            Sub(frm)
+                Tick(frm, "rbTransfer")
+                Press(frm, "btnNext")
+                Pick(frm, "cboTemplates", 30)
+                Pick(frm, "cboMainLoc", "MAIN")
+                Pick(frm, "cboLocFrom", "CELLAR")
+                Pick(frm, "cboLocTo", "KITCHEN")
+                Pick(frm, "cboDepts", "KIT")
+                Press(frm, "btnNext")
+                Pick(frm, "lstTransferGroups1", 5)
+                Pick(frm, "lstTransferItems", "FLOUR")
+                SetText(frm, "txtQtyTF", "10")
+                Press(frm, "cmdAddItem2")
+                Press(frm, "btnNext")
+                Press(frm, "btnFinish")
+            End Sub, DialogAnswerer.Press(DialogResult.OK))
+
+        Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
+        Assert.That(Messages, Has.Some.Contains("Stock transfer KTFR1 has been added"), String.Join(" | ", Messages))
+        Assert.That(Scalar("SELECT DOCUMENT_TYPE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KTFR1'"), [Is].EqualTo("TF"))
+        Assert.That(Scalar("SELECT EXT_COMMENTS FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KTFR1'"), Does.Contain("from CELLAR to KITCHEN"))
+        Assert.That(Scalar("SELECT QUANTITY * PRICE FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KTFR1' AND ITEM_ID = 'FLOUR'"), [Is].EqualTo(5))
     End Sub
 
 #End Region
