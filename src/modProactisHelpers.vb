@@ -63,6 +63,11 @@ Public Module modProactisHelpers
             .Reference4 = CellText(ws, 4, 7)
             .Reference5 = CellText(ws, 5, 7)
             .Reference6 = CellText(ws, 6, 7)
+            ' The user's ref (K5) goes in the reference the settings name, where Edit and the search read it
+            Select Case gcRWS.RefForUserRef
+                Case "1", "2", "3", "4", "5", "6"
+                    CallByName(cDoc, "Reference" & gcRWS.RefForUserRef, CallType.Let, CellText(ws, 5, 11))
+            End Select
             .ExtComments = CellText(ws, 7, 7)
             .AccountTitle = CellText(ws, 3, 8)
             .DocumentDate = CellDate(ws, 2, 11, Date.Today)
