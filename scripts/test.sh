@@ -9,5 +9,5 @@ xvfb-run -a -s "-noreset -screen 0 1280x1024x24" timeout 1500 \
   dotnet test tests/FenbeNixHospitality.Tests.vbproj --no-build --logger "console;verbosity=normal" 2>&1 | tee run/test.log
 rc=${PIPESTATUS[0]}
 [ -f db/dbside.sh ] && bash db/dbside.sh stop
-sed -n 's/.*Failed: *\([0-9]*\), Passed: *\([0-9]*\).*/\2 passed, \1 failed/p' run/test.log | tail -1
+echo "$(grep -cE '^\s+Passed ' run/test.log) passed, $(grep -cE '^\s+Failed ' run/test.log) failed"
 exit $rc

@@ -66,24 +66,39 @@ Public Module WizardDriver
     ''' Messages collects the texts of the message boxes seen.
     ''' </summary>
     Public Function Run(strMode As String, script As Action(Of frmWizard), ParamArray answers() As Func(Of Form, Boolean)) As Boolean
-        Messages.Clear()
+        Return Run(strMode, "", {}, script, answers)
+    End Function
+
+    ''' <summary>
+    ''' Run on a saved document: the InputBoxes the wizard's load opens (comments for Copy, a delivery date)
+    ''' are typed from astrInputs in turn, while the wizard may already count as shown; the script runs once
+    ''' no other dialog is open; the answers after it are for the dialogs the script opens.
+    ''' </summary>
+    Public Function Run(strMode As String, strDocumentNo As String, astrInputs() As String, script As Action(Of frmWizard), ParamArray answers() As Func(Of Form, Boolean)) As Boolean
+        Dim qInputs As New Queue(Of String)(astrInputs)
         Dim exScript As Exception = Nothing
-        Dim lstAnswers As New List(Of Func(Of Form, Boolean)) From {
+        Dim atStart As Func(Of Form, Boolean) =
             Function(frm As Form)
-                If TypeOf frm IsNot frmWizard Then Return False
-                frm.BeginInvoke(Sub()
-                                    Try
-                                        script(CType(frm, frmWizard))
-                                    Catch ex As Exception
-                                        exScript = ex
-                                        frm.DialogResult = DialogResult.Abort
-                                    End Try
-                                End Sub)
-                Return True
-            End Function}
-        lstAnswers.AddRange(answers)
-        Using dlg As New DialogAnswerer(lstAnswers.ToArray)
-            Run = ShowWizardForm(strMode, "")
+                If TypeOf frm Is frmWizard Then
+                    Dim tmr As New Timer With {.Interval = 200}
+                    AddHandler tmr.Tick, Sub()
+                                             If qInputs.Count > 0 OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f IsNot frm AndAlso f.Modal AndAlso f.Visible) Then Exit Sub
+                                             tmr.Stop()
+                                             Try
+                                                 script(CType(frm, frmWizard))
+                                             Catch ex As Exception
+                                                 exScript = ex
+                                                 frm.DialogResult = DialogResult.Abort
+                                             End Try
+                                         End Sub
+                    tmr.Start()
+                    Return True
+                End If
+                Return qInputs.Count > 0 AndAlso Type(qInputs.Dequeue())(frm)
+            End Function
+        Messages.Clear()
+        Using dlg As New DialogAnswerer(Enumerable.Repeat(atStart, astrInputs.Length + 1).Concat(answers).ToArray)
+            Run = ShowWizardForm(strMode, strDocumentNo)
             Messages.AddRange(dlg.Messages)
         End Using
         If exScript IsNot Nothing Then Throw New Exception("Wizard script failed; messages: " & String.Join(" | ", Messages), exScript)

@@ -26,43 +26,6 @@ Public Class WizardModesTests
         Next
     End Sub
 
-    Private Shared mexScript As Exception
-
-    ''' <summary>
-    ''' WizardDriver.Run for a mode that works on a saved document: the wizard's load asks for comments (Copy) and a
-    ''' delivery date by InputBox, typed from astrInputs in turn, while the wizard may already count as shown; the
-    ''' script runs once those are answered; the answers after it are for the dialogs the script opens.
-    ''' </summary>
-    Private Shared Function RunOn(strMode As String, strDocumentNo As String, astrInputs() As String, script As Action(Of frmWizard), ParamArray answers() As Func(Of Form, Boolean)) As Boolean
-        Dim qInputs As New Queue(Of String)(astrInputs)
-        Dim atStart As Func(Of Form, Boolean) =
-            Function(frm As Form)
-                If TypeOf frm Is frmWizard Then
-                    Dim tmr As New Timer With {.Interval = 200}
-                    AddHandler tmr.Tick, Sub()
-                                             If qInputs.Count > 0 OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f IsNot frm AndAlso f.Modal AndAlso f.Visible) Then Exit Sub
-                                             tmr.Stop()
-                                             Try
-                                                 script(CType(frm, frmWizard))
-                                             Catch ex As Exception
-                                                 mexScript = ex
-                                                 frm.DialogResult = DialogResult.Abort
-                                             End Try
-                                         End Sub
-                    tmr.Start()
-                    Return True
-                End If
-                Return qInputs.Count > 0 AndAlso Type(qInputs.Dequeue())(frm)
-            End Function
-        mexScript = Nothing
-        Messages.Clear()
-        Using dlg As New DialogAnswerer(Enumerable.Repeat(atStart, astrInputs.Length + 1).Concat(answers).ToArray)
-            RunOn = ShowWizardForm(strMode, strDocumentNo)
-            Messages.AddRange(dlg.Messages)
-        End Using
-        If mexScript IsNot Nothing Then Throw New Exception("Wizard script failed; messages: " & String.Join(" | ", Messages), mexScript)
-    End Function
-
     Private Shared Function Doc(strSQL As String, ParamArray objValues() As Object) As Object
         Return Scalar(strSQL, objValues)
     End Function
@@ -113,7 +76,7 @@ Public Class WizardModesTests
     Public Sub EditChangesAQuantityInTheSameDocument()
         AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
         Dim strPage As String = Nothing
-        Dim blnDone As Boolean = RunOn("Edit", "KREQ100", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
+        Dim blnDone As Boolean = Run("Edit", "KREQ100", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
                 Press(frm, "btnNext")
                 strPage = Page(frm)
@@ -136,7 +99,7 @@ Public Class WizardModesTests
     <Test>
     Public Sub CopyMakesANewDocumentWithTheLines()
         AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
-        Dim blnDone As Boolean = RunOn("Copy", "KREQ100", {"Copied", Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
+        Dim blnDone As Boolean = Run("Copy", "KREQ100", {"Copied", Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
                 Press(frm, "btnNext")
                 Press(frm, "btnNext")

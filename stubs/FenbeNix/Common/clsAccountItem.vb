@@ -23,26 +23,17 @@ Namespace FenbeNix.Common
         Public Function RetrieveCurrent() As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("SELECT DESCRIPTION, PRICE, EFFECTIVE_FROM FROM DSDBA.ACCOUNT_ITEMS" &
-                        " WHERE COMPANY = @COMPANY AND ITEM_ID = @ITEM_ID AND (LEDGER = @LEDGER OR LEDGER = '')" &
-                        " AND ACCOUNT = @ACCOUNT AND EFFECTIVE_FROM <= @NOW ORDER BY EFFECTIVE_FROM DESC", cn)
-                    cmd.Parameters.AddWithValue("@COMPANY", If(Company, ""))
-                    cmd.Parameters.AddWithValue("@ITEM_ID", If(ItemId, ""))
-                    cmd.Parameters.AddWithValue("@LEDGER", If(Ledger, ""))
-                    cmd.Parameters.AddWithValue("@ACCOUNT", If(Account, ""))
-                    cmd.Parameters.Add("@NOW", SqlDbType.DateTime).Value = Date.Now
-                    Using rdr = cmd.ExecuteReader()
-                        If Not rdr.Read() Then
-                            ErrorMessage = "No current record of item " & ItemId & " for account " & Account & "."
-                            Return False
-                        End If
-                        _Description = NzStr(rdr(0))
-                        _ItemPrice = NzDbl(rdr(1))
-                        _EffectiveFrom = NzDate(rdr(2))
-                    End Using
-                End Using
+                Dim dr As DataRow = GetRow(ConnectString, "SELECT DESCRIPTION, PRICE, EFFECTIVE_FROM FROM DSDBA.ACCOUNT_ITEMS" &
+                    " WHERE COMPANY = @COMPANY AND ITEM_ID = @ITEM_ID AND (LEDGER = @LEDGER OR LEDGER = '')" &
+                    " AND ACCOUNT = @ACCOUNT AND EFFECTIVE_FROM <= @NOW ORDER BY EFFECTIVE_FROM DESC",
+                    "@COMPANY", If(Company, ""), "@ITEM_ID", If(ItemId, ""), "@LEDGER", If(Ledger, ""), "@ACCOUNT", If(Account, ""), "@NOW", Date.Now)
+                If dr Is Nothing Then
+                    ErrorMessage = "No current record of item " & ItemId & " for account " & Account & "."
+                    Return False
+                End If
+                _Description = Text(dr(0))
+                _ItemPrice = NzDbl(dr(1))
+                _EffectiveFrom = NzDate(dr(2))
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message

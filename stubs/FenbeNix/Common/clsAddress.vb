@@ -24,28 +24,22 @@ Namespace FenbeNix.Common
         Public Function PopulateFromAccount(strCompany As String, strLedger As String, strAccount As String, blnDream As Boolean, strParam As String) As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(DatabaseLogon.ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("SELECT TITLE, ADDRESS1, ADDRESS2, ADDRESS3, POST_TOWN, COUNTY, POSTCODE, COUNTRY FROM " &
-                        If(blnDream, "SQSDBA.M_ACCOUNT", "DSDBA.ACCOUNTS") & " WHERE LEDGER = @LEDGER AND ACCOUNT = @ACCOUNT", cn)
-                    cmd.Parameters.AddWithValue("@LEDGER", If(strLedger, ""))
-                    cmd.Parameters.AddWithValue("@ACCOUNT", If(strAccount, ""))
-                    Using rdr = cmd.ExecuteReader()
-                        If Not rdr.Read() Then
-                            ErrorMessage = "Account " & strLedger & ":" & strAccount & " not found."
-                            Return False
-                        End If
-                        Description = NzStr(rdr(0))
-                        AddressName = Description
-                        Address1 = NzStr(rdr(1))
-                        Address2 = NzStr(rdr(2))
-                        Address3 = NzStr(rdr(3))
-                        PostTown = NzStr(rdr(4))
-                        County = NzStr(rdr(5))
-                        Postcode = NzStr(rdr(6))
-                        Country = NzStr(rdr(7))
-                    End Using
-                End Using
+                Dim dr As DataRow = GetRow(DatabaseLogon.ConnectString, "SELECT TITLE, ADDRESS1, ADDRESS2, ADDRESS3, POST_TOWN, COUNTY, POSTCODE, COUNTRY FROM " &
+                    If(blnDream, "SQSDBA.M_ACCOUNT", "DSDBA.ACCOUNTS") & " WHERE LEDGER = @LEDGER AND ACCOUNT = @ACCOUNT",
+                    "@LEDGER", If(strLedger, ""), "@ACCOUNT", If(strAccount, ""))
+                If dr Is Nothing Then
+                    ErrorMessage = "Account " & strLedger & ":" & strAccount & " not found."
+                    Return False
+                End If
+                Description = Text(dr(0))
+                AddressName = Description
+                Address1 = Text(dr(1))
+                Address2 = Text(dr(2))
+                Address3 = Text(dr(3))
+                PostTown = Text(dr(4))
+                County = Text(dr(5))
+                Postcode = Text(dr(6))
+                Country = Text(dr(7))
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message

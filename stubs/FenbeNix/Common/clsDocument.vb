@@ -72,46 +72,42 @@ Namespace FenbeNix.Common
         Public Function LoadFromDatabase(blnLock As Boolean, strParam As String) As Boolean
             ErrorMessage = ""
             Try
-                Using cn = OpenConnection(), cmd As New SqlCommand(
+                Dim dr As DataRow = GetRow(DatabaseLogon.ConnectString,
                     "SELECT COMPANY, DOCUMENT_TYPE, STATUS, PROTOTYPE_NO, DOCUMENT_DATE, LEDGER, ACCOUNT, ACCOUNT_TITLE," &
                     " DEPARTMENT, EXT_COMMENTS, DEL_ADDRESS_ID, INV_ADDRESS_ID, DELIVERY_DATE, DOCUMENT_REFERENCE," &
                     " REFERENCE_1, REFERENCE_2, REFERENCE_3, REFERENCE_4, REFERENCE_5, REFERENCE_6, HOME_NET_VALUE, OBJECTS," &
                     " ADDR_NAME, ADDR_LINE1, ADDR_LINE2, ADDR_LINE3, ADDR_POST_TOWN, ADDR_COUNTY, ADDR_POSTCODE, ADDR_COUNTRY" &
-                    " FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @DOCUMENT_NO", cn)
-                    cmd.Parameters.AddWithValue("@DOCUMENT_NO", If(DocumentNumber, ""))
-                    Using rdr = cmd.ExecuteReader()
-                        If Not rdr.Read() Then
-                            ErrorMessage = "Document " & DocumentNumber & " not found."
-                            Return False
-                        End If
-                        Company = NzStr(rdr(0))
-                        DocumentType = NzStr(rdr(1))
-                        Status = NzStr(rdr(2))
-                        Prototype = CInt(NzDbl(rdr(3)))
-                        DocumentDate = NzDate(rdr(4))
-                        Ledger = NzStr(rdr(5))
-                        Account = NzStr(rdr(6))
-                        AccountTitle = NzStr(rdr(7))
-                        Department = NzStr(rdr(8))
-                        ExtComments = NzStr(rdr(9))
-                        DelAddressID = NzStr(rdr(10))
-                        InvAddressID = NzStr(rdr(11))
-                        DeliveryDate = NzDate(rdr(12))
-                        DocumentReference = NzStr(rdr(13))
-                        Reference1 = NzStr(rdr(14))
-                        Reference2 = NzStr(rdr(15))
-                        Reference3 = NzStr(rdr(16))
-                        Reference4 = NzStr(rdr(17))
-                        Reference5 = NzStr(rdr(18))
-                        Reference6 = NzStr(rdr(19))
-                        HomeNetValue = CDec(NzDbl(rdr(20)))
-                        Objects = NzStr(rdr(21))
-                        DocAddress = New clsAddress With {.DatabaseLogon = DatabaseLogon,
-                            .AddressName = NzStr(rdr(22)), .Description = NzStr(rdr(22)),
-                            .Address1 = NzStr(rdr(23)), .Address2 = NzStr(rdr(24)), .Address3 = NzStr(rdr(25)),
-                            .PostTown = NzStr(rdr(26)), .County = NzStr(rdr(27)), .Postcode = NzStr(rdr(28)), .Country = NzStr(rdr(29))}
-                    End Using
-                End Using
+                    " FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @DOCUMENT_NO", "@DOCUMENT_NO", If(DocumentNumber, ""))
+                If dr Is Nothing Then
+                    ErrorMessage = "Document " & DocumentNumber & " not found."
+                    Return False
+                End If
+                Company = Text(dr(0))
+                DocumentType = Text(dr(1))
+                Status = Text(dr(2))
+                Prototype = CInt(NzDbl(dr(3)))
+                DocumentDate = NzDate(dr(4))
+                Ledger = Text(dr(5))
+                Account = Text(dr(6))
+                AccountTitle = Text(dr(7))
+                Department = Text(dr(8))
+                ExtComments = Text(dr(9))
+                DelAddressID = Text(dr(10))
+                InvAddressID = Text(dr(11))
+                DeliveryDate = NzDate(dr(12))
+                DocumentReference = Text(dr(13))
+                Reference1 = Text(dr(14))
+                Reference2 = Text(dr(15))
+                Reference3 = Text(dr(16))
+                Reference4 = Text(dr(17))
+                Reference5 = Text(dr(18))
+                Reference6 = Text(dr(19))
+                HomeNetValue = CDec(NzDbl(dr(20)))
+                Objects = Text(dr(21))
+                DocAddress = New clsAddress With {.DatabaseLogon = DatabaseLogon,
+                    .AddressName = Text(dr(22)), .Description = Text(dr(22)),
+                    .Address1 = Text(dr(23)), .Address2 = Text(dr(24)), .Address3 = Text(dr(25)),
+                    .PostTown = Text(dr(26)), .County = Text(dr(27)), .Postcode = Text(dr(28)), .Country = Text(dr(29))}
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message
@@ -124,37 +120,32 @@ Namespace FenbeNix.Common
             ErrorMessage = ""
             mlstItems.Clear()
             Try
-                Using cn = OpenConnection(), cmd As New SqlCommand(
+                For Each dr As DataRow In GetTable(DatabaseLogon.ConnectString,
                     "SELECT DI.ITEM_ID, DI.REPLICA_ITEM_SEQ, DI.LINE_NO, DI.DESCRIPTION, DI.QUANTITY, DI.UOM_CODE, DI.PRICE," &
                     " DI.PRICE_PER_UOM_CODE, DI.DELIVERY_DATE, DI.EXT_COMMENTS, DI.ITEM_REFERENCE, DI.NOMINAL, DI.ACCOUNT," &
                     " DI.ACCOUNT2, DI.DELIVERED_QTY, DI.OBJECTS, U.DESCRIPTION AS UOM_NAME, PU.DESCRIPTION AS PP_UOM_NAME, DI.COMPANY" &
                     " FROM DSDBA.DOCUMENT_ITEMS DI" &
                     " LEFT OUTER JOIN DSDBA.UNITS_OF_MEASURE U ON U.UOM_CODE = DI.UOM_CODE" &
                     " LEFT OUTER JOIN DSDBA.UNITS_OF_MEASURE PU ON PU.UOM_CODE = DI.PRICE_PER_UOM_CODE" &
-                    " WHERE DI.DOCUMENT_NO = @DOCUMENT_NO ORDER BY DI.LINE_NO, DI.ITEM_ID, DI.REPLICA_ITEM_SEQ", cn)
-                    cmd.Parameters.AddWithValue("@DOCUMENT_NO", If(DocumentNumber, ""))
-                    Using rdr = cmd.ExecuteReader()
-                        While rdr.Read()
-                            Dim cItem As New clsDocItem With {.ConnectString = DatabaseLogon.ConnectString,
-                                .DocumentNumber = DocumentNumber, .Company = NzStr(rdr(18)),
-                                .ItemID = NzStr(rdr(0)), .ReplicaItemSeq = CInt(NzDbl(rdr(1))), .LineNo = CInt(NzDbl(rdr(2))),
-                                .Description = NzStr(rdr(3)), .Quantity = NzDbl(rdr(4)), .UoMCode = NzStr(rdr(5)),
-                                .Price = NzDbl(rdr(6)), .DeliveryDate = NzDate(rdr(8)), .ExtComments = NzStr(rdr(9)),
-                                .Reference = NzStr(rdr(10)), .ItemNominal = NzStr(rdr(11)), .ItemAccount = NzStr(rdr(12)),
-                                .Item2Account = NzStr(rdr(13)), .DeliveredQty = NzDbl(rdr(14)), .Objects = NzStr(rdr(15)),
-                                .UoMName = NzStr(rdr(16))}
-                            ' No separate price unit is reported as "none"; its name is then the line unit's.
-                            If IsDBNull(rdr(7)) OrElse NzStr(rdr(7)) = "" Then
-                                cItem.PricePerUomCode = "none"
-                                cItem.PPUoMName = cItem.UoMName
-                            Else
-                                cItem.PricePerUomCode = NzStr(rdr(7))
-                                cItem.PPUoMName = NzStr(rdr(17))
-                            End If
-                            mlstItems.Add(cItem)
-                        End While
-                    End Using
-                End Using
+                    " WHERE DI.DOCUMENT_NO = @DOCUMENT_NO ORDER BY DI.LINE_NO, DI.ITEM_ID, DI.REPLICA_ITEM_SEQ", "@DOCUMENT_NO", If(DocumentNumber, "")).Rows
+                    Dim cItem As New clsDocItem With {.ConnectString = DatabaseLogon.ConnectString,
+                        .DocumentNumber = DocumentNumber, .Company = Text(dr(18)),
+                        .ItemID = Text(dr(0)), .ReplicaItemSeq = CInt(NzDbl(dr(1))), .LineNo = CInt(NzDbl(dr(2))),
+                        .Description = Text(dr(3)), .Quantity = NzDbl(dr(4)), .UoMCode = Text(dr(5)),
+                        .Price = NzDbl(dr(6)), .DeliveryDate = NzDate(dr(8)), .ExtComments = Text(dr(9)),
+                        .Reference = Text(dr(10)), .ItemNominal = Text(dr(11)), .ItemAccount = Text(dr(12)),
+                        .Item2Account = Text(dr(13)), .DeliveredQty = NzDbl(dr(14)), .Objects = Text(dr(15)),
+                        .UoMName = Text(dr(16))}
+                    ' No separate price unit is reported as "none"; its name is then the line unit's.
+                    If IsDBNull(dr(7)) OrElse Text(dr(7)) = "" Then
+                        cItem.PricePerUomCode = "none"
+                        cItem.PPUoMName = cItem.UoMName
+                    Else
+                        cItem.PricePerUomCode = Text(dr(7))
+                        cItem.PPUoMName = Text(dr(17))
+                    End If
+                    mlstItems.Add(cItem)
+                Next
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message
@@ -180,16 +171,11 @@ Namespace FenbeNix.Common
         Public Function NewDocumentNumber(strLabel As String) As String
             ErrorMessage = ""
             Try
-                Using cn = OpenConnection()
-                    Dim cmd As New SqlCommand("UPDATE DSDBA.SEQUENCES SET NEXT_VALUE = NEXT_VALUE + 1 WHERE SEQUENCE_NAME = @NAME", cn)
-                    cmd.Parameters.AddWithValue("@NAME", strLabel)
-                    If cmd.ExecuteNonQuery() = 0 Then
-                        cmd.CommandText = "INSERT INTO DSDBA.SEQUENCES (SEQUENCE_NAME, NEXT_VALUE) VALUES (@NAME, 2)"
-                        cmd.ExecuteNonQuery()
-                    End If
-                    cmd.CommandText = "SELECT NEXT_VALUE - 1 FROM DSDBA.SEQUENCES WHERE SEQUENCE_NAME = @NAME"
-                    Return strLabel & CStr(CInt(cmd.ExecuteScalar()))
-                End Using
+                Dim strCS As String = DatabaseLogon.ConnectString
+                If Execute(strCS, "UPDATE DSDBA.SEQUENCES SET NEXT_VALUE = NEXT_VALUE + 1 WHERE SEQUENCE_NAME = @NAME", "@NAME", strLabel) = 0 Then
+                    Execute(strCS, "INSERT INTO DSDBA.SEQUENCES (SEQUENCE_NAME, NEXT_VALUE) VALUES (@NAME, 2)", "@NAME", strLabel)
+                End If
+                Return strLabel & CStr(CInt(GetValue(strCS, "SELECT NEXT_VALUE - 1 FROM DSDBA.SEQUENCES WHERE SEQUENCE_NAME = @NAME", "@NAME", strLabel)))
             Catch ex As Exception
                 ErrorMessage = ex.Message
                 Return ""
@@ -301,11 +287,6 @@ Namespace FenbeNix.Common
 
     ''' <summary>Conversions between database values and the document classes' properties.</summary>
     Friend Module modDocValues
-
-        Friend Function NzStr(objValue As Object) As String
-            If objValue Is Nothing OrElse IsDBNull(objValue) Then Return ""
-            Return CStr(objValue).TrimEnd()
-        End Function
 
         Friend Function NzDbl(objValue As Object) As Double
             If objValue Is Nothing OrElse IsDBNull(objValue) Then Return 0

@@ -16,7 +16,7 @@ Namespace FenbeNix.Common
                     " WHERE COMPANYCODE = @COMPANYCODE AND NOMINAL LIKE @NOMINAL ORDER BY NOMINAL", cn)
                 cmd.Parameters.AddWithValue("@COMPANYCODE", dl.CompanyCode)
                 cmd.Parameters.AddWithValue("@NOMINAL", If(strNominal, ""))
-                Return NzStr(cmd.ExecuteScalar())
+                Return Text(cmd.ExecuteScalar())
             End Using
         End Function
 

@@ -31,9 +31,7 @@ Namespace FenbeNix.Common
         Public Function Retrieve(bln1 As Boolean, bln2 As Boolean) As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("SELECT I.GENERIC_ITEM, I.PURCH_UOM, PU.DESCRIPTION AS PU_NAME, I.SKU_UNITS, SU.DESCRIPTION AS SU_NAME," &
+                Dim dr As DataRow = GetRow(ConnectString, "SELECT I.GENERIC_ITEM, I.PURCH_UOM, PU.DESCRIPTION AS PU_NAME, I.SKU_UNITS, SU.DESCRIPTION AS SU_NAME," &
                         " MP.DESCRIPTION AS P_DESC, MP.NOMINAL AS P_NOMINAL, MP.ACCOUNT AS P_ACCOUNT, MP.ACCOUNT2 AS P_ACCOUNT2," &
                         " MS.DESCRIPTION AS S_DESC, MS.NOMINAL AS S_NOMINAL, MS.ACCOUNT AS S_ACCOUNT, MS.ACCOUNT2 AS S_ACCOUNT2" &
                         " FROM DSDBA.ITEMS I" &
@@ -41,29 +39,24 @@ Namespace FenbeNix.Common
                         " LEFT OUTER JOIN DSDBA.UNITS_OF_MEASURE SU ON SU.UOM_CODE = I.SKU_UNITS" &
                         " LEFT OUTER JOIN DSDBA.MODULE_ITEMS MP ON MP.COMPANY = I.COMPANY AND MP.ITEM_ID = I.ITEM_ID AND MP.MODULE = 'PU'" &
                         " LEFT OUTER JOIN DSDBA.MODULE_ITEMS MS ON MS.COMPANY = I.COMPANY AND MS.ITEM_ID = I.ITEM_ID AND MS.MODULE = 'ST'" &
-                        " WHERE I.COMPANY = @COMPANY AND I.ITEM_ID = @ITEM_ID", cn)
-                    cmd.Parameters.AddWithValue("@COMPANY", If(Company, ""))
-                    cmd.Parameters.AddWithValue("@ITEM_ID", If(ItemId, ""))
-                    Using rdr = cmd.ExecuteReader()
-                        If Not rdr.Read() Then
-                            ErrorMessage = "Item " & ItemId & " not found."
-                            Return False
-                        End If
-                        _GenericItem = NzStr(rdr(0))
-                        _PurchUom = NzStr(rdr(1))
-                        _PurchaseUoMName = NzStr(rdr(2))
-                        _StockUom = NzStr(rdr(3))
-                        _StockUoMName = NzStr(rdr(4))
-                        _PurchaseDescription = NzStr(rdr(5))
-                        _PurchaseNominal = NzStr(rdr(6))
-                        _PurchaseAccount = NzStr(rdr(7))
-                        _PurchaseAccount2 = NzStr(rdr(8))
-                        _StockDescription = NzStr(rdr(9))
-                        _StockNominal = NzStr(rdr(10))
-                        _StockAccount = NzStr(rdr(11))
-                        _StockAccount2 = NzStr(rdr(12))
-                    End Using
-                End Using
+                        " WHERE I.COMPANY = @COMPANY AND I.ITEM_ID = @ITEM_ID", "@COMPANY", If(Company, ""), "@ITEM_ID", If(ItemId, ""))
+                If dr Is Nothing Then
+                    ErrorMessage = "Item " & ItemId & " not found."
+                    Return False
+                End If
+                _GenericItem = Text(dr(0))
+                _PurchUom = Text(dr(1))
+                _PurchaseUoMName = Text(dr(2))
+                _StockUom = Text(dr(3))
+                _StockUoMName = Text(dr(4))
+                _PurchaseDescription = Text(dr(5))
+                _PurchaseNominal = Text(dr(6))
+                _PurchaseAccount = Text(dr(7))
+                _PurchaseAccount2 = Text(dr(8))
+                _StockDescription = Text(dr(9))
+                _StockNominal = Text(dr(10))
+                _StockAccount = Text(dr(11))
+                _StockAccount2 = Text(dr(12))
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message

@@ -29,27 +29,21 @@ Namespace FenbeNix.Common
         Public Function Retrieve() As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("SELECT DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE, PRICED," &
-                        " TRANSF_FROM_LOC, TRANSF_FROM_SUBLOC, STOCK_SUBLOCATION FROM DSDBA.PROTOTYPES WHERE PROTOTYPE_NO = @PROTOTYPE_NO", cn)
-                    cmd.Parameters.Add("@PROTOTYPE_NO", SqlDbType.Int).Value = PrototypeNo
-                    Using rdr = cmd.ExecuteReader()
-                        If Not rdr.Read() Then
-                            ErrorMessage = "Prototype " & PrototypeNo & " not found."
-                            Return False
-                        End If
-                        _Description = NzStr(rdr(0))
-                        _DocumentLabel = NzStr(rdr(1))
-                        _Module = NzStr(rdr(2))
-                        _DocumentType = NzStr(rdr(3))
-                        _TemplatePrototype = NzStr(rdr(4))
-                        _Priced = NzStr(rdr(5))
-                        _TransfFromLoc = NzStr(rdr(6))
-                        _TransfFromSubloc = If(IsDBNull(rdr(7)), Nothing, NzStr(rdr(7)))
-                        _StockSublocation = If(IsDBNull(rdr(8)), Nothing, NzStr(rdr(8)))
-                    End Using
-                End Using
+                Dim dr As DataRow = GetRow(ConnectString, "SELECT DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE, PRICED," &
+                    " TRANSF_FROM_LOC, TRANSF_FROM_SUBLOC, STOCK_SUBLOCATION FROM DSDBA.PROTOTYPES WHERE PROTOTYPE_NO = @PROTOTYPE_NO", "@PROTOTYPE_NO", PrototypeNo)
+                If dr Is Nothing Then
+                    ErrorMessage = "Prototype " & PrototypeNo & " not found."
+                    Return False
+                End If
+                _Description = Text(dr(0))
+                _DocumentLabel = Text(dr(1))
+                _Module = Text(dr(2))
+                _DocumentType = Text(dr(3))
+                _TemplatePrototype = Text(dr(4))
+                _Priced = Text(dr(5))
+                _TransfFromLoc = Text(dr(6))
+                _TransfFromSubloc = If(IsDBNull(dr(7)), Nothing, Text(dr(7)))
+                _StockSublocation = If(IsDBNull(dr(8)), Nothing, Text(dr(8)))
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message

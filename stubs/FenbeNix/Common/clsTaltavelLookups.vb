@@ -32,7 +32,7 @@ Namespace FenbeNix.Common
             If objId Is Nothing Then
                 objId = Scalar(dl, strSQL.Replace("I.ITEM_ID = @ITEM", "I.ITEM_REF = @ITEM"), "@COMPANY", dl.CompanyCode, "@MODULE", If(strModule, ""), "@ITEM", strItem)
             End If
-            Return NzStr(objId)
+            Return Text(objId)
         End Function
 
         ''' <summary>MODULE_ITEMS.STANDARD_PRICE of the item in strModule; 0 when not set.</summary>
@@ -58,7 +58,7 @@ Namespace FenbeNix.Common
                 Using rdr = cmd.ExecuteReader()
                     If rdr.Read() Then
                         For i As Integer = 0 To 3
-                            astrInfo(i) = NzStr(rdr(i))
+                            astrInfo(i) = Text(rdr(i))
                         Next
                     End If
                 End Using

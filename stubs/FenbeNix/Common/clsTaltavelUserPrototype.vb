@@ -29,7 +29,7 @@ Namespace FenbeNix.Common
                         ErrorMessage = "User group " & Usergroup & " has no access to prototype " & PrototypeNo & "."
                         Return False
                     End If
-                    _EditGenericOnly = NzStr(objValue)
+                    _EditGenericOnly = Text(objValue)
                 End Using
                 Return True
             Catch ex As Exception

@@ -4,7 +4,7 @@ Imports FenbeNix.Common
 Namespace FenbeNix.Pro
 
     ''' <summary>The attachment keyed by (DocumentNo, Description); the file's bytes are OleObject.
-    ''' Description is cut to its 30-character column.</summary>
+    ''' Description is cut to its 30-character column. clsDocItemObject reuses this for a line's attachment.</summary>
     Public Class clsDocumentObject
 
 #Region "Properties"
@@ -20,33 +20,41 @@ Namespace FenbeNix.Pro
 #End Region
 
 #Region "Database"
-        Private Sub AddKey(cmd As SqlCommand)
-            cmd.Parameters.AddWithValue("@DOCUMENT_NO", If(DocumentNo, ""))
-            cmd.Parameters.AddWithValue("@DESCRIPTION", Left(If(Description, ""), 30))
-        End Sub
+        Friend mstrTable As String = "DSDBA.DOCUMENT_OBJECTS"
 
-        Private Const mcstrKey As String = " WHERE DOCUMENT_NO = @DOCUMENT_NO AND DESCRIPTION = @DESCRIPTION"
+        ''' <summary>The key as parameter name/value pairs; each parameter is named @ and its column.</summary>
+        Friend Overridable Function Key() As Object()
+            Return {"@DOCUMENT_NO", If(DocumentNo, ""), "@DESCRIPTION", Left(If(Description, ""), 30)}
+        End Function
+
+        ''' <summary>Whose attachment it is, for the not-found message.</summary>
+        Friend Overridable Function Owner() As String
+            Return DocumentNo
+        End Function
+
+        Private Shared Function KeyNames(arrKey() As Object) As IEnumerable(Of String)
+            Return Enumerable.Range(0, arrKey.Length \ 2).Select(Function(i) CStr(arrKey(2 * i)))
+        End Function
+
+        Private Shared Function Where(arrKey() As Object) As String
+            Return " WHERE " & String.Join(" AND ", KeyNames(arrKey).Select(Function(s) s.Substring(1) & " = " & s))
+        End Function
 
         ''' <summary>Reads the attachment; False with ErrorMessage when absent.</summary>
         Public Function Retrieve() As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("SELECT CLASS_NAME, EDIT_AFTER_AUTH, AUTO_PRINT, LINK_FILE_NAME, OLE_OBJECT FROM DSDBA.DOCUMENT_OBJECTS" & mcstrKey, cn)
-                    AddKey(cmd)
-                    Using rdr = cmd.ExecuteReader()
-                        If Not rdr.Read() Then
-                            ErrorMessage = "Attachment '" & Description & "' of " & DocumentNo & " not found."
-                            Return False
-                        End If
-                        ClassName = NzStr(rdr(0))
-                        EditAfterAuth = NzStr(rdr(1))
-                        AutoPrint = NzStr(rdr(2))
-                        LinkFileName = NzStr(rdr(3))
-                        OleObject = If(IsDBNull(rdr(4)), Nothing, CType(rdr(4), Byte()))
-                    End Using
-                End Using
+                Dim arrKey() As Object = Key()
+                Dim dr As DataRow = GetRow(ConnectString, "SELECT CLASS_NAME, EDIT_AFTER_AUTH, AUTO_PRINT, LINK_FILE_NAME, OLE_OBJECT FROM " & mstrTable & Where(arrKey), arrKey)
+                If dr Is Nothing Then
+                    ErrorMessage = "Attachment '" & Description & "' of " & Owner() & " not found."
+                    Return False
+                End If
+                ClassName = Text(dr(0))
+                EditAfterAuth = Text(dr(1))
+                AutoPrint = Text(dr(2))
+                LinkFileName = Text(dr(3))
+                OleObject = If(IsDBNull(dr(4)), Nothing, CType(dr(4), Byte()))
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message
@@ -60,15 +68,15 @@ Namespace FenbeNix.Pro
             Try
                 Using cn As New SqlConnection(ConnectString)
                     cn.Open()
-                    Dim cmd As New SqlCommand("SELECT COUNT(*) FROM DSDBA.DOCUMENT_OBJECTS" & mcstrKey, cn)
-                    AddKey(cmd)
+                    Dim arrKey() As Object = Key()
+                    Dim strNames As String = String.Join(", ", KeyNames(arrKey))
+                    Dim cmd As SqlCommand = NewCommand(cn, "SELECT COUNT(*) FROM " & mstrTable & Where(arrKey), arrKey)
                     If CInt(cmd.ExecuteScalar()) > 0 Then
-                        cmd.CommandText = "UPDATE DSDBA.DOCUMENT_OBJECTS SET CLASS_NAME = @CLASS_NAME, EDIT_AFTER_AUTH = @EDIT_AFTER_AUTH," &
-                            " AUTO_PRINT = @AUTO_PRINT, LINK_FILE_NAME = @LINK_FILE_NAME, OLE_OBJECT = @OLE_OBJECT" & mcstrKey
+                        cmd.CommandText = "UPDATE " & mstrTable & " SET CLASS_NAME = @CLASS_NAME, EDIT_AFTER_AUTH = @EDIT_AFTER_AUTH," &
+                            " AUTO_PRINT = @AUTO_PRINT, LINK_FILE_NAME = @LINK_FILE_NAME, OLE_OBJECT = @OLE_OBJECT" & Where(arrKey)
                     Else
-                        cmd.CommandText = "INSERT INTO DSDBA.DOCUMENT_OBJECTS (DOCUMENT_NO, DESCRIPTION, CLASS_NAME," &
-                            " EDIT_AFTER_AUTH, AUTO_PRINT, LINK_FILE_NAME, OLE_OBJECT) VALUES (@DOCUMENT_NO," &
-                            " @DESCRIPTION, @CLASS_NAME, @EDIT_AFTER_AUTH, @AUTO_PRINT, @LINK_FILE_NAME, @OLE_OBJECT)"
+                        cmd.CommandText = "INSERT INTO " & mstrTable & " (" & strNames.Replace("@", "") & ", CLASS_NAME, EDIT_AFTER_AUTH, AUTO_PRINT," &
+                            " LINK_FILE_NAME, OLE_OBJECT) VALUES (" & strNames & ", @CLASS_NAME, @EDIT_AFTER_AUTH, @AUTO_PRINT, @LINK_FILE_NAME, @OLE_OBJECT)"
                     End If
                     cmd.Parameters.AddWithValue("@CLASS_NAME", If(ClassName, ""))
                     cmd.Parameters.AddWithValue("@EDIT_AFTER_AUTH", If(EditAfterAuth, "N"))

@@ -21,22 +21,15 @@ Namespace FenbeNix.Pro
         Public Function Retrieve(blnLock As Boolean, strParam As String) As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("SELECT OBJECTS, DOCUMENT_TYPE, STATUS FROM DSDBA.DOCUMENTS" &
-                        " WHERE DOCUMENT_NO = @DOCUMENT_NO AND (COMPANY = @COMPANY OR @COMPANY = '')", cn)
-                    cmd.Parameters.AddWithValue("@DOCUMENT_NO", If(DocumentNo, ""))
-                    cmd.Parameters.AddWithValue("@COMPANY", If(Company, ""))
-                    Using rdr = cmd.ExecuteReader()
-                        If Not rdr.Read() Then
-                            ErrorMessage = "Document " & DocumentNo & " not found."
-                            Return False
-                        End If
-                        Objects = NzStr(rdr(0))
-                        _DocumentType = NzStr(rdr(1))
-                        _Status = NzStr(rdr(2))
-                    End Using
-                End Using
+                Dim dr As DataRow = GetRow(ConnectString, "SELECT OBJECTS, DOCUMENT_TYPE, STATUS FROM DSDBA.DOCUMENTS" &
+                    " WHERE DOCUMENT_NO = @DOCUMENT_NO AND (COMPANY = @COMPANY OR @COMPANY = '')", "@DOCUMENT_NO", If(DocumentNo, ""), "@COMPANY", If(Company, ""))
+                If dr Is Nothing Then
+                    ErrorMessage = "Document " & DocumentNo & " not found."
+                    Return False
+                End If
+                Objects = Text(dr(0))
+                _DocumentType = Text(dr(1))
+                _Status = Text(dr(2))
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message
@@ -48,16 +41,11 @@ Namespace FenbeNix.Pro
         Public Function Save() As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("UPDATE DSDBA.DOCUMENTS SET OBJECTS = @OBJECTS WHERE DOCUMENT_NO = @DOCUMENT_NO", cn)
-                    cmd.Parameters.AddWithValue("@OBJECTS", DbStr(Objects))
-                    cmd.Parameters.AddWithValue("@DOCUMENT_NO", If(DocumentNo, ""))
-                    If cmd.ExecuteNonQuery() = 0 Then
-                        ErrorMessage = "Document " & DocumentNo & " not found."
-                        Return False
-                    End If
-                End Using
+                If Execute(ConnectString, "UPDATE DSDBA.DOCUMENTS SET OBJECTS = @OBJECTS WHERE DOCUMENT_NO = @DOCUMENT_NO",
+                           "@OBJECTS", DbStr(Objects), "@DOCUMENT_NO", If(DocumentNo, "")) = 0 Then
+                    ErrorMessage = "Document " & DocumentNo & " not found."
+                    Return False
+                End If
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message

@@ -23,24 +23,17 @@ Namespace FenbeNix.Pro
         Public Function Retrieve(blnLock As Boolean, int2 As Integer, str3 As String, int4 As Integer, bln5 As Boolean) As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("SELECT ITEM_ID, REPLICA_ITEM_SEQ, DESCRIPTION, OBJECTS FROM DSDBA.DOCUMENT_ITEMS" &
-                        " WHERE DOCUMENT_NO = @DOCUMENT_NO AND LINE_NO = @LINE_NO AND (COMPANY = @COMPANY OR @COMPANY = '')", cn)
-                    cmd.Parameters.AddWithValue("@DOCUMENT_NO", If(DocumentNo, ""))
-                    cmd.Parameters.Add("@LINE_NO", SqlDbType.Int).Value = LineNo
-                    cmd.Parameters.AddWithValue("@COMPANY", If(Company, ""))
-                    Using rdr = cmd.ExecuteReader()
-                        If Not rdr.Read() Then
-                            ErrorMessage = "Line " & LineNo & " of document " & DocumentNo & " not found."
-                            Return False
-                        End If
-                        _ItemId = NzStr(rdr(0))
-                        _ReplicaItemSeq = CInt(NzDbl(rdr(1)))
-                        _Description = NzStr(rdr(2))
-                        Objects = NzStr(rdr(3))
-                    End Using
-                End Using
+                Dim dr As DataRow = GetRow(ConnectString, "SELECT ITEM_ID, REPLICA_ITEM_SEQ, DESCRIPTION, OBJECTS FROM DSDBA.DOCUMENT_ITEMS" &
+                    " WHERE DOCUMENT_NO = @DOCUMENT_NO AND LINE_NO = @LINE_NO AND (COMPANY = @COMPANY OR @COMPANY = '')",
+                    "@DOCUMENT_NO", If(DocumentNo, ""), "@LINE_NO", LineNo, "@COMPANY", If(Company, ""))
+                If dr Is Nothing Then
+                    ErrorMessage = "Line " & LineNo & " of document " & DocumentNo & " not found."
+                    Return False
+                End If
+                _ItemId = Text(dr(0))
+                _ReplicaItemSeq = CInt(NzDbl(dr(1)))
+                _Description = Text(dr(2))
+                Objects = Text(dr(3))
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message
@@ -52,19 +45,12 @@ Namespace FenbeNix.Pro
         Public Function Save(strParam As String) As Boolean
             ErrorMessage = ""
             Try
-                Using cn As New SqlConnection(ConnectString)
-                    cn.Open()
-                    Dim cmd As New SqlCommand("UPDATE DSDBA.DOCUMENT_ITEMS SET OBJECTS = @OBJECTS" &
-                        " WHERE DOCUMENT_NO = @DOCUMENT_NO AND ITEM_ID = @ITEM_ID AND REPLICA_ITEM_SEQ = @REPLICA_ITEM_SEQ", cn)
-                    cmd.Parameters.AddWithValue("@OBJECTS", DbStr(Objects))
-                    cmd.Parameters.AddWithValue("@DOCUMENT_NO", If(DocumentNo, ""))
-                    cmd.Parameters.AddWithValue("@ITEM_ID", ItemId)
-                    cmd.Parameters.Add("@REPLICA_ITEM_SEQ", SqlDbType.Int).Value = ReplicaItemSeq
-                    If cmd.ExecuteNonQuery() = 0 Then
-                        ErrorMessage = "Line " & LineNo & " of document " & DocumentNo & " not found."
-                        Return False
-                    End If
-                End Using
+                If Execute(ConnectString, "UPDATE DSDBA.DOCUMENT_ITEMS SET OBJECTS = @OBJECTS" &
+                           " WHERE DOCUMENT_NO = @DOCUMENT_NO AND ITEM_ID = @ITEM_ID AND REPLICA_ITEM_SEQ = @REPLICA_ITEM_SEQ",
+                           "@OBJECTS", DbStr(Objects), "@DOCUMENT_NO", If(DocumentNo, ""), "@ITEM_ID", ItemId, "@REPLICA_ITEM_SEQ", ReplicaItemSeq) = 0 Then
+                    ErrorMessage = "Line " & LineNo & " of document " & DocumentNo & " not found."
+                    Return False
+                End If
                 Return True
             Catch ex As Exception
                 ErrorMessage = ex.Message
