@@ -282,7 +282,9 @@ Public Class frmStoresGR
             End If
             txtGRN.Text = mcParentDoc.DocumentNumber
 
-            cmd = New SqlClient.SqlCommand("SELECT ISNULL(SUM(DI.QUANTITY), 0) FROM DSDBA.DOCUMENT_ITEMS DI" &
+            cmd = New SqlClient.SqlCommand("SELECT ISNULL(SUM(DI.QUANTITY / ISNULL(IU.CONV_FACTOR, 1)), 0) FROM DSDBA.DOCUMENT_ITEMS DI" &
+                " LEFT OUTER JOIN DSDBA.ITEMS I ON I.COMPANY = DI.COMPANY AND I.ITEM_ID = DI.ITEM_ID" &
+                " LEFT OUTER JOIN DSDBA.UNITS_OF_MEASURE IU ON IU.UOM_CODE = I.PURCH_UOM" &
                 " INNER JOIN DSDBA.DOCUMENTS D ON D.DOCUMENT_NO = DI.DOCUMENT_NO WHERE D.DOCUMENT_TYPE = 'SR'" &
                 " AND D.DOCUMENT_REFERENCE = @GRN AND DI.ITEM_ID = @ItemID AND DI.REPLICA_ITEM_SEQ = @RIS", cnn)
             cmd.Parameters.AddWithValue("@GRN", mcParentDoc.DocumentNumber)

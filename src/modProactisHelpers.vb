@@ -105,7 +105,7 @@ Public Module modProactisHelpers
                 .Description = CellText(ws, intRow, mcDescription),
                 .UoMCode = CellText(ws, intRow, mcUoMCode),
                 .UoMName = CellText(ws, intRow, mcUoMDesc),
-                .Quantity = CellNumber(ws, intRow, mcQty) * GetUoMConv(CellText(ws, intRow, mcUoMCode)),
+                .Quantity = CellNumber(ws, intRow, mcQty) * GetUoMConv(CellText(ws, intRow, mcUoMCode)) / PurchaseUnitConv(CellText(ws, intRow, mcItemID)),
                 .Price = CellNumber(ws, intRow, mcPrice),
                 .PricePerUomCode = If(strPPUoM = "", "none", strPPUoM),
                 .DeliveryDate = CellDate(ws, intRow, mcDelyDate, cDoc.DeliveryDate),
@@ -192,7 +192,7 @@ Public Module modProactisHelpers
                 .Description = CellText(ws, intRow, mcDescription),
                 .UoMCode = strUoM,
                 .UoMName = CellText(ws, intRow, mcUoMDesc),
-                .Quantity = dblQty * GetUoMConv(strUoM),
+                .Quantity = dblQty * GetUoMConv(strUoM) / PurchaseUnitConv(strItem),
                 .Price = dblPrice,
                 .DeliveryDate = cDoc.DeliveryDate,
                 .ItemNominal = CellText(ws, intRow, mcNominal),
@@ -225,6 +225,11 @@ Public Module modProactisHelpers
         LockWorksheet()
         Return True
 
+    End Function
+
+    ''' <summary>The factor of the item's purchase unit: document lines hold quantities in it.</summary>
+    Private Function PurchaseUnitConv(ByVal strItemID As String) As Double
+        Return GetUoMConv(clsTaltavelLookups.GetItemUoMInfo(gdl, strItemID, "PU")(0))
     End Function
 
     Private Function CellText(ByVal ws As Excel.Worksheet, ByVal intRow As Integer, ByVal intCol As Integer) As String

@@ -98,7 +98,7 @@ Public Class WizardModesTests
 
     <Test>
     Public Sub CopyMakesANewDocumentWithTheLines()
-        AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
+        AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3, "FLOUR", 24, "BOX", 18)
         Dim blnDone As Boolean = Run("Copy", "KREQ100", {"Copied", Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
                 Press(frm, "btnNext")

@@ -32,10 +32,14 @@ Namespace FenbeNix.Common
 #End Region
 
 #Region "Database"
-        ''' <summary>Inserts the row, or updates it when (DocumentNumber, ItemID, ReplicaItemSeq) exists.</summary>
+        ''' <summary>Inserts the row, or updates it when (DocumentNumber, ItemID, ReplicaItemSeq) exists. Quantities are
+        ''' held in the item's purchase unit and stored in base units.</summary>
         Public Function Save() As Boolean
             ErrorMessage = ""
             Try
+                Dim objConv As Object = GetValue(ConnectString, "SELECT U.CONV_FACTOR FROM DSDBA.ITEMS I INNER JOIN DSDBA.UNITS_OF_MEASURE U" &
+                    " ON U.UOM_CODE = I.PURCH_UOM WHERE I.COMPANY = @COMPANY AND I.ITEM_ID = @ITEM_ID", "@COMPANY", Company, "@ITEM_ID", ItemID)
+                Dim dblConv As Double = If(objConv Is Nothing OrElse IsDBNull(objConv), 1, CDbl(objConv))
                 Using cn As New SqlConnection(ConnectString)
                     cn.Open()
                     Dim cmd As New SqlCommand("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = @DOCUMENT_NO" &
@@ -62,7 +66,7 @@ Namespace FenbeNix.Common
                         .AddWithValue("@COMPANY", Company)
                         .Add("@LINE_NO", SqlDbType.Int).Value = LineNo
                         .AddWithValue("@DESCRIPTION", If(Description, ""))
-                        .Add("@QUANTITY", SqlDbType.Decimal).Value = CDec(Quantity)
+                        .Add("@QUANTITY", SqlDbType.Decimal).Value = CDec(Quantity * dblConv)
                         .AddWithValue("@UOM_CODE", If(UoMCode, ""))
                         .Add("@PRICE", SqlDbType.Decimal).Value = CDec(Price)
                         .AddWithValue("@PRICE_PER_UOM_CODE", If(PricePerUomCode = "none", DBNull.Value, DbStr(PricePerUomCode)))
@@ -72,7 +76,7 @@ Namespace FenbeNix.Common
                         .AddWithValue("@NOMINAL", DbStr(ItemNominal))
                         .AddWithValue("@ACCOUNT", DbStr(ItemAccount))
                         .AddWithValue("@ACCOUNT2", DbStr(Item2Account))
-                        .Add("@DELIVERED_QTY", SqlDbType.Decimal).Value = CDec(DeliveredQty)
+                        .Add("@DELIVERED_QTY", SqlDbType.Decimal).Value = CDec(DeliveredQty * dblConv)
                         .AddWithValue("@OBJECTS", DbStr(Objects))
                     End With
                     cmd.ExecuteNonQuery()
