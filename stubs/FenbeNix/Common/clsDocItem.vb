@@ -37,11 +37,11 @@ Namespace FenbeNix.Common
         Public Function Save() As Boolean
             ErrorMessage = ""
             Try
-                Dim objConv As Object = GetValue(ConnectString, "SELECT U.CONV_FACTOR FROM DSDBA.ITEMS I INNER JOIN DSDBA.UNITS_OF_MEASURE U" &
-                    " ON U.UOM_CODE = I.PURCH_UOM WHERE I.COMPANY = @COMPANY AND I.ITEM_ID = @ITEM_ID", "@COMPANY", Company, "@ITEM_ID", ItemID)
-                Dim dblConv As Double = If(objConv Is Nothing OrElse IsDBNull(objConv), 1, CDbl(objConv))
                 Using cn As New SqlConnection(ConnectString)
                     cn.Open()
+                    Dim objConv As Object = NewCommand(cn, "SELECT U.CONV_FACTOR FROM DSDBA.ITEMS I INNER JOIN DSDBA.UNITS_OF_MEASURE U" &
+                        " ON U.UOM_CODE = I.PURCH_UOM WHERE I.COMPANY = @COMPANY AND I.ITEM_ID = @ITEM_ID", {"@COMPANY", Company, "@ITEM_ID", ItemID}).ExecuteScalar()
+                    Dim dblConv As Double = If(objConv Is Nothing OrElse IsDBNull(objConv), 1, CDbl(objConv))
                     Dim cmd As New SqlCommand("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = @DOCUMENT_NO" &
                         " AND ITEM_ID = @ITEM_ID AND REPLICA_ITEM_SEQ = @REPLICA_ITEM_SEQ", cn)
                     With cmd.Parameters
