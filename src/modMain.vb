@@ -120,6 +120,10 @@ NotTestMode:
             Case -1
 
             Case 0
+                ' The options hold the server, database and kind of user that the logon used.
+                gcRWUO.ServerName = gdl.Server
+                gcRWUO.DatabaseName = gdl.Database
+                gcRWUO.ExistingUser = Not gdl.UseReqUser
                 ' Set gdl.UserName to the actual logon if an existing user.  Do this in the calling
                 ' program to be more appropriate.
                 If gcRWUO.ExistingUser Then
@@ -262,8 +266,8 @@ NotTestMode:
             gdtSuppliers = Nothing
 
             ' Existing users have a session row to delete. Other users have LOGGED_ON_AT reset to
-            ' 'NONE' instead.
-            If gcRWUO.ExistingUser Then
+            ' 'NONE' instead. The session's own kind of user decides, whatever the options say now.
+            If Not gdl.UseReqUser Then
                 ' Clear current user
                 ClearCurrentUser()
             Else

@@ -29,10 +29,30 @@ Public Class StartTests
                End Function
     End Function
 
+    ''' <summary>Answers the logon dialog: server, database, user name, and "Existing user".</summary>
+    Private Shared Function FillLogonDialog(strUserName As String, blnExistingUser As Boolean) As Func(Of Form, Boolean)
+        Return Function(frm As Form)
+                   Dim txt As List(Of TextBox) = frm.Controls.OfType(Of TextBox).ToList
+                   txt(0).Text = Server
+                   txt(1).Text = Database
+                   txt(2).Text = strUserName
+                   frm.Controls.OfType(Of CheckBox).Single.Checked = blnExistingUser
+                   frm.DialogResult = DialogResult.OK
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>A start on a clean registry: no server, database or user stored.</summary>
+    Private Shared Sub StartClean()
+        StartAddIn("", False)
+        gcRWUO.ServerName = ""
+        gcRWUO.DatabaseName = ""
+    End Sub
+
     <Test>
-    Public Sub RequisitionerLogsOnAndOff()
-        StartAddIn("ANNE", False)
-        Using New DialogAnswerer(TypePassword("req-pw"))
+    Public Sub RequisitionerLogsOnAndOffAndOnAgainWithThePasswordOnly()
+        StartClean()
+        Using New DialogAnswerer(TypePassword("req-pw"), FillLogonDialog("ANNE", False))
             Assert.That(Globals.Ribbons.ribMain.Logon(), [Is].True)
         End Using
         Assert.That(gdl.ReqUserName, [Is].EqualTo("ANNE"))
@@ -43,6 +63,32 @@ Public Class StartTests
 
         Assert.That(DisconnectFromDatabase(), [Is].True)
         Assert.That(Scalar("SELECT LOGGED_ON_AT FROM DSDBA.PRW_USERS WHERE USERNAME = 'ANNE'"), [Is].EqualTo("NONE"))
+
+        Using New DialogAnswerer(TypePassword("req-pw"))
+            Assert.That(Globals.Ribbons.ribMain.Logon(), [Is].True)
+        End Using
+        Assert.That({gcRWUO.ServerName, gcRWUO.DatabaseName}, [Is].EqualTo({Server, Database}))
+    End Sub
+
+    <Test>
+    Public Sub ExistingUserLogsOnTheFirstTimeThroughTheDialog()
+        StartClean()
+        Using New DialogAnswerer(TypePassword("buyer-pw"), FillLogonDialog("BUYER1", True))
+            Assert.That(Globals.Ribbons.ribMain.Logon(), [Is].True)
+        End Using
+        Assert.That(Scalar("SELECT COMPUTER FROM DSDBA.CURRENT_USERS WHERE USERID = 'BUYER1'"), [Is].EqualTo(My.Computer.Name))
+    End Sub
+
+    <Test>
+    Public Sub LogoffEndsTheSessionAfterTheKindOfUserIsChangedInOptions()
+        StartAddIn("ANNE", False)
+        Using New DialogAnswerer(TypePassword("req-pw"))
+            Assert.That(Globals.Ribbons.ribMain.Logon(), [Is].True)
+        End Using
+        gcRWUO.ExistingUser = True
+        Globals.Ribbons.ribMain.btnLogon.PerformClick()
+        Assert.That(Scalar("SELECT LOGGED_ON_AT FROM DSDBA.PRW_USERS WHERE USERNAME = 'ANNE'"), [Is].EqualTo("NONE"))
+        Assert.That(Globals.Ribbons.ribMain.btnNew.Enabled, [Is].False)
     End Sub
 
     <Test>

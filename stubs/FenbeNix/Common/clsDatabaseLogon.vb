@@ -38,6 +38,7 @@ Namespace FenbeNix.Common
         Private mintProactisVersion As Integer
         Private mcUserGroup As New clsFenbeNixUserGroup
         Private mstrMiscErrorMessage As String = ""
+        Private mintTimeout As Integer = 15
 
 #End Region
 
@@ -207,7 +208,7 @@ Namespace FenbeNix.Common
             End Get
         End Property
 
-        ''' <summary>SqlClient connect string of the logon (the SQL login actually used).</summary>
+        ''' <summary>SqlClient connect string of the logon (the SQL login actually used, the stored timeout).</summary>
         Public ReadOnly Property ConnectString As String
             Get
                 Dim csb As New SqlConnectionStringBuilder With {
@@ -215,7 +216,7 @@ Namespace FenbeNix.Common
                     .InitialCatalog = mstrDatabase,
                     .UserID = If(UseReqUser, ReqLogin, mstrUserName),
                     .Password = mstrPassword,
-                    .ConnectTimeout = 15
+                    .ConnectTimeout = mintTimeout
                 }
                 Return csb.ConnectionString
             End Get
@@ -239,6 +240,8 @@ Namespace FenbeNix.Common
 
             mstrMiscErrorMessage = ""
             If Not String.IsNullOrEmpty(ForceDatabase) Then mstrDatabase = ForceDatabase
+            ' The connection timeout (seconds) that the options keep under the logon key
+            If Not String.IsNullOrEmpty(mstrRegistryKeys(0)) Then mintTimeout = CInt(ssReadKeyInHKCU(mstrRegistryKeys(0), "Timeout", "15", False))
 
             ' The logon dialog when asked for or when a value is missing
             If Not SkipLogonScreen OrElse mstrServer = "" OrElse mstrDatabase = "" OrElse mstrUserName = "" OrElse
@@ -290,6 +293,7 @@ Namespace FenbeNix.Common
                 ssWriteKeyInHKCU(mstrRegistryKeys(0), "Server", mstrServer)
                 ssWriteKeyInHKCU(mstrRegistryKeys(0), "Database", mstrDatabase)
                 ssWriteKeyInHKCU(mstrRegistryKeys(0), "UserName", If(UseReqUser, mstrReqUserName, mstrUserName))
+                ssWriteKeyInHKCU(mstrRegistryKeys(0), "Existing User", (Not UseReqUser).ToString)
             End If
 
             Return 0
@@ -339,7 +343,7 @@ Namespace FenbeNix.Common
 
         End Function
 
-        ''' <summary>The plain logon dialog; False when cancelled.</summary>
+        ''' <summary>The plain logon dialog, which also sets the kind of user; False when cancelled.</summary>
         Private Function ShowLogonDialog() As Boolean
             Using frm As New frmLogon
                 frm.Text = If(LogonProgram, "Logon") & If(String.IsNullOrEmpty(LogonProgramVersion), "", " " & LogonProgramVersion)
@@ -348,7 +352,9 @@ Namespace FenbeNix.Common
                 frm.txtDatabase.Text = mstrDatabase
                 frm.txtUserName.Text = mstrUserName
                 frm.txtPassword.Text = mstrPassword
+                frm.chkExistingUser.Checked = Not UseReqUser
                 If frm.ShowDialog() <> DialogResult.OK Then Return False
+                UseReqUser = Not frm.chkExistingUser.Checked
                 mstrServer = frm.txtServer.Text.Trim()
                 mstrDatabase = frm.txtDatabase.Text.Trim()
                 mstrUserName = frm.txtUserName.Text.Trim()
