@@ -241,9 +241,9 @@ Public Module modExcelHelpers
     End Function
 
     ''' <summary>
-    ''' Units of the item's strModule unit ("ST" stock, "SA" sales, "PU" purchase) in one of its
-    ''' purchase units: purchase factor / module factor, e.g. a box of 12 against each gives 12.
-    ''' 1 when the item or a unit is missing.
+    ''' Purchase units in one of the item's strModule units ("ST" stock, "SA" sales, "PU" purchase):
+    ''' module factor / purchase factor, e.g. 1/12 for an item stocked by the each and bought by the
+    ''' box of 12. 1 when the item or a unit is missing.
     ''' </summary>
     Public Function UoMConvPUST(ByVal strItemId As String, ByVal strModule As String) As Double
 
@@ -263,8 +263,8 @@ Public Module modExcelHelpers
             cmd.Parameters.AddWithValue("@ItemID", If(strItemId, ""))
             cn.Open()
             Using rdr As SqlDataReader = cmd.ExecuteReader()
-                If Not rdr.Read() OrElse rdr.IsDBNull(0) OrElse rdr.IsDBNull(1) OrElse CDbl(rdr(1)) = 0 Then Return 1
-                Return CDbl(rdr(0)) / CDbl(rdr(1))
+                If Not rdr.Read() OrElse rdr.IsDBNull(0) OrElse rdr.IsDBNull(1) OrElse CDbl(rdr(0)) = 0 Then Return 1
+                Return CDbl(rdr(1)) / CDbl(rdr(0))
             End Using
         End Using
 

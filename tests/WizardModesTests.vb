@@ -149,13 +149,13 @@ Public Class WizardModesTests
 
 #Region "Unpriced and task requisitions"
 
-    ''' <summary>Unpriced template 20 (STAFF), tasks on, task 1 "Banquet": 6 eggs and 2 boxes of flour.</summary>
+    ''' <summary>Unpriced template 20 (STAFF), tasks on, task 1 "Banquet": 6 eggs and 24 flour (stocked singly, bought by the box).</summary>
     Private Shared Sub AddUnpricedAndTasks()
         Scalar("INSERT INTO DSDBA.PROTOTYPES (PROTOTYPE_NO, DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE, PRICED) VALUES (20, 'Kitchen Unpriced', 'KUNP', 'PU', 'RQ', 'T', 'N')")
         Scalar("INSERT INTO DSDBA.USER_PROTOTYPES (USERGROUP, PROTOTYPE_NO, EDIT_GENERIC_ONLY) VALUES ('STAFF', 20, 'N')")
         Scalar("UPDATE DSDBA.PRW_SETTINGS SET USE_TASKS = 'Y'")
         Scalar("INSERT INTO DSDBA.PRW_TASKS (TASK_ID, DESCRIPTION) VALUES (1, 'Banquet')")
-        Scalar("INSERT INTO DSDBA.PRW_TASK_ITEMS (TASK_ID, ITEM_ID, ITEM_QTY) VALUES (1, 'EGGS', 6), (1, 'FLOUR', 2)")
+        Scalar("INSERT INTO DSDBA.PRW_TASK_ITEMS (TASK_ID, ITEM_ID, ITEM_QTY) VALUES (1, 'EGGS', 6), (1, 'FLOUR', 24)")
         gcRWS.Retrieve()
     End Sub
 
@@ -219,6 +219,7 @@ Public Class WizardModesTests
         Assert.That(blnBack, [Is].True)
         Assert.That(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEMS"), [Is].EqualTo(2))
         Assert.That(Scalar("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE ITEM_ID = 'EGGS'"), [Is].EqualTo(6))
+        Assert.That(Sheet.Cells(10, 2).Text & " " & Sheet.Cells(10, 4).Text & " " & Sheet.Cells(10, 5).Text, [Is].EqualTo("FLOUR 2 Box of 12"))
     End Sub
 
 #End Region
