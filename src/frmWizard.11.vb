@@ -61,7 +61,10 @@ Partial Public Class frmWizard
 
             If gcRWS.AllowPriceUom = "Y" Then
                 ssControls.SetComboValueFromColumn(Me.cboUoM2, 1, xlApp.Cells(mintRow, 21).Text, False)
+                mstrOldUoM(2) = Me.cboUoM2.SelectedValue
             End If
+            ' A unit change then converts from the line's own units, as on a new line.
+            mstrOldUoM(1) = Me.cboUoM1.SelectedValue
 
             ' A line without its own delivery date leaves the date box as it is.
             If xlApp.Cells(mintRow, 9).Text <> "" Then Me.dtpItemDelDate.Value = Convert.ToDateTime(xlApp.Cells(mintRow, 9).Text)

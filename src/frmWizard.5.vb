@@ -530,6 +530,8 @@ Partial Public Class frmWizard
                 txt1Acc.Text = mcI.PurchaseAccount
                 txt2Acc.Text = mcI.PurchaseAccount2
 
+                ' The new item starts from its own units: nothing is converted from the last item's.
+                ReDim mstrOldUoM(2)
                 PopulateUoMCombos(cboUoM1, cboUoM2, mstrItemID, "PU")
 
                 ' Item master values

@@ -169,14 +169,20 @@ Public Class WizardTests
                 strAfter.Add(Ctl(Of TextBox)(frm, "txtQty").Text & " @ " & Ctl(Of TextBox)(frm, "txtPrice").Text)
                 Pick(frm, "cboUoM1", "BOX")                 ' and back
                 strAfter.Add(Ctl(Of TextBox)(frm, "txtQty").Text & " @ " & Ctl(Of TextBox)(frm, "txtPrice").Text)
+                Pick(frm, "cboItems", "EGGS")               ' another item starts from its own unit and price
+                strAfter.Add(Ctl(Of TextBox)(frm, "txtQty").Text & " @ " & Ctl(Of TextBox)(frm, "txtPrice").Text)
+                Pick(frm, "cboItems", "FLOUR")
                 Pick(frm, "cboUoM1", "EA")
                 Press(frm, "btnAddItem")
                 strAfter.Add(Sheet.Cells(9, 4).Text & " " & Sheet.Cells(9, 5).Text & " = " & Sheet.Cells(9, 8).Text)
+                Press(frm, "btnEditItem")                   ' the line's unit changed while editing
+                Pick(frm, "cboUoM1", "BOX")
+                strAfter.Add(Ctl(Of TextBox)(frm, "txtQty").Text & " @ " & Ctl(Of TextBox)(frm, "txtPrice").Text)
                 Press(frm, "btnCancel")
             End Sub,
-            DialogAnswerer.Press(DialogResult.Yes))
+            Type("1"), DialogAnswerer.Press(DialogResult.Yes))
 
-        Assert.That(strAfter, [Is].EqualTo({"24 @ 1.5", "2 @ 18", "24 Each = 36"}))
+        Assert.That(strAfter, [Is].EqualTo({"24 @ 1.5", "2 @ 18", "2 @ 0.25", "24 Each = 36", "2 @ 18"}))
     End Sub
 
 End Class
