@@ -321,9 +321,9 @@ GetExtCommentsNew:
             ' With no separate price-per unit ("none"), column 6 is rescaled by the line unit's
             ' conversion. Otherwise it uses the price-per unit's conversion.
             If atrUoM(2) = "none" Then
-                objWksheet.Cells(intLineNo, 6).Value = (objWksheet.Cells(intLineNo, 6).Value / adblConv(1)) * adblConv(0)
+                objWksheet.Cells(intLineNo, 6).Value = (objWksheet.Cells(intLineNo, 6).Value * adblConv(1)) / adblConv(0)
             Else
-                objWksheet.Cells(intLineNo, 6).Value = (objWksheet.Cells(intLineNo, 6).Value / adblConv(2)) * adblConv(0)
+                objWksheet.Cells(intLineNo, 6).Value = (objWksheet.Cells(intLineNo, 6).Value * adblConv(2)) / adblConv(0)
             End If
 
             '*** Add item value to requisition value

@@ -93,11 +93,12 @@ Public Module modProactisHelpers
             End If
         End With
 
-        ' Lines: quantity to base units of the line's unit, price as entered per its price unit
+        ' Lines: quantity and price per the item's purchase unit (the price from its price-per unit, else the line's)
         cDoc.DocumentItems.Clear()
         Dim intRow As Integer = gcFirstItemLine
         While CellText(ws, intRow, 1) <> ""
             Dim strPPUoM As String = CellText(ws, intRow, mcPPUoMCode)
+            Dim dblPUConv As Double = PurchaseUnitConv(CellText(ws, intRow, mcItemID))
             Dim str2Account As String = CellText(ws, intRow, mc2Account)
             cDoc.DocumentItems.Add(New clsDocItem With {
                 .LineNo = intRow - gintHeaderRow,
@@ -105,8 +106,8 @@ Public Module modProactisHelpers
                 .Description = CellText(ws, intRow, mcDescription),
                 .UoMCode = CellText(ws, intRow, mcUoMCode),
                 .UoMName = CellText(ws, intRow, mcUoMDesc),
-                .Quantity = CellNumber(ws, intRow, mcQty) * GetUoMConv(CellText(ws, intRow, mcUoMCode)) / PurchaseUnitConv(CellText(ws, intRow, mcItemID)),
-                .Price = CellNumber(ws, intRow, mcPrice),
+                .Quantity = CellNumber(ws, intRow, mcQty) * GetUoMConv(CellText(ws, intRow, mcUoMCode)) / dblPUConv,
+                .Price = CellNumber(ws, intRow, mcPrice) * dblPUConv / GetUoMConv(If(strPPUoM = "", CellText(ws, intRow, mcUoMCode), strPPUoM)),
                 .PricePerUomCode = If(strPPUoM = "", "none", strPPUoM),
                 .DeliveryDate = CellDate(ws, intRow, mcDelyDate, cDoc.DeliveryDate),
                 .ExtComments = CellText(ws, intRow, mcExtComments),
@@ -193,7 +194,7 @@ Public Module modProactisHelpers
                 .UoMCode = strUoM,
                 .UoMName = CellText(ws, intRow, mcUoMDesc),
                 .Quantity = dblQty * GetUoMConv(strUoM) / PurchaseUnitConv(strItem),
-                .Price = dblPrice,
+                .Price = dblPrice * PurchaseUnitConv(strItem) / GetUoMConv(strUoM),
                 .DeliveryDate = cDoc.DeliveryDate,
                 .ItemNominal = CellText(ws, intRow, mcNominal),
                 .ItemAccount = CellText(ws, intRow, mcAccount),
@@ -227,7 +228,7 @@ Public Module modProactisHelpers
 
     End Function
 
-    ''' <summary>The factor of the item's purchase unit: document lines hold quantities in it.</summary>
+    ''' <summary>The factor of the item's purchase unit: document lines hold quantities and prices per it.</summary>
     Private Function PurchaseUnitConv(ByVal strItemID As String) As Double
         Return GetUoMConv(clsTaltavelLookups.GetItemUoMInfo(gdl, strItemID, "PU")(0))
     End Function

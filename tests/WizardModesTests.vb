@@ -96,6 +96,39 @@ Public Class WizardModesTests
         Assert.That(gintMyReqNo, [Is].EqualTo(7))
     End Sub
 
+    ''' <summary>Flour (bought by the box of 12) on a line of eaches, and eggs (bought singly) on a line priced per box.</summary>
+    <Test>
+    Public Sub EditShowsAFinishedRequisitionAsEnteredAndFinishSavesItUnchanged()
+        Dim fnStored As Func(Of String()) = Function() {"FLOUR", "EGGS"}.Select(Function(strItem) CStr(Doc("SELECT UOM_CODE + ' ' + CAST(QUANTITY AS VARCHAR)" &
+            " + ' @ ' + CAST(PRICE AS VARCHAR) FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1' AND ITEM_ID = @p0", strItem))).ToArray
+        Run("New", Sub(frm)
+                       ToItems(frm)
+                       Pick(frm, "cboItems", "FLOUR")
+                       Pick(frm, "cboUoM1", "EA")
+                       AddItem(frm, "FLOUR", "24", "1.5")
+                       gcRWS.AllowPriceUom = "Y"            ' a price-per unit from here on
+                       Pick(frm, "cboItems", "EGGS")
+                       Pick(frm, "cboUoM2", "BOX")          ' (the line's unit follows it)
+                       AddItem(frm, "EGGS", "1", "3")
+                       Press(frm, "btnNext")
+                       Press(frm, "btnFinish")
+                   End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.5000", "BOX 12.0000 @ 0.2500"}), String.Join(" | ", Messages))
+
+        Dim aShown() As Object = Nothing
+        Run("Edit", "KREQ1", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
+            Sub(frm)
+                aShown = {9, 10}.SelectMany(Function(r) {4, 6, 8}.Select(Function(c) Sheet.Cells(r, c).Value)).ToArray
+                Press(frm, "btnNext")
+                Press(frm, "btnNext")
+                Press(frm, "btnFinish")
+            End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+
+        Assert.That(aShown, [Is].EqualTo({24, 1.5, 36, 1, 3, 3}))
+        Assert.That(Messages, Has.Some.Contains("KREQ1 has been updated"), String.Join(" | ", Messages))
+        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.5000", "BOX 12.0000 @ 0.2500"}))
+    End Sub
+
     <Test>
     Public Sub CopyMakesANewDocumentWithTheLines()
         AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3, "FLOUR", 24, "BOX", 18)

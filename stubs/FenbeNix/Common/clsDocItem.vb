@@ -32,8 +32,8 @@ Namespace FenbeNix.Common
 #End Region
 
 #Region "Database"
-        ''' <summary>Inserts the row, or updates it when (DocumentNumber, ItemID, ReplicaItemSeq) exists. Quantities are
-        ''' held in the item's purchase unit and stored in base units.</summary>
+        ''' <summary>Inserts the row, or updates it when (DocumentNumber, ItemID, ReplicaItemSeq) exists. Quantities and
+        ''' prices are held per the item's purchase unit and stored per base unit.</summary>
         Public Function Save() As Boolean
             ErrorMessage = ""
             Try
@@ -68,7 +68,7 @@ Namespace FenbeNix.Common
                         .AddWithValue("@DESCRIPTION", If(Description, ""))
                         .Add("@QUANTITY", SqlDbType.Decimal).Value = CDec(Quantity * dblConv)
                         .AddWithValue("@UOM_CODE", If(UoMCode, ""))
-                        .Add("@PRICE", SqlDbType.Decimal).Value = CDec(Price)
+                        .Add("@PRICE", SqlDbType.Decimal).Value = CDec(Price / dblConv)
                         .AddWithValue("@PRICE_PER_UOM_CODE", If(PricePerUomCode = "none", DBNull.Value, DbStr(PricePerUomCode)))
                         .Add("@DELIVERY_DATE", SqlDbType.DateTime).Value = DbDate(DeliveryDate)
                         .AddWithValue("@EXT_COMMENTS", DbStr(ExtComments))

@@ -115,14 +115,14 @@ Namespace FenbeNix.Common
             End Try
         End Function
 
-        ''' <summary>Fills DocumentItems with the lines of DocumentNumber in LINE_NO order, unit names joined; quantities in
-        ''' the item's purchase unit (the table holds base units).</summary>
+        ''' <summary>Fills DocumentItems with the lines of DocumentNumber in LINE_NO order, unit names joined; quantities and
+        ''' prices per the item's purchase unit (the table holds them per base unit).</summary>
         Public Function LoadItemsFromDatabase(bln1 As Boolean, bln2 As Boolean, bln3 As Boolean) As Boolean
             ErrorMessage = ""
             mlstItems.Clear()
             Try
                 For Each dr As DataRow In GetTable(DatabaseLogon.ConnectString,
-                    "SELECT DI.ITEM_ID, DI.REPLICA_ITEM_SEQ, DI.LINE_NO, DI.DESCRIPTION, DI.QUANTITY / ISNULL(IU.CONV_FACTOR, 1), DI.UOM_CODE, DI.PRICE," &
+                    "SELECT DI.ITEM_ID, DI.REPLICA_ITEM_SEQ, DI.LINE_NO, DI.DESCRIPTION, DI.QUANTITY / ISNULL(IU.CONV_FACTOR, 1), DI.UOM_CODE, DI.PRICE * ISNULL(IU.CONV_FACTOR, 1)," &
                     " DI.PRICE_PER_UOM_CODE, DI.DELIVERY_DATE, DI.EXT_COMMENTS, DI.ITEM_REFERENCE, DI.NOMINAL, DI.ACCOUNT," &
                     " DI.ACCOUNT2, DI.DELIVERED_QTY / ISNULL(IU.CONV_FACTOR, 1), DI.OBJECTS, U.DESCRIPTION AS UOM_NAME, PU.DESCRIPTION AS PP_UOM_NAME, DI.COMPANY" &
                     " FROM DSDBA.DOCUMENT_ITEMS DI" &
