@@ -96,6 +96,39 @@ Public Class WizardModesTests
         Assert.That(gintMyReqNo, [Is].EqualTo(7))
     End Sub
 
+    ''' <summary>Flour (bought by the box of 12) on a line of eaches, and eggs (bought singly) on a line priced per box.</summary>
+    <Test>
+    Public Sub EditShowsAFinishedRequisitionAsEnteredAndFinishSavesItUnchanged()
+        Dim fnStored As Func(Of String()) = Function() {"FLOUR", "EGGS"}.Select(Function(strItem) CStr(Doc("SELECT UOM_CODE + ' ' + CAST(QUANTITY AS VARCHAR)" &
+            " + ' @ ' + CAST(PRICE AS VARCHAR) FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1' AND ITEM_ID = @p0", strItem))).ToArray
+        Run("New", Sub(frm)
+                       ToItems(frm)
+                       Pick(frm, "cboItems", "FLOUR")
+                       Pick(frm, "cboUoM1", "EA")
+                       AddItem(frm, "FLOUR", "24", "1.5")
+                       gcRWS.AllowPriceUom = "Y"            ' a price-per unit from here on
+                       Pick(frm, "cboItems", "EGGS")
+                       Pick(frm, "cboUoM2", "BOX")          ' (the line's unit follows it)
+                       AddItem(frm, "EGGS", "1", "3")
+                       Press(frm, "btnNext")
+                       Press(frm, "btnFinish")
+                   End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.5000", "BOX 12.0000 @ 0.2500"}), String.Join(" | ", Messages))
+
+        Dim aShown() As Object = Nothing
+        Run("Edit", "KREQ1", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
+            Sub(frm)
+                aShown = {9, 10}.SelectMany(Function(r) {4, 6, 8}.Select(Function(c) Sheet.Cells(r, c).Value)).ToArray
+                Press(frm, "btnNext")
+                Press(frm, "btnNext")
+                Press(frm, "btnFinish")
+            End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+
+        Assert.That(aShown, [Is].EqualTo({24, 1.5, 36, 1, 3, 3}))
+        Assert.That(Messages, Has.Some.Contains("KREQ1 has been updated"), String.Join(" | ", Messages))
+        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.5000", "BOX 12.0000 @ 0.2500"}))
+    End Sub
+
     <Test>
     Public Sub CopyMakesANewDocumentWithTheLines()
         AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3, "FLOUR", 24, "BOX", 18)
@@ -149,13 +182,13 @@ Public Class WizardModesTests
 
 #Region "Unpriced and task requisitions"
 
-    ''' <summary>Unpriced template 20 (STAFF), tasks on, task 1 "Banquet": 6 eggs and 2 boxes of flour.</summary>
+    ''' <summary>Unpriced template 20 (STAFF), tasks on, task 1 "Banquet": 6 eggs and 24 flour (stocked singly, bought by the box).</summary>
     Private Shared Sub AddUnpricedAndTasks()
         Scalar("INSERT INTO DSDBA.PROTOTYPES (PROTOTYPE_NO, DESCRIPTION, DOCUMENT_LABEL, MODULE, DOCUMENT_TYPE, TEMPLATE_PROTOTYPE, PRICED) VALUES (20, 'Kitchen Unpriced', 'KUNP', 'PU', 'RQ', 'T', 'N')")
         Scalar("INSERT INTO DSDBA.USER_PROTOTYPES (USERGROUP, PROTOTYPE_NO, EDIT_GENERIC_ONLY) VALUES ('STAFF', 20, 'N')")
         Scalar("UPDATE DSDBA.PRW_SETTINGS SET USE_TASKS = 'Y'")
         Scalar("INSERT INTO DSDBA.PRW_TASKS (TASK_ID, DESCRIPTION) VALUES (1, 'Banquet')")
-        Scalar("INSERT INTO DSDBA.PRW_TASK_ITEMS (TASK_ID, ITEM_ID, ITEM_QTY) VALUES (1, 'EGGS', 6), (1, 'FLOUR', 2)")
+        Scalar("INSERT INTO DSDBA.PRW_TASK_ITEMS (TASK_ID, ITEM_ID, ITEM_QTY) VALUES (1, 'EGGS', 6), (1, 'FLOUR', 24)")
         gcRWS.Retrieve()
     End Sub
 
@@ -219,6 +252,7 @@ Public Class WizardModesTests
         Assert.That(blnBack, [Is].True)
         Assert.That(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEMS"), [Is].EqualTo(2))
         Assert.That(Scalar("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE ITEM_ID = 'EGGS'"), [Is].EqualTo(6))
+        Assert.That(Sheet.Cells(10, 2).Text & " " & Sheet.Cells(10, 4).Text & " " & Sheet.Cells(10, 5).Text, [Is].EqualTo("FLOUR 2 Box of 12"))
     End Sub
 
 #End Region
