@@ -58,7 +58,7 @@ Public Class FinishTests
                            " DEL_ADDRESS_ID + '|' + INV_ADDRESS_ID + '|' + CAST(HOME_NET_VALUE AS VARCHAR) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KREQ1'"),
                     [Is].EqualTo("RQ|10|KIT|P1|ZEN001|D1|I1|36.00"))
         Assert.That(Scalar("SELECT ITEM_ID + '|' + UOM_CODE + '|' + CAST(QUANTITY AS VARCHAR) + '|' + CAST(PRICE AS VARCHAR) + '|' + NOMINAL" &
-                           " FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1' AND LINE_NO = 1"), [Is].EqualTo("FLOUR|BOX|24.0000|1.5000|4000"))
+                           " FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1' AND LINE_NO = 1"), [Is].EqualTo("FLOUR|BOX|24.0000|1.50000000|4000"))
         Assert.That(Scalar("SELECT REFERENCE_2 FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KREQ1'"), [Is].EqualTo(CStr(gintMyReqNo)), "the user's ref, read back by Edit")
         Assert.That(Sheet.Cells(2, 12).Text, [Is].EqualTo("KREQ1"))
         Assert.That(File.ReadAllText(Globals.ThisAddIn.Application.ActiveWorkbook.FullName), Does.Contain("KREQ1"))

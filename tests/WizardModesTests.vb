@@ -109,24 +109,24 @@ Public Class WizardModesTests
                        gcRWS.AllowPriceUom = "Y"            ' a price-per unit from here on
                        Pick(frm, "cboItems", "EGGS")
                        Pick(frm, "cboUoM2", "BOX")          ' (the line's unit follows it)
-                       AddItem(frm, "EGGS", "1", "3")
+                       AddItem(frm, "EGGS", "1", "2.99")
                        Press(frm, "btnNext")
                        Press(frm, "btnFinish")
                    End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
-        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.5000", "BOX 12.0000 @ 0.2500"}), String.Join(" | ", Messages))
+        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.50000000", "BOX 12.0000 @ 0.24916667"}), String.Join(" | ", Messages))
 
         Dim aShown() As Object = Nothing
         Run("Edit", "KREQ1", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
-                aShown = {9, 10}.SelectMany(Function(r) {4, 6, 8}.Select(Function(c) Sheet.Cells(r, c).Value)).ToArray
+                aShown = {9, 10}.SelectMany(Function(r) {4, 6, 8}.Select(Function(c) Sheet.Cells(r, c).Text)).ToArray
                 Press(frm, "btnNext")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
             End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
 
-        Assert.That(aShown, [Is].EqualTo({24, 1.5, 36, 1, 3, 3}))
+        Assert.That(aShown, [Is].EqualTo({"24", "£1.50", "£36.00", "1", "£2.99", "£2.99"}))
         Assert.That(Messages, Has.Some.Contains("KREQ1 has been updated"), String.Join(" | ", Messages))
-        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.5000", "BOX 12.0000 @ 0.2500"}))
+        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.50000000", "BOX 12.0000 @ 0.24916667"}))
     End Sub
 
     <Test>
