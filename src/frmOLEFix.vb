@@ -113,9 +113,8 @@ Public Class frmOLEFix
             MessageBox.Show("Error retrieving prototype:" & vbNewLine & mcPT.ErrorMessage, clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Else
             If clsGlobals.gcRWS.AllowAdvancedSearch = "Y" Then
-                If cboRefValue.SelectedIndex > 0 Then
-                    PopulateReferenceHeadings(mcPT.PrototypeNo, mcPT.DocumentLabel, CInt(cboRefValue.Text))
-                End If
+                cboCriteria.Items.Clear()
+                PopulateReferenceHeadings(mcPT.PrototypeNo, mcPT.DocumentLabel, cboCriteria.SelectedIndex + 1)
             End If
         End If
 
@@ -167,7 +166,7 @@ Public Class frmOLEFix
     End Sub
 
     Private Sub cboRefValue_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboRefValue.SelectedIndexChanged
-        If cboRefValue.SelectedIndex > 0 Then
+        If cboRefValue.SelectedIndex < 0 Then
             btnSearch.Enabled = False
         Else
             btnSearch.Enabled = True
@@ -361,9 +360,9 @@ Public Class frmOLEFix
             Exit Sub
         Else
             If chkUnPriced.Checked Then
-                ssControls.SetComboText(cboTemplates, ssReadKeyInHKCU(mstrMyRegistryKey, "UnPriced Template", "<Select Template>", False), False, False, False, False, "")
+                ssControls.SetComboValueFromColumn(cboTemplates, 0, ssReadKeyInHKCU(mstrMyRegistryKey, "UnPriced Template", "<Select Template>", False), False)
             Else
-                ssControls.SetComboText(cboTemplates, ssReadKeyInHKCU(mstrMyRegistryKey, "Priced Template", "<Select Template>", False), False, False, False, False, "")
+                ssControls.SetComboValueFromColumn(cboTemplates, 0, ssReadKeyInHKCU(mstrMyRegistryKey, "Priced Template", "<Select Template>", False), False)
             End If
         End If
 
@@ -597,6 +596,14 @@ Public Class frmOLEFix
                 cmd.Parameters.AddWithValue("@PO", strPO)
                 cmd.Parameters.AddWithValue("@RQ", strRQ)
                 cmd.ExecuteNonQuery()
+
+                ' The order is marked as having attachments, as modOLE marks a document it attaches to.
+                Dim cPD As New Pro.clsProactisDocument With {.ConnectString = clsGlobals.gdl.ConnectString, .Company = clsGlobals.gdl.CompanyCode, .DocumentNo = strPO}
+                If cPD.Retrieve(False, "") Then cPD.Objects = "Y"
+                If cPD.Objects <> "Y" OrElse Not cPD.Save() Then
+                    MessageBox.Show("Error marking " & strPO & " as having attachments: " & cPD.ErrorMessage, clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                End If
 
                 cmd = New SqlCommand("INSERT INTO DSDBA.PRW_FIXED (DOCUMENT_NO, PO_DOCUMENT_NO, FIXED_AT) VALUES (@RQ, @PO, @FixedAt)", cnn)
                 cmd.Parameters.AddWithValue("@RQ", strRQ)
