@@ -68,6 +68,10 @@ Partial Public Class frmWizard
         For rowIndex = mgcInfo To mgcComplete
             mblnFirstLoad(rowIndex) = True
         Next rowIndex
+        ' Set initial step number for wizard
+        ' - used to control microhelp, visibility
+        ' - and wizard journey
+        gintWizStep = mgcInfo
         SetMicroHelp()
         SetVisibility()
 
@@ -100,11 +104,6 @@ Partial Public Class frmWizard
             gblnFinished = False
 
             mintRow = 9
-
-            ' Set initial step number for wizard
-            ' - used to control microhelp, visibility
-            ' - and wizard journey
-            gintWizStep = mgcInfo
 
             ' No items loaded in doc so far
             gintItemCount = 0

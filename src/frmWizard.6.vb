@@ -22,8 +22,6 @@ Partial Public Class frmWizard
         'User wants out! If anything has been written to the Proactis sheet then save our progress
         'with the data on it, otherwise delete the sheet and close the workbook.
 
-        gintWizStep = mgcInfo
-
         ' All four checks must be False for the form to close without asking. Any single
         ' requisition sheet leads on to the confirmation.
         If IsPurchaseReqPresent() = False Then
@@ -78,6 +76,8 @@ Partial Public Class frmWizard
 
         End If
 
+        ' Reset only once the close goes ahead: No above keeps the wizard on its step.
+        gintWizStep = mgcInfo
         Me.Close()
 
     End Sub

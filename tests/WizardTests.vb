@@ -68,12 +68,16 @@ Public Class WizardTests
     <Test>
     Public Sub CancelAnsweredNoKeepsTheWizardAndYesDiscardsTheSheet()
         Dim blnOpenAfterNo As Boolean
+        Dim strPageAfterNext As String = Nothing
         Dim blnDone As Boolean = Run("New",
             Sub(frm)
                 ToItems(frm)
+                AddItem(frm, "FLOUR", "2")
                 Press(frm, "btnCancel")                     ' No
                 DialogAnswerer.Later(Sub()
                                          blnOpenAfterNo = frm.Visible
+                                         Press(frm, "btnNext")       ' carries on from the items page
+                                         strPageAfterNext = Page(frm) & " " & Sheet.Cells(9, 2).Text
                                          Press(frm, "btnCancel")     ' Yes
                                      End Sub, 1500)
             End Sub,
@@ -81,6 +85,7 @@ Public Class WizardTests
 
         Assert.That(Messages, Has.Count.EqualTo(2).And.All.StartsWith("Are you sure you want to cancel this requisition?"))
         Assert.That(blnOpenAfterNo, [Is].True)
+        Assert.That(strPageAfterNext, [Is].EqualTo("gbWizComplete FLOUR"))
         Assert.That(blnDone, [Is].False)
         Assert.That(IsPurchaseReqPresent(), [Is].False)
     End Sub
