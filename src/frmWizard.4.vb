@@ -291,6 +291,8 @@ Partial Public Class frmWizard
                             'MARK THE COMMENT AS COMPLETE AND GO STRAIGHT THE ITEMS.
                             .gbWizItems.Top = 12
                             gintWizStep = mgcItems
+                            ' The supplier step, which fills the item list for New, is skipped here.
+                            SetUpItems()
 
                         End If
 

@@ -29,14 +29,14 @@ Public Module modProactisHelpers
 #Region "Requisitions"
 
     ''' <summary>
-    ''' Adds the requisition on the active sheet to P-2/P-Ex (or, when L1 = "Edit", rewrites
-    ''' document L2), writes the number to L2, tells the user, then offers the requisition's Word
-    ''' documents for attaching.
+    ''' Adds the requisition on the active sheet to P-2/P-Ex (or, when L2 holds a document number
+    ''' from Edit or an earlier add, rewrites that document), writes the number to L2, tells the
+    ''' user, then offers the requisition's Word documents for attaching.
     ''' </summary>
     Public Sub AddRequisitionToProactis()
 
         Dim ws As Excel.Worksheet = CType(Globals.ThisAddIn.Application.ActiveSheet, Excel.Worksheet)
-        Dim blnEdit As Boolean = (CellText(ws, 1, 12) = "Edit" AndAlso CellText(ws, 2, 12) <> "")
+        Dim blnEdit As Boolean = (CellText(ws, 2, 12) <> "")
         Dim cDoc As New clsDocument(Nothing, "")
         cDoc.DatabaseLogon = gdl
         cDoc.Company = gdl.CompanyCode

@@ -114,6 +114,7 @@ Public Class WizardModesTests
         Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(24))
     End Sub
 
+    ''' <summary>Also a second wizard in the session: it starts on Info, and its items are listed without ticking.</summary>
     <Test>
     Public Sub AddItemAmendsTheOpenRequisitionAndSavesItInPlace()
         Assert.That(Run("New",
@@ -122,27 +123,30 @@ Public Class WizardModesTests
                 AddItem(frm, "FLOUR", "2")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
-            End Sub, DialogAnswerer.Press(DialogResult.No)), [Is].True, String.Join(" | ", Messages))
+            End Sub, DialogAnswerer.Press(DialogResult.Yes)), [Is].True, String.Join(" | ", Messages))
         Dim strFile As String = Globals.ThisAddIn.Application.ActiveWorkbook.FullName
         File.Delete(strFile)
 
-        Dim strPage As String = Nothing
+        Dim strPages As String = Nothing
         Dim blnDone As Boolean = Run("AddItem",
             Sub(frm)
+                strPages = Page(frm)
                 Press(frm, "btnNext")
-                strPage = Page(frm)
-                Tick(frm, "chkGenOnly", True)
-                Tick(frm, "chkGenOnly", False)
+                strPages &= " " & Page(frm)
+                Assert.That(Ctl(Of ComboBox)(frm, "cboItems").Items.Count, [Is].GreaterThan(1), "items listed without ticking")
                 AddItem(frm, "EGGS", "12")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
-            End Sub, DialogAnswerer.Press(DialogResult.No))
+            End Sub, DialogAnswerer.Press(DialogResult.Yes))
 
         Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
-        Assert.That(strPage, [Is].EqualTo("gbWizItems"))
+        Assert.That(strPages, [Is].EqualTo("gbWizInfo gbWizItems"))
         Assert.That(Globals.ThisAddIn.Application.ActiveWorkbook.FullName, [Is].EqualTo(strFile))
         Assert.That(File.Exists(strFile), [Is].True)
         Assert.That({Sheet.Cells(9, 2).Text, Sheet.Cells(10, 1).Text, Sheet.Cells(10, 2).Text, Sheet.Cells(4, 11).Value}, [Is].EqualTo({"FLOUR", "2", "EGGS", 39}))
+        Assert.That(Messages, Has.Some.Contains("KREQ1 has been updated"), String.Join(" | ", Messages))
+        Assert.That(Doc("SELECT COUNT(*) FROM DSDBA.DOCUMENTS"), [Is].EqualTo(1))
+        Assert.That(Doc("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1'"), [Is].EqualTo(2))
     End Sub
 
 #End Region
