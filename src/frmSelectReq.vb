@@ -381,7 +381,7 @@ Public Class frmSelectReq
         ' Item indexes match the row indexes because the list was cleared before the query.
         lvwDocuments.Items.Add(myRow(0))
         lvwDocuments.Items(mintItem).SubItems.Add(Format(myRow(1), "dd/MM/yyyy"))
-        lvwDocuments.Items(mintItem).SubItems.Add(myRow(2))
+        lvwDocuments.Items(mintItem).SubItems.Add(myRow(2).ToString)
 
       Next
 

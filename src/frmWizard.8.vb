@@ -333,6 +333,8 @@ GetExtCommentsNew:
             intLineNo += 1
         Next
 
+        ' A copy's value (0 above) is the total of its lines; Edit keeps the document's value.
+        If mstrFormMode <> "Edit" Then objWksheet.Cells(4, 11) = dblReqValue
         LoadDocument = True
 
         objWksheet = Nothing

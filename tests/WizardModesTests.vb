@@ -39,6 +39,8 @@ Public Class WizardModesTests
         AddDocument("KREQ3", "Bob Jones", "7", "ZEN001", Date.Today)
         AddDocument("KREQ4", "Anne Smith", "7", "ACM001", Date.Today)
         AddDocument("KREQ5", "Anne Smith", "7", "ZEN001", Date.Today.AddMonths(-3))
+        AddDocument("KUNP6", "Anne Smith", "7", "ZEN001", Date.Today)
+        Scalar("UPDATE DSDBA.DOCUMENTS SET ACCOUNT_TITLE = NULL WHERE DOCUMENT_NO = 'KUNP6'")   ' as unpriced and transfer documents are stored
         Dim astrFound() As String = Nothing
         Dim astrLines() As String = Nothing
 
@@ -53,7 +55,7 @@ Public Class WizardModesTests
                         frm.Controls.Find("txtDatesFrom", True)(0).Text = Format(Date.Today.AddDays(-7), "dd/MM/yyyy")
                         CType(frm.Controls.Find("btnSearch", True)(0), Button).PerformClick()
                         Dim lvw = CType(frm.Controls.Find("lvwDocuments", True)(0), ListView)
-                        astrFound = lvw.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray
+                        astrFound = lvw.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems.Count).ToArray   ' number, date, supplier
                         If astrFound.Length > 0 Then lvw.Items(0).Selected = True
                         astrLines = CType(frm.Controls.Find("lvwDocItems", True)(0), ListView).Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & CDbl(i.SubItems(1).Text) & " " & i.SubItems(2).Text).ToArray
                         CType(frm.Controls.Find("btnOK", True)(0), Button).PerformClick()
@@ -62,7 +64,7 @@ Public Class WizardModesTests
             End Function)
             Assert.That(ShowSelectReq("Edit"), [Is].EqualTo("KREQ100"), String.Join("|", dlg.Messages))
         End Using
-        Assert.That(astrFound, [Is].EqualTo({"KREQ100"}))
+        Assert.That(astrFound, [Is].EqualTo({"KREQ100 3", "KUNP6 3"}))
         Assert.That(astrLines, [Is].EqualTo({"EGGS 3 Each", "FLOUR 2 Box of 12"}))
     End Sub
 
@@ -99,8 +101,11 @@ Public Class WizardModesTests
     <Test>
     Public Sub CopyMakesANewDocumentWithTheLines()
         AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3, "FLOUR", 24, "BOX", 18)
+        Dim dblShown, dblLines As Double
         Dim blnDone As Boolean = Run("Copy", "KREQ100", {"Copied", Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
+                dblShown = Sheet.Cells(4, 11).Value
+                dblLines = Sheet.Cells(9, 8).Value + Sheet.Cells(10, 8).Value
                 Press(frm, "btnNext")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
@@ -110,6 +115,8 @@ Public Class WizardModesTests
         Dim strNew As String = CStr(Doc("SELECT MAX(DOCUMENT_NO) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO <> 'KREQ100'"))
         Assert.That(Messages, Has.Some.Contains(strNew & " has been added"), String.Join(" | ", Messages))
         Assert.That(Doc("SELECT EXT_COMMENTS FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @p0", strNew), [Is].EqualTo("Copied"))
+        Assert.That(dblShown, [Is].EqualTo(dblLines).And.GreaterThan(0))
+        Assert.That(Doc("SELECT HOME_NET_VALUE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @p0", strNew), [Is].EqualTo(dblShown))
         Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = @p0 AND ITEM_ID = 'EGGS' AND UOM_CODE = 'BOX'", strNew), [Is].EqualTo(24))
         Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(24))
     End Sub
