@@ -602,7 +602,7 @@ NotTestMode:
 
     ''' <summary>
     ''' Mails the saved requisition workbook to the purchasing department (gcRWS.PurchEmail), sent
-    ''' as the user's "Send from" address, then closes it.
+    ''' as the user's "Send from" address; it stays open for the ribbon's Save.
     ''' </summary>
     Public Sub RouteToBuyer()
 
@@ -613,7 +613,6 @@ NotTestMode:
         If gcRWUO.MyEmailAddress <> "" Then xlApp.UserName = gcRWUO.MyEmailAddress
         Try
             xlApp.ActiveWorkbook.SendMail(gcRWS.PurchEmail, "Requisition for pricing: " & xlApp.ActiveWorkbook.Name)
-            xlApp.ActiveWorkbook.Close(False)
         Catch ex As Exception
             MessageBox.Show("Cannot email the requisition to " & gcRWS.PurchEmail & ":" & vbCrLf & ex.Message,
                             gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)

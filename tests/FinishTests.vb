@@ -65,7 +65,7 @@ Public Class FinishTests
     End Sub
 
     <Test>
-    Public Sub RouteToBuyerMailsTheWorkbookToPurchasing()
+    Public Sub RouteToBuyerMailsTheWorkbookAndSaveStillSavesIt()
         Dim strOutbox As String = Path.Combine(Path.GetTempPath, "outbox-" & Guid.NewGuid.ToString("N"))
         Environment.SetEnvironmentVariable("EXCEL_OUTBOX", strOutbox)
         gcRWS.PurchEmail = "buyers@example.com"
@@ -79,7 +79,10 @@ Public Class FinishTests
         Assert.That(blnDone, [Is].True)
         Dim strMail As String = File.ReadAllText(Directory.GetFiles(strOutbox, "*.eml").Single)
         Assert.That(strMail, Does.Contain("From: anne@example.com").And.Contain("To: buyers@example.com").And.Contain("filename=""Requisition Number "))
-        Assert.That(Globals.ThisAddIn.Application.Workbooks.Count, [Is].EqualTo(0))
+        Dim strFile As String = Globals.ThisAddIn.Application.ActiveWorkbook.FullName
+        File.Delete(strFile)
+        Globals.Ribbons.ribMain.btnSave.PerformClick()
+        Assert.That(File.Exists(strFile), [Is].True)
     End Sub
 
     <Test>
