@@ -154,7 +154,7 @@ GetExtCommentsNew:
                     '*** Ensure delivery date is using correct format
                     strComments = Replace(strComments, ".", "/")
                 Loop
-                objWksheet.Cells(3, 11).Formula = "'" & Format$(strComments, "dd/MM/yyyy")
+                objWksheet.Cells(3, 11).Formula = "'" & Format$(CDate(strComments), "dd/MM/yyyy")
             Else
                 objWksheet.Cells(3, 11).Formula = "'" & Format$(DateAdd(DateInterval.Day, clsGlobals.gcRWS.DefLeadTime, Date.Today), "dd/MM/yyyy")
             End If

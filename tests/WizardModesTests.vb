@@ -73,7 +73,7 @@ Public Class WizardModesTests
 #Region "Edit and Copy"
 
     ''' <summary>Also the slips: K5 (user's ref) overwritten by reference 5, ValidItem's arguments, the line's unit read
-    ''' back from column 21 instead of 20 (eggs by the box here, though the item is bought by each).</summary>
+    ''' back from column 21 instead of 20 (eggs by the box here, though the item is bought by each), the typed delivery date.</summary>
     <Test>
     Public Sub EditChangesAQuantityInTheSameDocument()
         AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
@@ -95,6 +95,7 @@ Public Class WizardModesTests
         Assert.That(Messages, Has.Some.Contains("KREQ100 has been updated"), String.Join(" | ", Messages))
         Assert.That(Doc("SELECT COUNT(*) FROM DSDBA.DOCUMENTS"), [Is].EqualTo(1))
         Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(36))
+        Assert.That(Doc("SELECT DELIVERY_DATE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(Date.Today.AddDays(2)))
         Assert.That(gintMyReqNo, [Is].EqualTo(7))
     End Sub
 
