@@ -57,7 +57,8 @@ Partial Public Class frmWizard
 
             ssControls.SetComboValueFromColumn(Me.cboUoM1, 1, xlApp.Cells(mintRow, 20).Text, False)
 
-            Me.txtPrice.Text = xlApp.Cells(mintRow, 6).Text
+            ' The value, not the shown text: a finished sheet shows prices with the currency sign.
+            Me.txtPrice.Text = xlApp.Cells(mintRow, 6).Value
 
             If gcRWS.AllowPriceUom = "Y" Then
                 ssControls.SetComboValueFromColumn(Me.cboUoM2, 1, xlApp.Cells(mintRow, 21).Text, False)

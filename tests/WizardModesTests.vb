@@ -119,15 +119,24 @@ Public Class WizardModesTests
         Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.50000000", "BOX 12.0000 @ 0.24916667"}), String.Join(" | ", Messages))
 
         Dim aShown() As Object = Nothing
+        Dim strChanged As String = Nothing
+        gcRWS.AllowPriceUom = "N"                           ' the flour line's unit carries its price again
         Run("Edit", "KREQ1", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
                 aShown = {9, 10}.SelectMany(Function(r) {4, 6, 8}.Select(Function(c) Sheet.Cells(r, c).Text)).ToArray
                 Press(frm, "btnNext")
+                Tick(frm, "chkGenOnly", False)
+                Press(frm, "btnEditItem")                   ' the flour line, its price shown as £1.50
+                Pick(frm, "cboUoM1", "BOX")
+                strChanged = Ctl(Of TextBox)(frm, "txtQty").Text & " @ " & Ctl(Of TextBox)(frm, "txtPrice").Text
+                Pick(frm, "cboUoM1", "EA")
+                Press(frm, "btnEditItem")
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
-            End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+            End Sub, Type("1"), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
 
         Assert.That(aShown, [Is].EqualTo({"24", "£1.50", "£36.00", "1", "£2.99", "£2.99"}))
+        Assert.That(strChanged, [Is].EqualTo("2 @ 18"), String.Join(" | ", Messages))
         Assert.That(Messages, Has.Some.Contains("KREQ1 has been updated"), String.Join(" | ", Messages))
         Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.50000000", "BOX 12.0000 @ 0.24916667"}))
     End Sub
