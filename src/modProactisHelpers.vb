@@ -99,6 +99,7 @@ Public Module modProactisHelpers
         While CellText(ws, intRow, 1) <> ""
             Dim strPPUoM As String = CellText(ws, intRow, mcPPUoMCode)
             Dim dblPUConv As Double = PurchaseUnitConv(CellText(ws, intRow, mcItemID))
+            Dim dblUoMConv As Double = GetUoMConv(CellText(ws, intRow, mcUoMCode))
             Dim str2Account As String = CellText(ws, intRow, mc2Account)
             cDoc.DocumentItems.Add(New clsDocItem With {
                 .LineNo = intRow - gintHeaderRow,
@@ -106,8 +107,8 @@ Public Module modProactisHelpers
                 .Description = CellText(ws, intRow, mcDescription),
                 .UoMCode = CellText(ws, intRow, mcUoMCode),
                 .UoMName = CellText(ws, intRow, mcUoMDesc),
-                .Quantity = CellNumber(ws, intRow, mcQty) * GetUoMConv(CellText(ws, intRow, mcUoMCode)) / dblPUConv,
-                .Price = CellNumber(ws, intRow, mcPrice) * dblPUConv / GetUoMConv(If(strPPUoM = "", CellText(ws, intRow, mcUoMCode), strPPUoM)),
+                .Quantity = CellNumber(ws, intRow, mcQty) * dblUoMConv / dblPUConv,
+                .Price = CellNumber(ws, intRow, mcPrice) * dblPUConv / If(strPPUoM = "", dblUoMConv, GetUoMConv(strPPUoM)),
                 .PricePerUomCode = If(strPPUoM = "", "none", strPPUoM),
                 .DeliveryDate = CellDate(ws, intRow, mcDelyDate, cDoc.DeliveryDate),
                 .ExtComments = CellText(ws, intRow, mcExtComments),
@@ -186,6 +187,8 @@ Public Module modProactisHelpers
             Dim strUoM As String = clsTaltavelLookups.GetItemUoMInfo(gdl, strItem, "ST")(0)
             Dim dblPrice As Double = clsTaltavelLookups.GetItemAveragePrice(gdl, strItem)
             Dim dblQty As Double = CellNumber(ws, intRow, mcQty)
+            Dim dblUoMConv As Double = GetUoMConv(strUoM)
+            Dim dblPUConv As Double = PurchaseUnitConv(strItem)
             dblValue += dblQty * dblPrice
             cDoc.DocumentItems.Add(New clsDocItem With {
                 .LineNo = intRow - gintHeaderRow,
@@ -193,8 +196,8 @@ Public Module modProactisHelpers
                 .Description = CellText(ws, intRow, mcDescription),
                 .UoMCode = strUoM,
                 .UoMName = CellText(ws, intRow, mcUoMDesc),
-                .Quantity = dblQty * GetUoMConv(strUoM) / PurchaseUnitConv(strItem),
-                .Price = dblPrice * PurchaseUnitConv(strItem) / GetUoMConv(strUoM),
+                .Quantity = dblQty * dblUoMConv / dblPUConv,
+                .Price = dblPrice * dblPUConv / dblUoMConv,
                 .DeliveryDate = cDoc.DeliveryDate,
                 .ItemNominal = CellText(ws, intRow, mcNominal),
                 .ItemAccount = CellText(ws, intRow, mcAccount),
