@@ -141,8 +141,8 @@ Public Class frmOLEFix
 
     Private Sub cboCriteria_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboCriteria.SelectedIndexChanged
 
-        ' Clearing the criterion also clears both value inputs.
-        If cboCriteria.SelectedIndex <= 0 Then
+        ' No selection (a template change clears the list) also clears both value inputs.
+        If cboCriteria.SelectedIndex < 0 Then
             cboRefValue.SelectedIndex = -1
             txtRefValue.Text = ""
             Exit Sub

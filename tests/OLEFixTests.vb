@@ -15,8 +15,8 @@ Public Class OLEFixTests
         Scalar("INSERT INTO DSDBA.TEXT_FIELDS (DOCUMENT_LABEL, FIELD_NAME, DISPLAY_TYPE, HEADING) VALUES ('RQ', 'REFERENCE_1', 'TX', 'Cost centre'), ('RQ', 'REFERENCE_2', 'LB', 'Area'), ('RQ', 'REFERENCE_3', 'TX', 'Note')")
         Scalar("INSERT INTO DSDBA.TEXT_FIELD_LOOKUPS (DOCUMENT_LABEL, FIELD_NAME, VALUE) VALUES ('RQ', 'REFERENCE_2', 'Bar'), ('RQ', 'REFERENCE_2', 'Kitchen')")
         For Each strPair In {"1", "2", "3"}
-            Scalar("INSERT INTO DSDBA.DOCUMENTS (DOCUMENT_NO, COMPANY, DOCUMENT_TYPE, STATUS, PROTOTYPE_NO, DOCUMENT_DATE, ACCOUNT_TITLE, REFERENCE_2, REFERENCE_3) VALUES (@p0, 'C1', 'RQ', 'AU', @p2, GETDATE(), 'Zenith Foods', @p3, @p4), (@p1, 'C1', 'PO', 'AU', @p2, GETDATE(), 'Zenith Foods', NULL, NULL)",
-                   "RQ" & strPair, "PO" & strPair, If(strPair = "3", 11, 10), If(strPair = "2", "Bar", "Kitchen"), If(strPair = "2", "plain", "urgent order"))
+            Scalar("INSERT INTO DSDBA.DOCUMENTS (DOCUMENT_NO, COMPANY, DOCUMENT_TYPE, STATUS, PROTOTYPE_NO, DOCUMENT_DATE, ACCOUNT_TITLE, REFERENCE_2, REFERENCE_3, REFERENCE_1) VALUES (@p0, 'C1', 'RQ', 'AU', @p2, GETDATE(), 'Zenith Foods', @p3, @p4, @p5), (@p1, 'C1', 'PO', 'AU', @p2, GETDATE(), 'Zenith Foods', NULL, NULL, NULL)",
+                   "RQ" & strPair, "PO" & strPair, If(strPair = "3", 11, 10), If(strPair = "2", "Bar", "Kitchen"), If(strPair = "2", "plain", "urgent order"), If(strPair = "1", "CC1", "CC2"))
             Scalar("INSERT INTO DSDBA.DOCUMENT_XREF (MATCH_NO, DOCUMENT_NO, DOCUMENT_TYPE) VALUES (@p0, @p1, 'RQ'), (@p0, @p2, 'PO')", CInt(strPair), "RQ" & strPair, "PO" & strPair)
             Scalar("INSERT INTO DSDBA.DOCUMENT_OBJECTS (DOCUMENT_NO, DESCRIPTION, CLASS_NAME, OLE_OBJECT) VALUES (@p0, 'Spec', 'Word.Document', @p1), (@p2, 'Spec', 'Word.Document', @p3), (@p2, 'Old note', 'Word.Document', @p3)",
                    "RQ" & strPair, New Byte() {1, 2, CByte(strPair)}, "PO" & strPair, New Byte() {9})
@@ -52,7 +52,7 @@ Public Class OLEFixTests
         frmFix.btnSearch.PerformClick()
         Assert.That(Listed(frmFix), [Is].EquivalentTo({"RQ1/PO1", "RQ2/PO2", "RQ3/PO3"}))
 
-        ' Template Kitchen, heading Area with list value Kitchen, then heading Note with typed text.
+        ' Template Kitchen, heading Area with list value Kitchen, then the first heading and Note with typed text.
         frmFix.chkAllReqs.Checked = False
         frmFix.cboTemplates.SelectedIndex = frmFix.cboTemplates.FindStringExact("Kitchen")
         Assert.That(frmFix.cboCriteria.Items, [Is].EqualTo({"Cost centre", "Area", "Note"}))
@@ -60,6 +60,11 @@ Public Class OLEFixTests
         frmFix.cboRefValue.SelectedIndex = 1
         frmFix.btnSearch.PerformClick()
         Assert.That(Listed(frmFix), [Is].EqualTo({"RQ1/PO1"}))
+        frmFix.cboCriteria.SelectedIndex = 0
+        Assert.That({frmFix.lblRefValue.Text, frmFix.txtRefValue.Visible, frmFix.cboRefValue.Visible}, [Is].EqualTo({"Cost centre", True, False}))
+        frmFix.txtRefValue.Text = "CC2"
+        frmFix.btnSearch.PerformClick()
+        Assert.That(Listed(frmFix), [Is].EqualTo({"RQ2/PO2"}))
         frmFix.cboCriteria.SelectedIndex = 2
         frmFix.txtRefValue.Text = "urgent"
         frmFix.btnSearch.PerformClick()
