@@ -276,9 +276,9 @@ Partial Public Class frmWizard
         ctl1.DataSource = ds.Tables(0)
         ctl1.ValueMember = "CODE"
         ctl1.DisplayMember = "DESCRIPTION"
-        ' Both combos are bound to one table through the form's BindingContext, so their selected
-        ' positions move together.
-        ctl2.DataSource = ds.Tables(0)
+        ' The second combo is bound to its own copy of the rows, so each keeps its own selection
+        ' (one table would give both one position through the form's BindingContext).
+        ctl2.DataSource = ds.Tables(0).Copy()
         ctl2.ValueMember = "CODE"
         ctl2.DisplayMember = "DESCRIPTION"
         ds = Nothing

@@ -99,7 +99,7 @@ Public Class WizardModesTests
         Assert.That(gintMyReqNo, [Is].EqualTo(7))
     End Sub
 
-    ''' <summary>Flour (bought by the box of 12) on a line of eaches, and eggs (bought singly) on a line priced per box.</summary>
+    ''' <summary>Flour (bought by the box of 12) on a line of eaches, and eggs (bought singly) on a line of eaches priced per box.</summary>
     <Test>
     Public Sub EditShowsAFinishedRequisitionAsEnteredAndFinishSavesItUnchanged()
         Dim fnStored As Func(Of String()) = Function() {"FLOUR", "EGGS"}.Select(Function(strItem) CStr(Doc("SELECT UOM_CODE + ' ' + CAST(QUANTITY AS VARCHAR)" &
@@ -111,15 +111,15 @@ Public Class WizardModesTests
                        AddItem(frm, "FLOUR", "24", "1.5")
                        gcRWS.AllowPriceUom = "Y"            ' a price-per unit from here on
                        Pick(frm, "cboItems", "EGGS")
-                       Pick(frm, "cboUoM2", "BOX")          ' (the line's unit follows it)
-                       AddItem(frm, "EGGS", "1", "2.99")
+                       Pick(frm, "cboUoM2", "BOX")          ' (the line's unit stays Each)
+                       AddItem(frm, "EGGS", "24", "2.99")
                        Press(frm, "btnNext")
                        Press(frm, "btnFinish")
                    End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
-        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.50000000", "BOX 12.0000 @ 0.24916667"}), String.Join(" | ", Messages))
+        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.50000000", "EA 24.0000 @ 0.24916667"}), String.Join(" | ", Messages))
 
         Dim aShown() As Object = Nothing
-        Dim strChanged As String = Nothing
+        Dim strChanged As String = Nothing, strPricedPer As String = Nothing
         gcRWS.AllowPriceUom = "N"                           ' the flour line's unit carries its price again
         Run("Edit", "KREQ1", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
@@ -131,14 +131,21 @@ Public Class WizardModesTests
                 strChanged = Ctl(Of TextBox)(frm, "txtQty").Text & " @ " & Ctl(Of TextBox)(frm, "txtPrice").Text
                 Pick(frm, "cboUoM1", "EA")
                 Press(frm, "btnEditItem")
+                gcRWS.AllowPriceUom = "Y"
+                Press(frm, "btnEditItem")                   ' the eggs line, each priced per box
+                strPricedPer = Ctl(Of TextBox)(frm, "txtQty").Text & " " & Ctl(Of ComboBox)(frm, "cboUoM1").SelectedValue & " @ " &
+                    Format(CDbl(Ctl(Of TextBox)(frm, "txtPrice").Text), "0.00") & " per " & Ctl(Of ComboBox)(frm, "cboUoM2").SelectedValue
+                Press(frm, "btnEditItem")
+                strPricedPer &= " = " & Sheet.Cells(10, 8).Text
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
-            End Sub, Type("1"), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+            End Sub, Type("1"), Type("2"), DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
 
-        Assert.That(aShown, [Is].EqualTo({"24", "£1.50", "£36.00", "1", "£2.99", "£2.99"}))
+        Assert.That(aShown, [Is].EqualTo({"24", "£1.50", "£36.00", "24", "£2.99", "£5.98"}))
         Assert.That(strChanged, [Is].EqualTo("2 @ 18"), String.Join(" | ", Messages))
+        Assert.That(strPricedPer, [Is].EqualTo("24 EA @ 2.99 per BOX = £5.98"))
         Assert.That(Messages, Has.Some.Contains("KREQ1 has been updated"), String.Join(" | ", Messages))
-        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.50000000", "BOX 12.0000 @ 0.24916667"}))
+        Assert.That(fnStored(), [Is].EqualTo({"EA 24.0000 @ 1.50000000", "EA 24.0000 @ 0.24916667"}))
     End Sub
 
     <Test>
