@@ -73,7 +73,7 @@ Public Class clsUserOptions
 			' Convert.ToInt16 throws on text that is not a number or is outside -32768 to 32767.
 			' Such a value ends the load at this point.
 			mintZoomPort = Convert.ToInt16(ssReadKeyInHKCU(gstrSystemKeys(7), "ZoomPort", "100", False))
-			mintZoomLand = Convert.ToInt16(ssReadKeyInHKCU(gstrSystemKeys(7), "ZoomLand", "15", False))
+			mintZoomLand = Convert.ToInt16(ssReadKeyInHKCU(gstrSystemKeys(7), "ZoomLand", "85", False))
 
 			mintConnectionTimeout = Convert.ToInt16(ssReadKeyInHKCU(gstrSystemKeys(0), "Timeout", "15", False))			'Needs to be read in minutes
 

@@ -309,7 +309,7 @@ Partial Class frmMaintainSettings
         Me.lblRefForUserRef.Name = "lblRefForUserRef"
         Me.lblRefForUserRef.Size = New System.Drawing.Size(180, 13)
         Me.lblRefForUserRef.TabIndex = 0
-        Me.lblRefForUserRef.Text = "Reference Field used for User''s Ref:"
+        Me.lblRefForUserRef.Text = "Reference Field used for User's Ref:"
         '
         'cboRefForDelyClass
         '

@@ -258,6 +258,7 @@ Partial Public Class frmMaintainSettings
         End If
 
         If ssControls.CheckValidNumberInTextBox(txtDefLeadTime, lblDefLeadTime.Text, clsGlobals.gdl.AppAndVersion(2), False, False, True) = False Then Return False
+        If ssControls.CheckValidNumberInTextBox(txtFdLimit, lblFdLimit.Text, clsGlobals.gdl.AppAndVersion(2), False, False, False) = False Then Return False
 
         ' Index 0 is a real choice here (field 1), so only -1 means no selection. The delivery
         ' class reference is optional and saves as "" when none is chosen.
@@ -385,9 +386,8 @@ Partial Public Class frmMaintainSettings
             mcRWS.DefaultAccount = ""
         End If
 
-        ' CInt rounds to a whole number, so "1234.60" is saved as 1235 and then shown as "1235.00"
-        ' on the next load.
-        mcRWS.FdLimit = CInt(txtFdLimit.Text)
+        ' ValidateSettings has checked the amount, so "1234.60" is saved and shown as it is.
+        mcRWS.FdLimit = CDec(txtFdLimit.Text)
         mcRWS.DeptFilter = txtDeptFilter.Text
 
         'Budgets

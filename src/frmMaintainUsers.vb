@@ -82,8 +82,8 @@ Public Class frmMaintainUsers
             mintEditRow = CShort(.CurrentRow.Index)
             txtUserName.Text = CStr(.Rows(mintEditRow).Cells(0).Value)
             SetComboValueFromColumn(cboUserGroup, 1, .Rows(mintEditRow).Cells(1).Value.ToString, False)
-            If .Rows(mintEditRow).Cells(2).Value IsNot Nothing AndAlso Len(.Rows(mintEditRow).Cells(2).Value.ToString) > 0 Then txtFullName.Text = CStr(.Rows(mintEditRow).Cells(2).Value)
-            If .Rows(mintEditRow).Cells(3).Value IsNot Nothing AndAlso Len(.Rows(mintEditRow).Cells(3).Value.ToString) > 0 Then txtEmailAddress.Text = CStr(.Rows(mintEditRow).Cells(3).Value)
+            If .Rows(mintEditRow).Cells(2).Value IsNot Nothing AndAlso Len(.Rows(mintEditRow).Cells(2).Value.ToString) > 0 Then txtFullName.Text = CStr(.Rows(mintEditRow).Cells(2).Value) Else txtFullName.Text = ""
+            If .Rows(mintEditRow).Cells(3).Value IsNot Nothing AndAlso Len(.Rows(mintEditRow).Cells(3).Value.ToString) > 0 Then txtEmailAddress.Text = CStr(.Rows(mintEditRow).Cells(3).Value) Else txtEmailAddress.Text = ""
         End With
 
         ' The button caption doubles as the mode flag. btnAdd_Click tests for the exact text
@@ -120,20 +120,26 @@ Public Class frmMaintainUsers
 
             '// Data validation stage
             For intLoop = 0 To CShort(.Rows.Count - 1)
+                ' A row ticked in Delete? is deleted, not written, so its blanks do not matter.
+                If .Rows(intLoop).Cells(6).Value = 1 Then Continue For
                 '// Username
                 If .Rows(intLoop).Cells(0).Value Is Nothing Then
-                    ' Only No stops the save; Yes carries on to the next check and then the save.
-                    If MessageBox.Show("Cannot save because you have left the first column blank on row " & intLoop - 1 & " !", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Sub
+                    ' A blank logon or group stops the save; rows are numbered from 1 as shown.
+                    MessageBox.Show("Cannot save because you have left the first column blank on row " & intLoop + 1 & " !", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
                 End If
                 If .Rows(intLoop).Cells(0).Value = "" Then
-                    If MessageBox.Show("Cannot save because you have left the first column blank on row " & intLoop - 1 & " !", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Sub
+                    MessageBox.Show("Cannot save because you have left the first column blank on row " & intLoop + 1 & " !", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
                 End If
                 '// Usergroup
                 If .Rows(intLoop).Cells(1).Value Is Nothing Then
-                    If MessageBox.Show("Cannot save because you have left the second column blank on row " & intLoop - 1 & " !", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Sub
+                    MessageBox.Show("Cannot save because you have left the second column blank on row " & intLoop + 1 & " !", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
                 End If
                 If .Rows(intLoop).Cells(1).Value = "" Then
-                    If MessageBox.Show("Cannot save because you have left the second column blank on row " & intLoop - 1 & " !", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Sub
+                    MessageBox.Show("Cannot save because you have left the second column blank on row " & intLoop + 1 & " !", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
                 End If
             Next intLoop
 

@@ -79,7 +79,7 @@ Public Class frmUserOptions
             ' Validate timeout
             '------------------------------
             If txtTimeout.Text = "" Then
-                ' Yes continues, so a blank timeout is saved as an empty string.
+                ' Yes continues, and a blank timeout keeps the one already set.
                 If MessageBox.Show("Please enter a timeout value!", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
                     txtTimeout.Focus()
                     e.Cancel = True
@@ -91,12 +91,12 @@ Public Class frmUserOptions
                     txtTimeout.Focus()
                     e.Cancel = True
                     Exit Sub
-                ElseIf Convert.ToInt64(txtTimeout.Text) < 5 Then
+                ElseIf CDbl(txtTimeout.Text) < 5 Then
                     MessageBox.Show("Your timeout value must be 5 or greater.", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     txtTimeout.Focus()
                     e.Cancel = True
                     Exit Sub
-                ElseIf Convert.ToInt64(txtTimeout.Text) > 300 Then
+                ElseIf CDbl(txtTimeout.Text) > 300 Then
                     MessageBox.Show("Your timeout value must be 300 or less.", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     txtTimeout.Focus()
                     e.Cancel = True
@@ -128,7 +128,7 @@ Public Class frmUserOptions
             '------------------------------
             gcRWUO.MyEmailAddress = strMail
             gcRWUO.MyRequisitionerName = txtMyRequisitionerName.Text
-            gcRWUO.ConnectionTimeout = txtTimeout.Text
+            If txtTimeout.Text <> "" Then gcRWUO.ConnectionTimeout = txtTimeout.Text
             gcRWUO.LastPersonalRequisitionRef = txtLastPersonalRequisitionRef.Text
             gcRWUO.ExistingUser = chkExistingUser.Checked
             gcRWUO.AutoConnect = chkAutoConnect.Checked

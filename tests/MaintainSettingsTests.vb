@@ -67,12 +67,12 @@ Public Class MaintainSettingsTests
         SetComboValueFromColumn(mfrm.cboLedger, 1, "P2", False)
         Assert.That(CType(mfrm.cboDefaultAccount.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CODE"))), [Is].EqualTo({"XXXX", "OTH001"}))
         mfrm.cboDefaultAccount.SelectedIndex = 1
-        mfrm.txtFdLimit.Text = "250"
+        mfrm.txtFdLimit.Text = "250.60"
         Assert.That(PressOK(), [Is].Empty)
         Assert.That(mfrm.IsDisposed, [Is].True)
 
         Assert.That(Scalar("SELECT TEMPLATE_NO_P2 || ITEM_INCLUDES || USE_TASKS || DEF_LEAD_TIME || REF_FOR_REQUISITIONER || REF_FOR_USER_REF || PURCH_EMAIL || LEDGER || DEFAULT_ACCOUNT || FD_LIMIT FROM DSDBA.PRW_SETTINGS WHERE COMPANY = 'C1'"),
-                    [Is].EqualTo("103SY534buyers@example.comP2OTH001250.00"))
+                    [Is].EqualTo("103SY534buyers@example.comP2OTH001250.60"))
         Assert.That(gcRWS.Ledger, [Is].EqualTo("P2"))
 
         OpenDialog()
@@ -82,7 +82,7 @@ Public Class MaintainSettingsTests
         Assert.That(mfrm.txtPurchEmail.Text, [Is].EqualTo("buyers@example.com"))
         Assert.That(mfrm.cboLedger.SelectedValue, [Is].EqualTo("P2"))
         Assert.That(mfrm.cboDefaultAccount.SelectedValue, [Is].EqualTo("OTH001"))
-        Assert.That(mfrm.txtFdLimit.Text, [Is].EqualTo("250.00"))
+        Assert.That(mfrm.txtFdLimit.Text, [Is].EqualTo("250.60"))
     End Sub
 
     <Test>
@@ -95,6 +95,10 @@ Public Class MaintainSettingsTests
         mfrm.txtDefLeadTime.Text = "x"
         Assert.That(PressOK(), [Is].EqualTo({"Default delivery lead time (days) must be a valid whole number."}))
         mfrm.txtDefLeadTime.Text = "0"
+
+        mfrm.txtFdLimit.Text = ""
+        Assert.That(PressOK(), [Is].EqualTo({"Limit above which FD needs to approve requisition must be a valid number."}))
+        mfrm.txtFdLimit.Text = "0.00"
 
         mfrm.txtPurchEmail.Text = "buyers@"
         Assert.That(PressOK(), [Is].EqualTo({"The email address entered is invalid."}))

@@ -41,6 +41,19 @@ Public Class MaintainUsersTests
         End Using
     End Function
 
+    Private Sub DoubleClickLogon(strUserName As String)
+        mfrm.dgvUsers.CurrentCell = RowOf(strUserName).Cells(0)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm.dgvUsers, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Presses Save, answering the message boxes with Yes and then OK; returns their texts.</summary>
+    Private Function SaveAll() As List(Of String)
+        Using dlg As New DialogAnswerer(DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
+            CType(mfrm.Controls.Find("btnAction", True)(0), Button).PerformClick()
+            Return dlg.Messages
+        End Using
+    End Function
+
     <Test>
     Public Sub SaveAddsUpdatesClearsAndDeletesUsers()
         Assert.That(mfrm.dgvUsers.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)), [Is].EqualTo({"ADMIN", "BOB", "CAROL"}))
@@ -51,8 +64,7 @@ Public Class MaintainUsersTests
         Assert.That(CStr(RowOf("DAVE").Cells(2).Value), [Is].EqualTo("Dave Dane"))
 
         ' Update: double-click BOB's logon, change name, group and e-mail
-        mfrm.dgvUsers.CurrentCell = RowOf("BOB").Cells(0)
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mfrm.dgvUsers, {EventArgs.Empty})
+        DoubleClickLogon("BOB")
         Assert.That(mfrm.btnAdd.Text, [Is].EqualTo("Update"))
         Assert.That(mfrm.txtUserName.Text, [Is].EqualTo("BOB"))
         AddUser("BOB", "DSDBA", "Robert Brown", "rob@example.org")
@@ -62,14 +74,34 @@ Public Class MaintainUsersTests
         ' Save with BOB's Clear? and CAROL's Delete? ticked (the boxes hold "1" when ticked)
         RowOf("BOB").Cells(5).Value = "1"
         RowOf("CAROL").Cells(6).Value = "1"
-        Using dlg As New DialogAnswerer(DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
-            CType(mfrm.Controls.Find("btnAction", True)(0), Button).PerformClick()
-            Assert.That(dlg.Messages(0), [Is].EqualTo("You have marked 1 users for deletion. Are you sure?"))
-            Assert.That(dlg.Messages(1), Does.Contain("Users saved to system: 3").And.Contain("Users deleted: 1"))
-        End Using
+        Dim lstMessages As List(Of String) = SaveAll()
+        Assert.That(lstMessages(0), [Is].EqualTo("You have marked 1 users for deletion. Are you sure?"))
+        Assert.That(lstMessages(1), Does.Contain("Users saved to system: 3").And.Contain("Users deleted: 1"))
         Assert.That(Scalar("SELECT LOGGED_ON_AT FROM DSDBA.PRW_USERS WHERE USERNAME = 'BOB'"), [Is].EqualTo("NONE"))
         Assert.That(CInt(Scalar("SELECT COUNT(*) FROM DSDBA.PRW_USERS WHERE USERNAME = 'CAROL'")), [Is].EqualTo(0))
         Assert.That(mfrm.dgvUsers.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)), [Is].EqualTo({"ADMIN", "BOB", "DAVE"}))
+    End Sub
+
+    <Test>
+    Public Sub ABlankGroupStopsTheSaveUnlessItsRowIsDeleted()
+        Scalar("INSERT INTO DSDBA.PRW_USERS (USERNAME, USERGROUP, FULL_NAME, LOGGED_ON_AT) VALUES ('DAN', '', 'Dan Dee', 'NONE')")
+        mfrm.Dispose()
+        ShowMaintainUsers()
+        mfrm = Application.OpenForms.OfType(Of frmMaintainUsers).Single
+
+        ' A user without an e-mail, double-clicked after one with, shows none
+        DoubleClickLogon("BOB")
+        DoubleClickLogon("DAN")
+        Assert.That({mfrm.txtFullName.Text, mfrm.txtEmailAddress.Text}, [Is].EqualTo({"Dan Dee", ""}))
+        mfrm.btnCancelAdd.PerformClick()
+
+        RowOf("BOB").Cells(5).Value = "1"
+        Assert.That(SaveAll(), [Is].EqualTo({"Cannot save because you have left the second column blank on row 4 !"}))
+        Assert.That(Scalar("SELECT LOGGED_ON_AT FROM DSDBA.PRW_USERS WHERE USERNAME = 'BOB'"), [Is].EqualTo("PC9"))
+
+        RowOf("DAN").Cells(6).Value = "1"
+        Assert.That(SaveAll()(1), Does.Contain("Users saved to system: 3").And.Contain("Users deleted: 1"))
+        Assert.That(Scalar("SELECT STRING_AGG(USERNAME, ',' ORDER BY USERNAME) || ' ' || MAX(CASE WHEN USERNAME = 'BOB' THEN LOGGED_ON_AT END) FROM DSDBA.PRW_USERS"), [Is].EqualTo("ADMIN,BOB,CAROL NONE"))
     End Sub
 
     <Test>

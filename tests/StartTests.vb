@@ -169,4 +169,38 @@ Public Class StartTests
         Assert.That(ssReadKeyInHKCU(gstrSystemKeys(7), "My Email", "unset", False), [Is].EqualTo("unset"))
     End Sub
 
+    <Test>
+    Public Sub OptionsRefuseATimeoutOutOfRangeAndKeepTheTimeoutLeftBlank()
+        Scalar("INSERT INTO DSDBA.LOCATIONS (LOCATION, DESCRIPTION) VALUES ('MAIN', 'Main stores')")
+        Scalar("INSERT INTO DSDBA.SUBLOCATIONS (LOCATION, SUBLOCATION, DESCRIPTION) VALUES ('MAIN', 'DRY', 'Dry goods')")
+        StartAddIn("ANNE", False)
+        gcRWUO.MyLocation = "MAIN"
+        gcRWUO.MySubLocation = "DRY"
+        Assert.That(ConnectToDatabase(Server, Database, "ANNE", "req-pw", False, False), [Is].True)
+        Dim frmOptions As Form = Nothing
+        Dim fnPressOK = Sub(strTimeout As String)
+                            frmOptions.Controls.Find("txtTimeout", True)(0).Text = strTimeout
+                            CType(frmOptions.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                        End Sub
+        Using dlg As New DialogAnswerer(
+            Function(frm As Form)
+                frmOptions = frm
+                frm.Controls.Find("txtMyEmail", True)(0).Text = "anne@example.com"
+                frm.Controls.Find("txtMyRequisitionerName", True)(0).Text = "Anne Smith"
+                frm.BeginInvoke(Sub() fnPressOK("1e3"))
+                Return True
+            End Function,
+            Function(frm As Form)
+                frm.DialogResult = DialogResult.OK
+                DialogAnswerer.Later(Sub() fnPressOK(""))
+                Return True
+            End Function,
+            DialogAnswerer.Press(DialogResult.Yes))
+            ShowOptionsForm()
+            Assert.That(dlg.Messages, [Is].EqualTo({"Your timeout value must be 300 or less.", "Please enter a timeout value!"}))
+        End Using
+        Assert.That(ssReadKeyInHKCU(gstrSystemKeys(0), "Timeout", "unset", False), [Is].EqualTo("15"))
+        Assert.That(ssReadKeyInHKCU(gstrSystemKeys(7), "My Email", "unset", False), [Is].EqualTo("anne@example.com"))
+    End Sub
+
 End Class
