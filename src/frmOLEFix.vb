@@ -48,9 +48,9 @@ Public Class frmOLEFix
         chkUnPriced.Checked = CBool(ssReadKeyInHKCU(mstrMyRegistryKey, "UnPriced", "False", False))
 
         ' Dates are stored as text and later reparsed with IsDate and CDate under the current
-        ' culture.
-        txtDateFrom.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date From", Format(ssFirstOfThisMonth(Date.Today), "dd/MM/yyyy"), False)
-        txtDateTo.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date To", Format(Date.Today, "dd/MM/yyyy"), False)
+        ' culture, so the defaults are written in its short date form.
+        txtDateFrom.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date From", Format(ssFirstOfThisMonth(Date.Today), "d"), False)
+        txtDateTo.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date To", Format(Date.Today, "d"), False)
 
         strPath = ssFolderAppDataMelviza("Requisitions")
         mstrTempFileName = strPath & "TempWordFile.docx"
@@ -217,6 +217,14 @@ Public Class frmOLEFix
             ssWriteKeyInHKCU(mstrMyRegistryKey, "Priced Template", CStr(cboTemplates.SelectedValue))
         End If
 
+        ' A search by template needs one chosen, for example after All requisitions is ticked and
+        ' unticked.
+        If Not chkAllReqs.Checked AndAlso mcPT Is Nothing Then
+            MessageBox.Show("You must select a requisition type!", clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            cboTemplates.Focus()
+            Exit Sub
+        End If
+
         If Not IsDate(txtDateFrom.Text) Then
             MessageBox.Show("The FROM date is invalid.", clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             txtDateFrom.Focus()
@@ -328,7 +336,7 @@ Public Class frmOLEFix
             lblFix.Visible = True
 
         Catch ex As Exception
-
+            MessageBox.Show("Error searching:" & vbNewLine & ex.Message, clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         cnnSearch.Close()
@@ -406,6 +414,7 @@ Public Class frmOLEFix
 
         dtadpSearch = Nothing
         dtsSearch = Nothing
+        cnn.Close()
 
     End Sub
 
@@ -544,6 +553,7 @@ Public Class frmOLEFix
         dtsSearch = Nothing
         dtadpSearch2 = Nothing
         dtsSearch2 = Nothing
+        cnn.Close()
 
     End Sub
 

@@ -79,9 +79,11 @@ Public Class frmOLEList
 
     End Sub
 
-    Private Sub lstWordfiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstWordfiles.SelectedIndexChanged
+    Private Sub lstWordfiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstWordfiles.SelectedIndexChanged, lstWordfiles.ItemCheck
         Me.DisableOKButton()
         Dim ItemCount As Short = GetCheckedListBoxCount(Me.lstWordfiles)
+        ' A tick (by mouse or keyboard) is counted before the list applies it.
+        If TypeOf e Is ItemCheckEventArgs Then ItemCount += If(CType(e, ItemCheckEventArgs).NewValue = CheckState.Checked, 1, -1)
         If ItemCount > 0 Then
             Me.EnableOKButton()
         End If
@@ -92,8 +94,8 @@ Public Class frmOLEList
 
         Dim di As New DirectoryInfo(mstrPath)
 
-        'Get files in Requisitions starting with Ref
-        Dim mstrName As String = "Ref " & Me.mintRefNo.ToString & "*.docx"
+        'Get files in Requisitions starting with Ref and this number: "Ref 1 *" leaves out "Ref 12 ..."
+        Dim mstrName As String = "Ref " & Me.mintRefNo.ToString & " *.docx"
 
 
         With Me.lstWordfiles

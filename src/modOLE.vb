@@ -134,11 +134,13 @@ Module modOLE
                     objPDi.Company = gdl.CompanyCode
                     objPDi.DocumentNo = strDocumentNo
                     objPDi.LineNo = intLIneNo
-                    ' If the item cannot be retrieved or saved, a message is shown but the
-                    ' attachment below is still saved.
+                    ' If the item cannot be retrieved, a message is shown and this file is not
+                    ' attached, as there is no item to tie it to. If the item cannot be saved, a
+                    ' message is shown but the attachment below is still saved.
                     If Not objPDi.Retrieve(False, 0, "", 0, True) Then
                         MessageBox.Show("Error getting document item:" & vbCrLf & objPDi.ErrorMessage,
                                             gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        Continue For
                     Else
                         objPDi.Objects = "Y"
                         If Not objPDi.Save("") Then

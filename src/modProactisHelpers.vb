@@ -136,7 +136,7 @@ Public Module modProactisHelpers
 
         Dim strFolder As String = FenbeNix.Net.ssOpSysServices.ssFolderAppDataMelviza("Requisitions")
         If Not Directory.Exists(strFolder) OrElse
-           Directory.GetFiles(strFolder, "Ref " & gintMyReqNo.ToString & "*.docx").Length = 0 Then Exit Sub
+           Directory.GetFiles(strFolder, "Ref " & gintMyReqNo.ToString & " *.docx").Length = 0 Then Exit Sub
 
         Dim astrChosen() As String = ShowOLEList(strDocumentNo, gintMyReqNo.ToString)
         If astrChosen Is Nothing Then Exit Sub

@@ -31,15 +31,14 @@ Public Class FinishTests
         Press(frm, "btnNext")
     End Sub
 
-    ''' <summary>Ticks one file in the OLE list, sets its Delete box and presses Select.</summary>
+    ''' <summary>Ticks one file in the OLE list, sets its Delete box and presses Select (Cancel if Select stays disabled).</summary>
     Private Shared Function TickOne(strName As String, blnDelete As Boolean) As Func(Of Form, Boolean)
         Return Function(frm As Form)
                    Dim lst = CType(frm.Controls.Find("lstWordfiles", True)(0), CheckedListBox)
-                   Dim intIndex As Integer = lst.Items.IndexOf(strName)
-                   lst.SetItemChecked(intIndex, True)
-                   lst.SetSelected(intIndex, True)
+                   lst.SetItemChecked(lst.Items.IndexOf(strName), True)   ' as the space bar does: no selection change
                    CType(frm.Controls.Find("chkDelete", True)(0), CheckBox).Checked = blnDelete
-                   CType(frm.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                   Dim btnOK As Button = CType(frm.Controls.Find("btnOK", True)(0), Button)
+                   If btnOK.Enabled Then btnOK.PerformClick() Else frm.DialogResult = DialogResult.Cancel
                    Return True
                End Function
     End Function
@@ -118,12 +117,16 @@ Public Class FinishTests
                " VALUES ('C1', 'RQ71', 'FLOUR', 0, 1, 'Flour', 1, 'EA'), ('C1', 'RQ71', 'SUGAR', 0, 2, 'Sugar', 1, 'EA')")
         CreateWordDocument(True, mcRef, 0)
         CreateWordDocument(False, mcRef, 2)
+        CreateWordDocument(False, mcRef, 3)
 
         Using dlg As New DialogAnswerer()
             AttachOLEDocument("RQ71", {mstrHeaderDoc}, 0)
             AttachOLEDocument("RQ71", {mstrItemDoc}, 2)
             Assert.That(dlg.Messages, [Is].Empty)
+            AttachOLEDocument("RQ71", {"Ref " & mcRef & " Item Details (Row 3).docx"}, 3)   ' the requisition has no line 3
+            Assert.That(dlg.Messages, [Is].EqualTo({"Error getting document item:" & vbCrLf & "Line 3 of document RQ71 not found."}))
         End Using
+        Assert.That(CInt(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEM_OBJECTS")), [Is].EqualTo(1))
         Assert.That(Scalar("SELECT OBJECTS FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'RQ71'"), [Is].EqualTo("Y"))
         Assert.That(Scalar("SELECT OLE_OBJECT FROM DSDBA.DOCUMENT_OBJECTS WHERE DOCUMENT_NO = 'RQ71' AND DESCRIPTION = @p0", mstrHeaderDoc),
                     [Is].EqualTo(File.ReadAllBytes(Path.Combine(Folder, mstrHeaderDoc))))
@@ -136,6 +139,7 @@ Public Class FinishTests
     Public Sub OleListDeletesTheUntickedFilesOnlyWhenAsked()
         CreateWordDocument(True, mcRef, 0)
         CreateWordDocument(False, mcRef, 2)
+        CreateWordDocument(True, 710, 0)                  ' another requisition's, not listed
 
         Using New DialogAnswerer(TickOne(mstrHeaderDoc, False))
             Assert.That(ShowOLEList("RQ71", mcRef.ToString), [Is].EqualTo({mstrHeaderDoc}))
@@ -147,6 +151,7 @@ Public Class FinishTests
         End Using
         Assert.That(File.Exists(Path.Combine(Folder, mstrItemDoc)), [Is].False)
         Assert.That(File.Exists(Path.Combine(Folder, mstrHeaderDoc)), [Is].True)
+        Assert.That(File.Exists(Path.Combine(Folder, "Ref 710 Header Comments.docx")), [Is].True)
     End Sub
 
 End Class

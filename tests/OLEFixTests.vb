@@ -87,6 +87,21 @@ Public Class OLEFixTests
         Assert.That(Application.OpenForms.OfType(Of frmOLEFix).Single.cboTemplates.Text, [Is].EqualTo("Kitchen"))
     End Sub
 
+    <Test>
+    Public Sub SearchWithoutATemplateOrAHeadingSaysWhy()
+        Dim frmFix As frmOLEFix = OpenForToday()
+        frmFix.chkAllReqs.Checked = False                ' Search stays enabled, no template chosen
+        Using dlg As New DialogAnswerer(DialogAnswerer.Press(DialogResult.OK), DialogAnswerer.Press(DialogResult.OK))
+            frmFix.btnSearch.PerformClick()
+            frmFix.cboTemplates.SelectedIndex = frmFix.cboTemplates.FindStringExact("Kitchen")
+            frmFix.txtRefValue.Text = "CC1"              ' typed before any heading is chosen
+            frmFix.btnSearch.PerformClick()
+            Assert.That(dlg.Messages(0), [Is].EqualTo("You must select a requisition type!"))
+            Assert.That(dlg.Messages(1), Does.StartWith("Error searching:"))
+        End Using
+        Assert.That(frmFix.lvwDocuments.Items.Count, [Is].EqualTo(0))
+    End Sub
+
     <TestCase("", "2020-01-31", "The FROM date is invalid.")>
     <TestCase("2020-01-01", "31st", "The TO date is invalid.")>
     <TestCase("2020-02-01", "2020-01-31", "The date range is invalid.")>
