@@ -55,12 +55,12 @@ Public Class frmSelectReq
 
     cboRef.Items.Clear()
     cboRef.Items.Add("<?>")
-    If gcRWS.RefForRequisitioner <> "1" And gcRWS.RefForUserRef = "1" Then cboRef.Items.Add("1")
-    If gcRWS.RefForRequisitioner <> "2" And gcRWS.RefForUserRef = "2" Then cboRef.Items.Add("2")
-    If gcRWS.RefForRequisitioner <> "3" And gcRWS.RefForUserRef = "3" Then cboRef.Items.Add("3")
-    If gcRWS.RefForRequisitioner <> "4" And gcRWS.RefForUserRef = "4" Then cboRef.Items.Add("4")
-    If gcRWS.RefForRequisitioner <> "5" And gcRWS.RefForUserRef = "5" Then cboRef.Items.Add("5")
-    If gcRWS.RefForRequisitioner <> "6" And gcRWS.RefForUserRef = "6" Then cboRef.Items.Add("6")
+    If gcRWS.RefForRequisitioner <> "1" And gcRWS.RefForUserRef <> "1" Then cboRef.Items.Add("1")
+    If gcRWS.RefForRequisitioner <> "2" And gcRWS.RefForUserRef <> "2" Then cboRef.Items.Add("2")
+    If gcRWS.RefForRequisitioner <> "3" And gcRWS.RefForUserRef <> "3" Then cboRef.Items.Add("3")
+    If gcRWS.RefForRequisitioner <> "4" And gcRWS.RefForUserRef <> "4" Then cboRef.Items.Add("4")
+    If gcRWS.RefForRequisitioner <> "5" And gcRWS.RefForUserRef <> "5" Then cboRef.Items.Add("5")
+    If gcRWS.RefForRequisitioner <> "6" And gcRWS.RefForUserRef <> "6" Then cboRef.Items.Add("6")
     ' Index 1 exists only if a reference number was added above. With "<?>" alone, setting it
     ' throws, and the catch falls back to the placeholder.
     Try
@@ -92,9 +92,10 @@ Public Class frmSelectReq
     txtUserReference.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "User Ref", gcRWUO.LastPersonalRequisitionRef, True)
     ssControls.SetComboValueFromColumn(cboSupplier, 1, ssReadKeyInHKCU(mstrMyRegistryKey, "Supplier", "", False), False)
 
-    ' The date range defaults to the first of this month through today, in dd/MM/yyyy format.
-    txtDatesFrom.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date From", Format(ssFirstOfThisMonth(Date.Today), "dd/MM/yyyy"), False)
-    txtDatesTo.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date To", Format(Date.Today, "dd/MM/yyyy"), False)
+    ' The date range defaults to the first of this month through today, in the culture's short
+    ' date form, which the search reads back.
+    txtDatesFrom.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date From", Format(ssFirstOfThisMonth(Date.Today), "d"), False)
+    txtDatesTo.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date To", Format(Date.Today, "d"), False)
 
     Call DisableOKButton()
 
@@ -176,8 +177,9 @@ Public Class frmSelectReq
         Exit Sub
       End If
 
+      ' Only a reference chosen after More is set up; the one chosen on load stays hidden.
       If gcRWS.AllowAdvancedSearch = "Y" Then
-        If cboRef.SelectedIndex > 0 Then Call PopulateReferences(.PrototypeNo, .DocumentLabel, cboRef.Text)
+        If cboRef.SelectedIndex > 0 AndAlso cboRef.Visible Then Call PopulateReferences(.PrototypeNo, .DocumentLabel, cboRef.Text)
       End If
 
     End With
@@ -189,14 +191,16 @@ Public Class frmSelectReq
         ByVal e As System.EventArgs) _
         Handles cboRef.SelectedIndexChanged
 
-    lblRef.Visible = False
-    cboRef.Visible = False
+    ' The reference choice stays in view; its value input is set up again below.
+    lblRef.Visible = True
+    cboRef.Visible = True
     lblRefValue.Visible = False
     txtRefValue.Visible = False
     cboRefValue.Visible = False
 
-    ' This needs mcPT, which is only set once a template has been selected and retrieved.
-    If cboRef.SelectedIndex > 0 Then Call PopulateReferences(mcPT.PrototypeNo, mcPT.DocumentLabel, cboRef.Text)
+    ' This needs mcPT, which is only set once a template has been selected and retrieved; a
+    ' template chosen later sets the input up instead.
+    If cboRef.SelectedIndex > 0 AndAlso mcPT IsNot Nothing Then Call PopulateReferences(mcPT.PrototypeNo, mcPT.DocumentLabel, cboRef.Text)
 
   End Sub
 
@@ -350,7 +354,7 @@ Public Class frmSelectReq
       If gcRWS.AllowAdvancedSearch = "Y" Then
         If txtRefValue.Visible And txtRefValue.Text <> "" Then
           ' cboRef.Text must be a reference number here. CInt of "<?>" would throw, and the search
-          ' would end with an empty list.
+          ' would end with its error shown.
           mstrSQL += " AND REFERENCE_" & CInt(cboRef.Text) & " = @REF_VALUE" & vbNewLine
           myCommand.Parameters.AddWithValue("@REF_VALUE", txtRefValue.Text)
         End If
@@ -389,10 +393,11 @@ Public Class frmSelectReq
       myDataSet = Nothing
 
     Catch ex As Exception
-      'Error
+      MessageBox.Show("Error searching:" & vbNewLine & ex.Message, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+    Finally
+      ' Also reached when an invalid date ends the search early.
+      mcnSearch.Close()
     End Try
-
-    mcnSearch.Close()
 
   End Sub
 
@@ -582,7 +587,7 @@ Public Class frmSelectReq
 
       mstrSQL = "SELECT DI.ITEM_ID," & vbNewLine
       ' Quantities are shown in the line's own unit: a stored quantity of 24 with a CONV_FACTOR of
-      ' 12 displays as 2. A zero factor raises an error, which the catch below swallows, leaving
+      ' 12 displays as 2. A zero factor raises an error, which the catch below shows, leaving
       ' the item list empty.
       mstrSQL += " DI.QUANTITY / U.CONV_FACTOR," & vbNewLine
       mstrSQL += " U.DESCRIPTION," & vbNewLine
@@ -623,7 +628,7 @@ Public Class frmSelectReq
       Call EnableOKButton()
 
     Catch ex As Exception
-      'Error
+      MessageBox.Show("Error loading the requisition's items:" & vbNewLine & ex.Message, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
     End Try
 
     mcnSearch.Close()

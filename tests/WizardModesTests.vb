@@ -68,6 +68,52 @@ Public Class WizardModesTests
         Assert.That(astrLines, [Is].EqualTo({"EGGS 3 Each", "FLOUR 2 Box of 12"}))
     End Sub
 
+    ''' <summary>More: the references other than the requisitioner's (1) and the user's (2), one chosen before the template.</summary>
+    <Test>
+    Public Sub SelectDialogSearchesByAnotherReferenceChosenAfterMore()
+        AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today)
+        AddDocument("KREQ2", "Anne Smith", "8", "ZEN001", Date.Today)
+        Scalar("UPDATE DSDBA.DOCUMENTS SET REFERENCE_3 = CASE DOCUMENT_NO WHEN 'KREQ2' THEN 'Kitchen' ELSE 'Bar' END")
+        Scalar("INSERT INTO DSDBA.TEXT_FIELDS (DOCUMENT_LABEL, FIELD_NAME, DISPLAY_TYPE, HEADING) VALUES ('KREQ', 'REFERENCE_3', 'LB', 'Area')")
+        Scalar("INSERT INTO DSDBA.TEXT_FIELD_LOOKUPS (DOCUMENT_LABEL, FIELD_NAME, VALUE) VALUES ('KREQ', 'REFERENCE_3', 'Bar'), ('KREQ', 'REFERENCE_3', 'Kitchen')")
+        gcRWS.AllowAdvancedSearch = "Y"
+        Dim astrRefs() As String = Nothing, astrFound() As String = Nothing
+        Dim blnRefShown As Boolean
+
+        Using dlg As New DialogAnswerer(
+            Function(frm As Form)
+                If Not TypeOf frm Is frmSelectReq Then Return False
+                frm.BeginInvoke(
+                    Sub()
+                        Dim cboRef = CType(frm.Controls.Find("cboRef", True)(0), ComboBox)
+                        Dim btnSearch = CType(frm.Controls.Find("btnSearch", True)(0), Button)
+                        Dim lvw = CType(frm.Controls.Find("lvwDocuments", True)(0), ListView)
+                        astrRefs = cboRef.Items.Cast(Of String).ToArray
+                        frm.Controls.Find("txtRequisitioner", True)(0).Text = ""
+                        frm.Controls.Find("txtUserReference", True)(0).Text = ""
+                        CType(frm.Controls.Find("btnMore", True)(0), Button).PerformClick()
+                        cboRef.SelectedIndex = 1                                    ' reference 3, no template yet
+                        blnRefShown = cboRef.Visible
+                        CType(frm.Controls.Find("cboTemplates", True)(0), ComboBox).SelectedValue = 10
+                        CType(frm.Controls.Find("cboRefValue", True)(0), ComboBox).SelectedItem = "Kitchen"
+                        btnSearch.PerformClick()
+                        astrFound = lvw.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray
+                        CType(frm.Controls.Find("btnMore", True)(0), Button).PerformClick()   ' Less, then More: no reference chosen
+                        CType(frm.Controls.Find("btnMore", True)(0), Button).PerformClick()
+                        frm.Controls.Find("txtRefValue", True)(0).Text = "Bar"
+                        btnSearch.PerformClick()
+                        frm.DialogResult = DialogResult.Cancel
+                    End Sub)
+                Return True
+            End Function, DialogAnswerer.Press(DialogResult.OK))
+            ShowSelectReq("Edit")
+            Assert.That(dlg.Messages, Has.Exactly(1).StartsWith("Error searching:"))
+        End Using
+        Assert.That(astrRefs, [Is].EqualTo({"<?>", "3", "4", "5", "6"}))
+        Assert.That(blnRefShown, [Is].True)
+        Assert.That(astrFound, [Is].EqualTo({"KREQ2"}))
+    End Sub
+
 #End Region
 
 #Region "Edit and Copy"
