@@ -79,6 +79,20 @@ Public Class StoresGRTests
     End Sub
 
     <Test>
+    Public Sub ShowAfterTheOrderOrSupplierIsChosenAgainListsNoOldLines()
+        Dim frmGR As frmStoresGR = OpenOnPO7()
+        frmGR.cboPO.SelectedIndex = 0
+        frmGR.btnShow.PerformClick()
+        Assert.That(frmGR.dgvData.Rows.Count, [Is].EqualTo(0))
+
+        frmGR.cboPO.SelectedValue = "PO7"
+        frmGR.cboSupplier.SelectedIndex = 0
+        frmGR.cboSupplier.SelectedValue = "ZEN001"
+        frmGR.btnShow.PerformClick()
+        Assert.That(frmGR.dgvData.Rows.Count, [Is].EqualTo(0))
+    End Sub
+
+    <Test>
     Public Sub AQuantityAboveWhatIsLeftIsRefusedAndNothingIsWritten()
         Dim frmGR As frmStoresGR = OpenOnPO7()
         frmGR.dgvData.Rows(1).Cells(5).Value = "6"
