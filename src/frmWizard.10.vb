@@ -386,10 +386,11 @@ Partial Public Class frmWizard
                     ' ÷ factor(price UoM) × factor(order UoM). For example, qty 3, price 10, order
                     ' factor 6 and price factor 12 give 3 × 10 ÷ 12 × 6 = 15. A price factor of
                     ' zero gives Infinity or NaN, not an exception, and that result flows into the
-                    ' running total.
-                    .Cells(mintRow, mgcValue) = (CDbl(txtQty.Text) * CDbl(txtPrice.Text)) / dblUoMInfo(2) * dblUoMInfo(1)
+                    ' running total. An unpriced line's price is not checked, and counts as 0 when
+                    ' it is not a number (a generic item clears it).
+                    .Cells(mintRow, mgcValue) = (CDbl(txtQty.Text) * CDbl(If(IsNumeric(txtPrice.Text), txtPrice.Text, "0"))) / dblUoMInfo(2) * dblUoMInfo(1)
                 Else
-                    .Cells(mintRow, mgcValue) = CDbl(txtQty.Text) * CDbl(txtPrice.Text)
+                    .Cells(mintRow, mgcValue) = CDbl(txtQty.Text) * CDbl(If(IsNumeric(txtPrice.Text), txtPrice.Text, "0"))
                 End If
 
                 If dtpItemDelDate.Checked Then

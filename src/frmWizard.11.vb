@@ -3,11 +3,12 @@ Partial Public Class frmWizard
 
     Private Sub EditItemInExcel()
         ' Any failure below, including a non-numeric line number or an unreadable date, ends at
-        ' the NotFound message.
+        ' the NotFound message, which puts back the row and total it started from.
         On Error GoTo NotFound
 
         'Almost exactly the inverse of Sub AddToGrid
         Dim strEditLineNo As String, lngEditRowNo As Integer, lngItemRowNo As Integer
+        Dim intOldRow As Integer = mintRow, dblOldTotal As Double = mdblRunningTotal
         Dim xlApp As Microsoft.Office.Interop.Excel.Application
 
         xlApp = Globals.ThisAddIn.Application
@@ -28,7 +29,7 @@ Partial Public Class frmWizard
                 lngItemRowNo = lngItemRowNo + 1
             End While
 
-            If lngItemRowNo <= lngEditRowNo + 8 Then
+            If lngEditRowNo < 1 OrElse lngItemRowNo <= lngEditRowNo + 8 Then
                 MessageBox.Show("There is nothing to edit on Line " & lngEditRowNo, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
@@ -102,21 +103,32 @@ Partial Public Class frmWizard
 
         Exit Sub
 NotFound:
+        ' A line that failed to load stays as it was: the next free row, the running total and the
+        ' sheet's lock are put back.
+        mblnPopping = False
+        If Me.btnEditItem.Text = "Edit" Then
+            mintRow = intOldRow
+            mdblRunningTotal = dblOldTotal
+            Me.txtRunTot.Text = Format(mdblRunningTotal, "£0.00")
+            UnLockWorksheet()
+            Globals.ThisAddIn.Application.Cells(4, 11) = mdblRunningTotal
+            LockWorksheet()
+        End If
         MessageBox.Show("Can't retrieve item for editing. The item on this line might not be in the items drop-down for some reason.", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Sub
     Private Sub DeleteItemFromExcel()
         Dim strDeleteLineNo As String, lngDeleteRowNo As Integer, lngItemRowNo As Integer, lngBlankRowNo As Integer, i As Integer
         Dim xlApp As Microsoft.Office.Interop.Excel.Application
 
-        If MessageBox.Show("This will delete the item on line " & gintItemCount & ". Are you sure?", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-            ' Same next-free-row rule as in EditItemInExcel. Here a non-numeric entry is not
-            ' caught.
+        If MessageBox.Show("This will delete an item from the requisition. Are you sure?", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+            ' Same next-free-row rule as in EditItemInExcel. An entry that is not a line number
+            ' is refused below, as a line with nothing on it.
             If mintRow <= 9 Then Exit Sub
             strDeleteLineNo = InputBox("Enter the Line number of the item you want to remove from the requisition (as shown in column A)", gdl.AppAndVersion(2), mintRow - 9)
 
             If strDeleteLineNo = "" Then Exit Sub
 
-            lngDeleteRowNo = Convert.ToInt16(strDeleteLineNo)
+            If Not Integer.TryParse(strDeleteLineNo, lngDeleteRowNo) Then lngDeleteRowNo = 0
 
             xlApp = Globals.ThisAddIn.Application
             'Check that the row is not blank
@@ -125,8 +137,8 @@ NotFound:
                 lngItemRowNo = lngItemRowNo + 1
             End While
 
-            If lngItemRowNo <= lngDeleteRowNo + 8 Then
-                MessageBox.Show("There is nothing to delete on Line " & lngDeleteRowNo, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            If lngDeleteRowNo < 1 OrElse lngItemRowNo <= lngDeleteRowNo + 8 Then
+                MessageBox.Show("There is nothing to delete on Line " & strDeleteLineNo, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
 

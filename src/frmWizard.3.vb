@@ -48,6 +48,10 @@ Partial Public Class frmWizard
 
         ssCreateKeyInHKCU(mstrMyRegistryKey)
 
+        ' This object variable will control for the first time: a stored size replaces it below.
+        Me.Width = 360
+        Me.Height = 480
+
         ' A missing key defaults to "False", so the window opens in its normal state.
         If ssReadKeyInHKCU(mstrMyRegistryKey, "Max", Convert.ToString(False), False) = "True" Then
             Me.WindowState = FormWindowState.Maximized
@@ -60,9 +64,6 @@ Partial Public Class frmWizard
             Me.WindowState = FormWindowState.Normal
         End If
 
-        ' This object variable will control for the first time
-        Me.Width = 360
-        Me.Height = 480
         ' Each wizard step from mgcInfo to mgcComplete gets a first-visit flag, so the array must
         ' be sized to cover that whole range.
         For rowIndex = mgcInfo To mgcComplete

@@ -519,11 +519,12 @@ EssentialsChosen:
                                     .lstSupplier.ValueMember = "CODE"
                                     .lstSupplier.DisplayMember = "DESCRIPTION"
 
-                                    'SET UP THE WIZARD TO HIGHLIGHT THE NEXT BOX.
-                                    .gbWizSupplier.Top = 12
-                                    gintWizStep = mgcSupplier
-
                                 End If
+
+                                'SET UP THE WIZARD TO HIGHLIGHT THE NEXT BOX, also when a supplier
+                                'is still chosen from an earlier visit.
+                                .gbWizSupplier.Top = 12
+                                gintWizStep = mgcSupplier
 
                             End If
 
@@ -591,7 +592,8 @@ EssentialsChosen:
                     ' Straight to items carries on into the comment checks and saving in the same
                     ' click. If those checks fail, the click stops after the essentials page has
                     ' already been hidden and the step already moved.
-                    If .chkStraightToItems.Checked Then GoTo CommentsStep
+                    ' A transfer goes on to its own step instead.
+                    If .chkStraightToItems.Checked And Not .rbTransfer.Checked Then GoTo CommentsStep
 
                 Case mgcComments
 

@@ -59,8 +59,9 @@ Partial Public Class frmWizard
                                     .ActiveSheet.Delete()
                                 End If
                             ' Any other active sheet is left untouched and the form closes
-                            ' straight away.
+                            ' straight away, with alerts back on.
                             Case Else
+                                .DisplayAlerts = True
                                 Me.Close()
                                 Exit Sub
                         End Select
@@ -734,6 +735,7 @@ Partial Public Class frmWizard
 
 
         Next
+        trnsPriceInput.Close()
     End Sub
 
     ''' <summary>

@@ -21,7 +21,7 @@ Partial Public Class frmWizard
         Dim strSQL As String
         Dim intIndex As Integer = 0
         ' The connection is opened outside the Try, so a failure to connect reaches the caller,
-        ' while a failing query leaves the count at 0.
+        ' while a failing query is shown and leaves the count at 0.
         cnLookup.ConnectionString = gdl.ConnectString
         cnLookup.Open()
 
@@ -67,7 +67,7 @@ Partial Public Class frmWizard
                     Case "APPROVED"
                         strSQL &= " AND AI.PREFERENCE = 0" & vbNewLine
                     Case "LISTED"
-                        strSQL &= " AND AI.PREFERENCE = NULL" & vbNewLine
+                        strSQL &= " AND AI.PREFERENCE IS NULL" & vbNewLine
                     Case "BLOCKED"
                         strSQL &= " AND AI.PREFERENCE = -1" & vbNewLine
                 End Select
@@ -184,7 +184,7 @@ Partial Public Class frmWizard
             ds = Nothing
 
         Catch ex As Exception
-
+            MessageBox.Show("Error loading items:" & vbNewLine & ex.Message, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         cnLookup.Close()
@@ -222,10 +222,12 @@ Partial Public Class frmWizard
         End Select
 
         strSQL &= " FROM DSDBA.ITEMS" & vbNewLine
-        strSQL &= " WHERE ITEM_ID = @ItemID"
+        ' The company's own item: the same ID may be set up for other companies too.
+        strSQL &= " WHERE ITEM_ID = @ItemID AND COMPANY = @Company"
 
         Dim cmd As SqlCommand = New SqlCommand(strSQL, cnLookup)
         cmd.Parameters.AddWithValue("@ItemID", If(strID, ""))
+        cmd.Parameters.AddWithValue("@Company", If(gdl.CompanyCode, ""))
         Dim da As SqlDataAdapter = New SqlDataAdapter()
         Dim ds As DataSet = New DataSet("dsLookup")
 
@@ -261,13 +263,14 @@ Partial Public Class frmWizard
                 strSQL &= " ON U.UOM_CODE = I.SKU_UNITS" & vbNewLine
         End Select
 
-        strSQL &= " WHERE I.ITEM_ID = @ItemID"
+        strSQL &= " WHERE I.ITEM_ID = @ItemID AND I.COMPANY = @Company"
         strSQL &= ")"
 
         strSQL &= " ORDER BY 1, 3"
 
         cmd = New SqlCommand(strSQL, cnLookup)
         cmd.Parameters.AddWithValue("@ItemID", If(strID, ""))
+        cmd.Parameters.AddWithValue("@Company", If(gdl.CompanyCode, ""))
         da = New SqlDataAdapter()
         ds = New DataSet("dsLookup")
 
@@ -316,15 +319,17 @@ Partial Public Class frmWizard
         strSQL &= " INNER JOIN DSDBA.MODULE_ITEMS MI" & vbNewLine
         strSQL &= " ON TI.ITEM_ID = MI.ITEM_ID" & vbNewLine
 
-        ' The join keeps only task items that are set up in the PU module. Others are skipped
-        ' without using a row.
+        ' The join keeps only task items that are set up in the PU module for this company. Others
+        ' are skipped without using a row.
         strSQL &= " WHERE MI.MODULE = 'PU'" & vbNewLine
+        strSQL &= " AND MI.COMPANY = @Company" & vbNewLine
         strSQL &= " AND TI.TASK_ID = " & intTaskID & vbNewLine
         strSQL &= " ORDER BY TI.ITEM_ID"
 
         cnLookup.ConnectionString = gdl.ConnectString
         ' The connection is not opened here; Fill opens and closes it itself.
         Dim cmd As SqlCommand = New SqlCommand(strSQL, cnLookup)
+        cmd.Parameters.AddWithValue("@Company", If(gdl.CompanyCode, ""))
         Dim da As SqlDataAdapter = New SqlDataAdapter()
         Dim ds As DataSet = New DataSet("dsLookup")
 
@@ -444,7 +449,7 @@ Partial Public Class frmWizard
             ds = Nothing
 
         Catch ex As Exception
-
+            MessageBox.Show("Error loading item groups:" & vbNewLine & ex.Message, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         cnLookup.Close()
@@ -503,7 +508,7 @@ Partial Public Class frmWizard
             ds = Nothing
 
         Catch ex As Exception
-
+            MessageBox.Show("Error loading stock items:" & vbNewLine & ex.Message, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         cnLookup.Close()

@@ -386,28 +386,32 @@ GetExtCommentsNew:
         End If
         strSQL &= " ORDER BY A.ACCOUNT"
 
-        objSQLComm = New SqlCommand(strSQL, objSQLConn)
-        ' @COMPANY is always supplied, though only the older query refers to it. Null arguments
-        ' are sent as empty strings.
-        objSQLComm.Parameters.AddWithValue("@COMPANY", If(gdl.CompanyCode, ""))
-        objSQLComm.Parameters.AddWithValue("@LEDGER", If(strLedger, ""))
-        objSQLComm.Parameters.AddWithValue("@TEST", If(strTest, ""))
-        objSQLDatasetComm = New SqlDataAdapter
-        objDS = New DataSet("dsLookup")
-        objSQLDatasetComm.SelectCommand = objSQLComm
-        objSQLDatasetComm.Fill(objDS, "Lookup")
+        ' A failing query still closes the connection.
+        Try
+            objSQLComm = New SqlCommand(strSQL, objSQLConn)
+            ' @COMPANY is always supplied, though only the older query refers to it. Null arguments
+            ' are sent as empty strings.
+            objSQLComm.Parameters.AddWithValue("@COMPANY", If(gdl.CompanyCode, ""))
+            objSQLComm.Parameters.AddWithValue("@LEDGER", If(strLedger, ""))
+            objSQLComm.Parameters.AddWithValue("@TEST", If(strTest, ""))
+            objSQLDatasetComm = New SqlDataAdapter
+            objDS = New DataSet("dsLookup")
+            objSQLDatasetComm.SelectCommand = objSQLComm
+            objSQLDatasetComm.Fill(objDS, "Lookup")
 
-        ' The first match in account order is returned, and no match returns "".
-        If objDS.Tables(0).Rows.Count > 0 Then
-            objRow = objDS.Tables(0).Rows(0)
-            If blnAc Then
-                ValidAccount = objRow(0)
-            Else
-                ValidAccount = objRow(1)
+            ' The first match in account order is returned, and no match returns "".
+            If objDS.Tables(0).Rows.Count > 0 Then
+                objRow = objDS.Tables(0).Rows(0)
+                If blnAc Then
+                    ValidAccount = objRow(0)
+                Else
+                    ValidAccount = objRow(1)
+                End If
             End If
-        End If
 
-        objSQLConn.Close()
+        Finally
+            objSQLConn.Close()
+        End Try
 
     End Function
 

@@ -406,6 +406,7 @@ Done:
             result = False
         End If
 
+        sqlConn.Close()
 
         Return result
     End Function
@@ -440,148 +441,177 @@ Done:
         sqlConn.ConnectionString = gdl.ConnectString
         sqlConn.Open()
 
+        ' Every return below, early ones included, closes the connection on the way out.
+        Try
 
-        'Validate the masks against the current data. First the nominal.
+            'Validate the masks against the current data. First the nominal.
 
-        'Get the validation information from the database.
-        strCmd = "SELECT COUNT(*), MIN(INPUTALLOWED)"
-        strCmd = strCmd & " FROM SQSDBA.M_NOMINAL"
-        strCmd = strCmd & " WHERE NOMINAL = @Nominal"
-        strCmd = strCmd & " AND COMPANYCODE = @CompanyCode"
+            'Get the validation information from the database.
+            strCmd = "SELECT COUNT(*), MIN(INPUTALLOWED)"
+            strCmd = strCmd & " FROM SQSDBA.M_NOMINAL"
+            strCmd = strCmd & " WHERE NOMINAL = @Nominal"
+            strCmd = strCmd & " AND COMPANYCODE = @CompanyCode"
 
-        sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-        sqlCmd.Parameters.AddWithValue("@Nominal", strNom)
-        sqlCmd.Parameters.AddWithValue("@CompanyCode", gdl.CompanyCode)
-        sqlAdpt = New SqlClient.SqlDataAdapter
-        ds = New DataSet("dsLookup")
+            sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
+            sqlCmd.Parameters.AddWithValue("@Nominal", strNom)
+            sqlCmd.Parameters.AddWithValue("@CompanyCode", gdl.CompanyCode)
+            sqlAdpt = New SqlClient.SqlDataAdapter
+            ds = New DataSet("dsLookup")
 
-        sqlAdpt.SelectCommand = sqlCmd
-        sqlAdpt.Fill(ds, "Lookup")
+            sqlAdpt.SelectCommand = sqlCmd
+            sqlAdpt.Fill(ds, "Lookup")
 
-        dr = ds.Tables(0).Rows(0)
+            dr = ds.Tables(0).Rows(0)
 
-        If dr(0) = 0 Then
-            'This nominal doesn't exist.
-            Return 1
-        Else
-            If dr(1) = "N" Then
-                'This nominal isn't open for input.
-                Return 2
+            If dr(0) = 0 Then
+                'This nominal doesn't exist.
+                Return 1
+            Else
+                If dr(1) = "N" Then
+                    'This nominal isn't open for input.
+                    Return 2
+                End If
             End If
-        End If
 
-        'Get the corresponding ledger.
-        strCmd = "SELECT ISNULL(LEDGER,'None'),"
-        strCmd = strCmd & " ISNULL(L3LEDGER,'None')"
-        strCmd = strCmd & " FROM SQSDBA.M_NOMINAL"
-        strCmd = strCmd & " WHERE NOMINAL = @Nominal"
-        strCmd = strCmd & " AND COMPANYCODE = @CompanyCode"
+            'Get the corresponding ledger.
+            strCmd = "SELECT ISNULL(LEDGER,'None'),"
+            strCmd = strCmd & " ISNULL(L3LEDGER,'None')"
+            strCmd = strCmd & " FROM SQSDBA.M_NOMINAL"
+            strCmd = strCmd & " WHERE NOMINAL = @Nominal"
+            strCmd = strCmd & " AND COMPANYCODE = @CompanyCode"
 
-        sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-        sqlCmd.Parameters.AddWithValue("@Nominal", strNom)
-        sqlCmd.Parameters.AddWithValue("@CompanyCode", gdl.CompanyCode)
-        sqlAdpt = New SqlClient.SqlDataAdapter
-        ds = New DataSet("dsLookup")
+            sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
+            sqlCmd.Parameters.AddWithValue("@Nominal", strNom)
+            sqlCmd.Parameters.AddWithValue("@CompanyCode", gdl.CompanyCode)
+            sqlAdpt = New SqlClient.SqlDataAdapter
+            ds = New DataSet("dsLookup")
 
-        sqlAdpt.SelectCommand = sqlCmd
-        sqlAdpt.Fill(ds, "Lookup")
+            sqlAdpt.SelectCommand = sqlCmd
+            sqlAdpt.Fill(ds, "Lookup")
 
-        dr = ds.Tables(0).Rows(0)
+            dr = ds.Tables(0).Rows(0)
 
-        str(0) = dr(0)
-        str(1) = dr(1)
+            str(0) = dr(0)
+            str(1) = dr(1)
 
-        'If no ledger is required then do nothing.
+            'If no ledger is required then do nothing.
 
-        If str(0) = "None" Then
-            If strAcc1 = "" Then
+            If str(0) = "None" Then
+                If strAcc1 = "" Then
+                    If strAcc2 = "" Then
+                        Return 20
+                    Else
+                        Return 3
+                    End If
+                Else
+                    Return 4
+                End If
+            Else
+
+                'Validate the ledger.
+                If gdl.DreamVersion > 0 Then
+                    strCmd = "SELECT INPUTALLOWED"
+                    strCmd = strCmd & " FROM SQSDBA.M_LEDGER"
+                    strCmd = strCmd & " WHERE LEDGER = @Ledger"
+
+                    sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
+                    sqlCmd.Parameters.AddWithValue("@Ledger", str(0))
+                    sqlAdpt = New SqlClient.SqlDataAdapter
+                    ds = New DataSet("dsLookup")
+
+                    sqlAdpt.SelectCommand = sqlCmd
+                    sqlAdpt.Fill(ds, "Lookup")
+
+                    dr = ds.Tables(0).Rows(0)
+
+                    'Check that the ledger is open for input.
+                    If dr(0) = "N" Then
+                        Return 5
+                    End If
+                End If
+
+                'Then the account.
+
+                If strAcc1 = "" Then
+                    Return 6
+                End If
+
+                'Get the validation information from the database.
+                strCmd = "SELECT COUNT(*), MIN(INPUTALLOWED)"
+                strCmd = strCmd & " FROM SQSDBA.M_ACCOUNT"
+                strCmd = strCmd & " WHERE LEDGER = @Ledger"
+                strCmd = strCmd & " AND ACCOUNT = @Account"
+
+                sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
+                sqlCmd.Parameters.AddWithValue("@Ledger", str(0))
+                sqlCmd.Parameters.AddWithValue("@Account", strAcc1)
+                sqlAdpt = New SqlClient.SqlDataAdapter
+                ds = New DataSet("dsLookup")
+
+                sqlAdpt.SelectCommand = sqlCmd
+                sqlAdpt.Fill(ds, "Lookup")
+
+                dr = ds.Tables(0).Rows(0)
+
+                If dr(0) = 0 Then
+                    'This account doesn't exist.
+                    Return 7
+                Else
+                    If dr(1) = "N" Then
+                        'This account isn't open for input.
+                        Return 8
+                    End If
+                End If
+            End If
+
+
+            'Then the 2nd account.
+
+            'If no ledger is required then do nothing.
+
+            If str(1) = "None" Then
                 If strAcc2 = "" Then
                     Return 20
                 Else
                     Return 3
                 End If
             Else
-                Return 4
-            End If
-        Else
 
-            'Validate the ledger.
-            If gdl.DreamVersion > 0 Then
-                strCmd = "SELECT INPUTALLOWED"
-                strCmd = strCmd & " FROM SQSDBA.M_LEDGER"
-                strCmd = strCmd & " WHERE LEDGER = @Ledger"
+                'Validate the ledger.
+                If gdl.DreamVersion > 0 Then
+                    strCmd = "SELECT INPUTALLOWED"
+                    strCmd = strCmd & " FROM SQSDBA.M_LEDGER"
+                    strCmd = strCmd & " WHERE LEDGER = @Ledger"
 
-                sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-                sqlCmd.Parameters.AddWithValue("@Ledger", str(0))
-                sqlAdpt = New SqlClient.SqlDataAdapter
-                ds = New DataSet("dsLookup")
+                    sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
+                    sqlCmd.Parameters.AddWithValue("@Ledger", str(1))
+                    sqlAdpt = New SqlClient.SqlDataAdapter
+                    ds = New DataSet("dsLookup")
 
-                sqlAdpt.SelectCommand = sqlCmd
-                sqlAdpt.Fill(ds, "Lookup")
+                    sqlAdpt.SelectCommand = sqlCmd
+                    sqlAdpt.Fill(ds, "Lookup")
 
-                dr = ds.Tables(0).Rows(0)
+                    dr = ds.Tables(0).Rows(0)
 
-                'Check that the ledger is open for input.
-                If dr(0) = "N" Then
-                    Return 5
+                    'Check that the ledger is open for input.
+                    If dr(0) = "N" Then
+                        Return 9
+                    End If
                 End If
-            End If
 
-            'Then the account.
-
-            If strAcc1 = "" Then
-                Return 6
-            End If
-
-            'Get the validation information from the database.
-            strCmd = "SELECT COUNT(*), MIN(INPUTALLOWED)"
-            strCmd = strCmd & " FROM SQSDBA.M_ACCOUNT"
-            strCmd = strCmd & " WHERE LEDGER = @Ledger"
-            strCmd = strCmd & " AND ACCOUNT = @Account"
-
-            sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-            sqlCmd.Parameters.AddWithValue("@Ledger", str(0))
-            sqlCmd.Parameters.AddWithValue("@Account", strAcc1)
-            sqlAdpt = New SqlClient.SqlDataAdapter
-            ds = New DataSet("dsLookup")
-
-            sqlAdpt.SelectCommand = sqlCmd
-            sqlAdpt.Fill(ds, "Lookup")
-
-            dr = ds.Tables(0).Rows(0)
-
-            If dr(0) = 0 Then
-                'This account doesn't exist.
-                Return 7
-            Else
-                If dr(1) = "N" Then
-                    'This account isn't open for input.
-                    Return 8
+                If strAcc2 = "" Then
+                    Return 10
                 End If
-            End If
-        End If
 
-
-        'Then the 2nd account.
-
-        'If no ledger is required then do nothing.
-
-        If str(1) = "None" Then
-            If strAcc2 = "" Then
-                Return 20
-            Else
-                Return 3
-            End If
-        Else
-
-            'Validate the ledger.
-            If gdl.DreamVersion > 0 Then
-                strCmd = "SELECT INPUTALLOWED"
-                strCmd = strCmd & " FROM SQSDBA.M_LEDGER"
+                'Get the validation information from the database.
+                strCmd = "SELECT COUNT(*), MIN(INPUTALLOWED)"
+                strCmd = strCmd & " FROM SQSDBA.M_ACCOUNT"
                 strCmd = strCmd & " WHERE LEDGER = @Ledger"
+                strCmd = strCmd & " AND ACCOUNT = @Account"
 
                 sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
                 sqlCmd.Parameters.AddWithValue("@Ledger", str(1))
+                sqlCmd.Parameters.AddWithValue("@Account", strAcc2)
                 sqlAdpt = New SqlClient.SqlDataAdapter
                 ds = New DataSet("dsLookup")
 
@@ -590,48 +620,24 @@ Done:
 
                 dr = ds.Tables(0).Rows(0)
 
-                'Check that the ledger is open for input.
-                If dr(0) = "N" Then
-                    Return 9
+                If dr(0) = 0 Then
+                    'This account doesn't exist.
+                    Return 11
+                Else
+                    If dr(1) = "N" Then
+                        'This account isn't open for input.
+                        Return 12
+                    End If
                 End If
             End If
 
-            If strAcc2 = "" Then
-                Return 10
-            End If
+            'If we get this far then everything is OK.
+            sqlConn.Close()
 
-            'Get the validation information from the database.
-            strCmd = "SELECT COUNT(*), MIN(INPUTALLOWED)"
-            strCmd = strCmd & " FROM SQSDBA.M_ACCOUNT"
-            strCmd = strCmd & " WHERE LEDGER = @Ledger"
-            strCmd = strCmd & " AND ACCOUNT = @Account"
-
-            sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-            sqlCmd.Parameters.AddWithValue("@Ledger", str(1))
-            sqlCmd.Parameters.AddWithValue("@Account", strAcc2)
-            sqlAdpt = New SqlClient.SqlDataAdapter
-            ds = New DataSet("dsLookup")
-
-            sqlAdpt.SelectCommand = sqlCmd
-            sqlAdpt.Fill(ds, "Lookup")
-
-            dr = ds.Tables(0).Rows(0)
-
-            If dr(0) = 0 Then
-                'This account doesn't exist.
-                Return 11
-            Else
-                If dr(1) = "N" Then
-                    'This account isn't open for input.
-                    Return 12
-                End If
-            End If
-        End If
-
-        'If we get this far then everything is OK.
-        sqlConn.Close()
-
-        Return 20
+            Return 20
+        Finally
+            sqlConn.Close()
+        End Try
 
     End Function
 

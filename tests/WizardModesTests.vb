@@ -291,7 +291,7 @@ Public Class WizardModesTests
                 UnpricedToAfterSupplier(frm, False)
                 strPage = Page(frm)
                 Tick(frm, "chkGenOnly", False)
-                AddItem(frm, "EGGS", "6")
+                AddItem(frm, "EGGS", "6", "")                ' no price on an unpriced line
                 Press(frm, "btnNext")
                 Press(frm, "btnFinish")
             End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
@@ -305,6 +305,7 @@ Public Class WizardModesTests
     <Test>
     Public Sub TaskRequisitionWithReferencesTakesItsItemsFromTheTask()
         AddUnpricedAndTasks()
+        Scalar("INSERT INTO DSDBA.MODULE_ITEMS (COMPANY, ITEM_ID, MODULE, DESCRIPTION, NOMINAL) VALUES ('C2', 'EGGS', 'PU', 'Eggs', '4100')")   ' another company's
         Dim strPage As String = Nothing
         Dim blnBack As Boolean
         Dim blnDone As Boolean = Run("New",

@@ -91,14 +91,90 @@ Public Class WizardTests
     End Sub
 
     <Test>
+    Public Sub CancelWithAnotherSheetActiveKeepsTheSheetsAndTurnsAlertsBackOn()
+        Run("New",
+            Sub(frm)
+                ToItems(frm)
+                Globals.ThisAddIn.Application.ActiveWorkbook.Worksheets.Add()
+                Press(frm, "btnCancel")
+            End Sub, DialogAnswerer.Press(DialogResult.Yes))
+
+        Assert.That(IsPurchaseReqPresent(), [Is].True)
+        Assert.That(Globals.ThisAddIn.Application.DisplayAlerts, [Is].True)
+    End Sub
+
+    ''' <summary>Lines that can't be edited or deleted: the sheet, the total and the next line stay as they were.</summary>
+    <Test>
+    Public Sub EditOrDeleteOfALineThatCannotBeTakenLeavesTheRequisitionAsItWas()
+        Dim strAfter As New List(Of String)
+        Run("New",
+            Sub(frm)
+                ToItems(frm)
+                Dim dtpLineDate As DateTimePicker = Ctl(Of DateTimePicker)(frm, "dtpItemDelDate")
+                dtpLineDate.Checked = True
+                dtpLineDate.Value = New Date(Date.Today.Year, Date.Today.Month, 25).AddMonths(1)
+                AddItem(frm, "FLOUR", "2")                  ' 36.00, delivered on the 25th
+                Dim ciSheet As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")   ' the line's date is unreadable month-first
+                Press(frm, "btnEditItem")
+                Threading.Thread.CurrentThread.CurrentCulture = ciSheet
+                dtpLineDate.Checked = False
+                AddItem(frm, "EGGS", "4")                   ' 4 at 0.25
+                strAfter.Add(Ctl(Of TextBox)(frm, "txtRunTot").Text & " " & Sheet.Cells(9, 2).Text & " " & Sheet.Cells(10, 2).Text & " " & Ctl(Of Button)(frm, "btnEditItem").Text)
+                Press(frm, "btnDeleteItem")                 ' "two"
+                Press(frm, "btnDeleteItem")                 ' 0, the headings' row
+                strAfter.Add(Sheet.Cells(8, 2).Text & " " & Sheet.Cells(9, 2).Text & " " & Sheet.Cells(10, 2).Text)
+                Press(frm, "btnCancel")
+            End Sub,
+            Type("1"), DialogAnswerer.Press(DialogResult.OK),
+            DialogAnswerer.Press(DialogResult.Yes), Type("two"), DialogAnswerer.Press(DialogResult.OK),
+            DialogAnswerer.Press(DialogResult.Yes), Type("0"), DialogAnswerer.Press(DialogResult.OK),
+            DialogAnswerer.Press(DialogResult.Yes))
+
+        Assert.That(Messages.Where(Function(m) Not m.StartsWith("This will delete") AndAlso Not m.StartsWith("Are you sure")), [Is].EqualTo({
+            "Can't retrieve item for editing. The item on this line might not be in the items drop-down for some reason.",
+            "There is nothing to delete on Line two",
+            "There is nothing to delete on Line 0"}), String.Join(" | ", Messages) & " / " & String.Join(" / ", strAfter))
+        Assert.That(strAfter, [Is].EqualTo({"£37.00 FLOUR EGGS Edit", "Item FLOUR EGGS"}))
+    End Sub
+
+    <Test>
+    Public Sub SupplierItemsOfStatusListedAreOffered()
+        Scalar("UPDATE DSDBA.PRW_SETTINGS SET USE_ITEM_OPTIONS = 'Y'")
+        Scalar("UPDATE DSDBA.ACCOUNT_ITEMS SET PREFERENCE = NULL")
+        gcRWS.Retrieve()
+        Dim astrItems() As String = Nothing
+        Run("New",
+            Sub(frm)
+                ToSupplier(frm)
+                Tick(frm, "chkSuppItems")
+                CType(Ctl(Of Control)(frm, "cboItemStatus"), ComboBox).SelectedValue = "LISTED"
+                Tick(frm, "rbFindCode")
+                SetText(frm, "txtFindAC", "ZEN001")
+                Pick(frm, "cboDelAdd", "D1")
+                Pick(frm, "cboInvAdd", "I1")
+                Ctl(Of DateTimePicker)(frm, "dtpDocDelDate").Value = Date.Today.AddDays(1)
+                Press(frm, "btnNext")
+                Tick(frm, "chkGenOnly", False)
+                astrItems = CType(Ctl(Of ComboBox)(frm, "cboItems").DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CODE"))).ToArray
+                Press(frm, "btnCancel")
+            End Sub, DialogAnswerer.Press(DialogResult.Yes))
+
+        Assert.That(astrItems, [Is].EqualTo({"", "EGGS"}), String.Join(" | ", Messages))
+    End Sub
+
+    <Test>
     Public Sub StepChecksStopWithTheirMessages()
-        Dim strAccount As String = Nothing
+        Dim strAccount As String = Nothing, strPage As String = Nothing
         Run("New",
             Sub(frm)
                 ToSupplier(frm)
                 Press(frm, "btnNext")                       ' no supplier
                 Tick(frm, "rbFindName")
                 SetText(frm, "txtFindAC", "Zenith")
+                Press(frm, "btnBack")                       ' back to essentials with the supplier chosen ...
+                Press(frm, "btnNext")
+                strPage = Page(frm)                         ' ... and on to the supplier page again
                 Pick(frm, "cboDelAdd", "D1")
                 Pick(frm, "cboInvAdd", "I1")
                 Ctl(Of DateTimePicker)(frm, "dtpDocDelDate").Value = Date.Today.AddDays(-1)
@@ -123,6 +199,7 @@ Public Class WizardTests
             "You must add at least one item to this requisition!",
             "Description can only be 100 characters long."}))
         Assert.That(strAccount, [Is].EqualTo("P1: ZEN001"))
+        Assert.That(strPage, [Is].EqualTo("gbWizSupplier"))
     End Sub
 
     <Test>
@@ -164,6 +241,8 @@ Public Class WizardTests
 
     <Test>
     Public Sub ChangingTheUnitConvertsQuantityAndPrice()
+        Scalar("INSERT INTO DSDBA.UNITS_OF_MEASURE (UOM_CODE, SYMBOL, DESCRIPTION, GROUP_CODE, CONV_FACTOR) VALUES ('KG', 'kg', 'Kilogram', 'WT', 1)")
+        Scalar("INSERT INTO DSDBA.ITEMS (COMPANY, ITEM_ID, STATUS, STOCK_ITEM, GENERIC_ITEM, PURCH_UOM) VALUES ('C2', 'EGGS', 'A', 'N', 'N', 'KG')")   ' another company's
         Dim strAfter As New List(Of String)
         Run("New",
             Sub(frm)
