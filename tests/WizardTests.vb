@@ -146,16 +146,9 @@ Public Class WizardTests
         Dim astrItems() As String = Nothing
         Run("New",
             Sub(frm)
-                ToSupplier(frm)
-                Tick(frm, "chkSuppItems")
-                CType(Ctl(Of Control)(frm, "cboItemStatus"), ComboBox).SelectedValue = "LISTED"
-                Tick(frm, "rbFindCode")
-                SetText(frm, "txtFindAC", "ZEN001")
-                Pick(frm, "cboDelAdd", "D1")
-                Pick(frm, "cboInvAdd", "I1")
-                Ctl(Of DateTimePicker)(frm, "dtpDocDelDate").Value = Date.Today.AddDays(1)
-                Press(frm, "btnNext")
-                Tick(frm, "chkGenOnly", False)
+                Tick(frm, "chkSuppItems")                   ' the supplier page's choices, made ahead
+                Pick(frm, "cboItemStatus", "LISTED")
+                ToItems(frm)
                 astrItems = CType(Ctl(Of ComboBox)(frm, "cboItems").DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("CODE"))).ToArray
                 Press(frm, "btnCancel")
             End Sub, DialogAnswerer.Press(DialogResult.Yes))
