@@ -632,8 +632,6 @@ Done:
             End If
 
             'If we get this far then everything is OK.
-            sqlConn.Close()
-
             Return 20
         Finally
             sqlConn.Close()
