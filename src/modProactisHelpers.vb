@@ -130,7 +130,7 @@ Public Module modProactisHelpers
     ''' <summary>
     ''' Offers the Word documents saved for this requisition (gintMyReqNo) and attaches the ticked
     ''' ones: "… Header Comments.docx" to the header, "… Item Details (Row n).docx" to line n (the
-    ''' wizard names these with the line number, mintRow - gintHeaderRow, frmWizard.5.vb:281).
+    ''' wizard names these with the line number, mintRow - gintHeaderRow).
     ''' </summary>
     Private Sub AttachWordDocuments(ByVal strDocumentNo As String)
 
