@@ -167,7 +167,7 @@ Module modShowForms
 #Region "Dialogs"
 
   ' OLE List
-  Public Function ShowOLEList(ByVal strDocumentNo As String, ByVal intRefNo As String) As String()
+  Public Function ShowOLEList(ByVal strDocumentNo As String, ByVal strRefNo As String) As String()
 
     ' Purpose : Displays a listview of OLE documents to upload. Ticking boxes populates
     '            the SelectedDocuments property of
@@ -189,9 +189,9 @@ Module modShowForms
       .OKButtonVisible = True
       .OKButtonText = "&Select"
       .DocumentNo = strDocumentNo
-      ' intRefNo is text despite its prefix. CInt throws InvalidCastException if it is not
-      ' numeric, and rounds fractional text such as "2.5" to the even value 2.
-      .RefNo = CInt(intRefNo)
+      ' CInt throws InvalidCastException if strRefNo is not numeric, and rounds fractional
+      ' text such as "2.5" to the even value 2.
+      .RefNo = CInt(strRefNo)
       .ShowDialog()
       ' Read after the dialog closes. This holds only the filenames ticked in the list.
       ShowOLEList = .SelectedDocuments

@@ -453,17 +453,17 @@ NotTestMode:
     ''' </summary>
     Public Sub UpdateExternalUserLogin(ByVal strYN As String)
 
-        Dim conSuddenData As New SqlConnection
+        Dim conSQLData As New SqlConnection
         Dim strSQL As String
         Dim com As New SqlCommand
 
         Try
 
             ' Initialise the connection object to our data
-            conSuddenData.ConnectionString = gdl.ConnectString
+            conSQLData.ConnectionString = gdl.ConnectString
 
             ' Open the database connection
-            conSuddenData.Open()
+            conSQLData.Open()
 
             strSQL = "UPDATE DSDBA.PRW_USERS"
             If strYN = "Y" Then
@@ -475,7 +475,7 @@ NotTestMode:
             strSQL = strSQL & " WHERE USERNAME = @UserName"
             com.Parameters.AddWithValue("@UserName", If(gdl.ReqUserName, ""))
             Try
-                com.Connection = conSuddenData
+                com.Connection = conSQLData
                 com.CommandText = strSQL
                 ' Runs the UPDATE, and the returned value is not used.
                 com.ExecuteScalar()
@@ -483,7 +483,7 @@ NotTestMode:
             End Try
 
             ' Destroy various objects
-            conSuddenData.Close()
+            conSQLData.Close()
 
         Catch ex As Exception
             ' Do nothing
@@ -499,7 +499,7 @@ NotTestMode:
     ''' </summary>
     Public Function GetSupplierDatatable _
     (
-        ByVal blnShowACinACcountCombos As Boolean,
+        ByVal blnShowACinAccountCombos As Boolean,
         Optional ByVal strDiffLedger As String = ""
     ) As DataTable
 
@@ -510,15 +510,15 @@ NotTestMode:
         Dim sdaDA As SqlDataAdapter
         Dim dsData As DataSet
         Dim comSQL As SqlCommand
-        Dim conSuddenData As New SqlConnection
+        Dim conSQLData As New SqlConnection
 
-        conSuddenData.ConnectionString = gdl.ConnectString
-        conSuddenData.Open()
+        conSQLData.ConnectionString = gdl.ConnectString
+        conSQLData.Open()
 
         Try
             strCommand = "SELECT 2, ACCOUNT AS CODE,"   ' "2" is so we can sort so blank item is first
             ' With the flag the description reads "CODE: Title", otherwise just the title.
-            If blnShowACinACcountCombos Then
+            If blnShowACinAccountCombos Then
                 strCommand = strCommand & vbCrLf & " ACCOUNT + ': ' + TITLE AS DESCRIPTION"
             Else
                 strCommand = strCommand & vbCrLf & " TITLE AS DESCRIPTION"
@@ -543,7 +543,7 @@ NotTestMode:
                      vbCrLf & " AND ISNULL(INPUTALLOWED,'N') = 'Y'" &
                      vbCrLf & " UNION SELECT 1, 'XXXX', '<Select Account>'" &
                      vbCrLf & " ORDER BY 1, 3"
-            comSQL = New SqlCommand(strCommand, conSuddenData)
+            comSQL = New SqlCommand(strCommand, conSQLData)
             comSQL.Parameters.AddWithValue("@Ledger", If(strLedger, ""))
             sdaDA = New SqlDataAdapter()
             dsData = New DataSet("dsLookup")
@@ -559,7 +559,7 @@ NotTestMode:
 
 
         End Try
-        conSuddenData.Close()
+        conSQLData.Close()
 
         Return dtSupplier
 
@@ -567,7 +567,7 @@ NotTestMode:
 
     Public Sub SaveSpreadsheet _
     (
-        ByVal strPrefix As String,
+        ByVal strRequisitioner As String,
         ByVal blnLgeFmt As Boolean,
         ByVal blnCheckStk As Boolean,
         ByVal blnShowPrintDialog As Boolean,
@@ -582,8 +582,8 @@ NotTestMode:
         If blnAmending Then
             xlApp.ActiveWorkbook.Save()
         Else
-            ' A new requisition goes into the requisition folder as "Requisition Number <n> - <prefix>".
-            strFileName = gcRWUO.RequisitionOutputFolder & "Requisition Number " & gintMyReqNo & " - " & strPrefix & ".xlsx"
+            ' A new requisition goes into the requisition folder as "Requisition Number <n> - <requisitioner>".
+            strFileName = gcRWUO.RequisitionOutputFolder & "Requisition Number " & gintMyReqNo & " - " & strRequisitioner & ".xlsx"
             Try
 
                 xlWorksheet = xlApp.ActiveSheet

@@ -53,14 +53,14 @@ Module modOLE
 
     ''' <summary>
     ''' For each name in strDocuments, reads the file from the Requisitions folder and stores its
-    ''' bytes as an attachment on the requisition header or on line intLIneNo. Each file has its own
+    ''' bytes as an attachment on the requisition header or on line intLineNo. Each file has its own
     ''' Try, so a failure shows a message and the loop moves on to the next file.
     ''' </summary>
     Public Sub AttachOLEDocument _
     (
         ByVal strDocumentNo As String,
         ByVal strDocuments() As String,
-        ByVal intLIneNo As Integer
+        ByVal intLineNo As Integer
     )
 
         Dim strDocName As String
@@ -133,7 +133,7 @@ Module modOLE
                     objPDi.ConnectString = gdl.ConnectString
                     objPDi.Company = gdl.CompanyCode
                     objPDi.DocumentNo = strDocumentNo
-                    objPDi.LineNo = intLIneNo
+                    objPDi.LineNo = intLineNo
                     ' If the item cannot be retrieved, a message is shown and this file is not
                     ' attached, as there is no item to tie it to. If the item cannot be saved, a
                     ' message is shown but the attachment below is still saved.
