@@ -72,10 +72,9 @@ Public Class frmMaintainUsers
     Private Sub dgvUsers_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvUsers.DoubleClick
 
         '// First check they have clicked on the first column, no point in popping out if not
-        Dim intColumn As Short = CShort(dgvUsers.CurrentCell.ColumnIndex)
         ' Only the logon column opens the edit area. Full name, email and the check boxes are
         ' edited in the grid itself.
-        If intColumn > 0 Then Exit Sub
+        If dgvUsers.CurrentCell.ColumnIndex > 0 Then Exit Sub
 
         With dgvUsers
             '// Populate the edit area from the grid
@@ -150,52 +149,52 @@ Public Class frmMaintainUsers
             '/////////////////////////////////////////////////////////////////////
 
             '// Then we must be happy so let's save all the data
-            Dim objClass As Common.clsPRWUser
-            Dim sglCountAdds As Short = 0
-            Dim sglCountDeletes As Short = 0
-            Dim sglCountFailures As Short = 0
+            Dim cUser As Common.clsPRWUser
+            Dim intCountSaved As Short = 0
+            Dim intCountDeleted As Short = 0
+            Dim intCountFailed As Short = 0
             Dim strMessage As String
 
             For intLoop = 0 To CShort(.Rows.Count - 1)
 
-                objClass = New Common.clsPRWUser
-                objClass.ConnectString = gdl.ConnectString
+                cUser = New Common.clsPRWUser
+                cUser.ConnectString = gdl.ConnectString
                 '// Username
-                objClass.Username = CStr(.Rows(intLoop).Cells(0).Value)
+                cUser.Username = CStr(.Rows(intLoop).Cells(0).Value)
                 '// Usergroup
-                objClass.Usergroup = CStr(.Rows(intLoop).Cells(1).Value)
+                cUser.Usergroup = CStr(.Rows(intLoop).Cells(1).Value)
                 '// Full Name
-                If .Rows(intLoop).Cells(2).Value IsNot Nothing AndAlso Len(.Rows(intLoop).Cells(2).Value.ToString) > 0 Then objClass.FullName = CStr(.Rows(intLoop).Cells(2).Value)
+                If .Rows(intLoop).Cells(2).Value IsNot Nothing AndAlso Len(.Rows(intLoop).Cells(2).Value.ToString) > 0 Then cUser.FullName = CStr(.Rows(intLoop).Cells(2).Value)
                 '// Email Address
-                If .Rows(intLoop).Cells(3).Value IsNot Nothing AndAlso Len(.Rows(intLoop).Cells(3).Value.ToString) > 0 Then objClass.EmailAddress = CStr(.Rows(intLoop).Cells(3).Value)
+                If .Rows(intLoop).Cells(3).Value IsNot Nothing AndAlso Len(.Rows(intLoop).Cells(3).Value.ToString) > 0 Then cUser.EmailAddress = CStr(.Rows(intLoop).Cells(3).Value)
                 '// Reset logged on?
                 If .Rows(intLoop).Cells(5).Value = 1 Then
                     ' "NONE" is the stored marker for not logged on. A ticked Clear? box
                     ' (TrueValue "1") or an empty logged-on cell both write it, mirroring how
                     ' PopulateUsersGrid shows "NONE" as blank.
-                    objClass.LoggedOnAt = "NONE"
+                    cUser.LoggedOnAt = "NONE"
                 Else
                     ' Loaded rows hold DBNull or a value and added rows hold "", so ToString gives
                     ' "" for every not-logged-on row.
                     If .Rows(intLoop).Cells(4).Value.ToString <> "" Then
-                        objClass.LoggedOnAt = CStr(.Rows(intLoop).Cells(4).Value)
+                        cUser.LoggedOnAt = CStr(.Rows(intLoop).Cells(4).Value)
                     Else
-                        objClass.LoggedOnAt = "NONE"
+                        cUser.LoggedOnAt = "NONE"
                     End If
                 End If
 
                 '// Save or delete
                 If .Rows(intLoop).Cells(6).Value = 1 Then
-                    If objClass.Delete Then
-                        sglCountDeletes = CShort(sglCountDeletes + 1)
+                    If cUser.Delete Then
+                        intCountDeleted = CShort(intCountDeleted + 1)
                     Else
-                        sglCountFailures = CShort(sglCountFailures + 1)
+                        intCountFailed = CShort(intCountFailed + 1)
                     End If
                 Else
-                    If objClass.Save Then
-                        sglCountAdds = CShort(sglCountAdds + 1)
+                    If cUser.Save Then
+                        intCountSaved = CShort(intCountSaved + 1)
                     Else
-                        sglCountFailures = CShort(sglCountFailures + 1)
+                        intCountFailed = CShort(intCountFailed + 1)
                     End If
                 End If
 
@@ -208,11 +207,11 @@ Public Class frmMaintainUsers
 
             strMessage = "User List saved successfully, updated as follows:"
             ' Counts every row saved successfully, existing users included, not only new ones.
-            strMessage &= vbNewLine & "Users saved to system: " & sglCountAdds
+            strMessage &= vbNewLine & "Users saved to system: " & intCountSaved
 
             '// If nothing could be deleted then don't bother you with it
-            If sglCountDeletes > 0 Then strMessage &= vbNewLine & "Users deleted: " & sglCountDeletes
-            If sglCountFailures > 0 Then strMessage &= vbNewLine & "Update failures: " & sglCountFailures
+            If intCountDeleted > 0 Then strMessage &= vbNewLine & "Users deleted: " & intCountDeleted
+            If intCountFailed > 0 Then strMessage &= vbNewLine & "Update failures: " & intCountFailed
             MessageBox.Show(strMessage, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         End With
@@ -234,23 +233,23 @@ Public Class frmMaintainUsers
         If ValidateUser(blnAdding) = False Then Exit Sub
 
         '// Then we must be happy so let's save some data first
-        Dim objClass As clsPRWUser
+        Dim cUser As clsPRWUser
         Dim intNextGridRow As Short
-        objClass = New clsPRWUser
-        objClass.ConnectString = gdl.ConnectString
-        objClass.Username = CStr(txtUserName.Text)
-        objClass.Usergroup = CStr(cboUserGroup.SelectedValue)
-        objClass.FullName = CStr(txtFullName.Text)
+        cUser = New clsPRWUser
+        cUser.ConnectString = gdl.ConnectString
+        cUser.Username = txtUserName.Text
+        cUser.Usergroup = CStr(cboUserGroup.SelectedValue)
+        cUser.FullName = txtFullName.Text
         '// If no email address then don't set the email address column at all
-        If txtEmailAddress.Text <> "" Then objClass.EmailAddress = CStr(txtEmailAddress.Text)
+        If txtEmailAddress.Text <> "" Then cUser.EmailAddress = txtEmailAddress.Text
         ' Save serves both adding and updating.
-        If objClass.Save Then
+        If cUser.Save Then
             MessageBox.Show("User added successfully.", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
-            MessageBox.Show("User not added: " & objClass.ErrorMessage & "!", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("User not added: " & cUser.ErrorMessage & "!", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' On failure the grid and entry fields stay as they are so the user can correct and
             ' retry.
-            objClass = Nothing
+            cUser = Nothing
             Exit Sub
         End If
 
@@ -262,10 +261,10 @@ Public Class frmMaintainUsers
                 ' placeholder row at the end.
                 intNextGridRow = CShort(.Rows.Count)
                 .Rows.Add()
-                .Rows(intNextGridRow).Cells(0).Value = objClass.Username
-                .Rows(intNextGridRow).Cells(1).Value = objClass.Usergroup
-                .Rows(intNextGridRow).Cells(2).Value = objClass.FullName
-                .Rows(intNextGridRow).Cells(3).Value = objClass.EmailAddress
+                .Rows(intNextGridRow).Cells(0).Value = cUser.Username
+                .Rows(intNextGridRow).Cells(1).Value = cUser.Usergroup
+                .Rows(intNextGridRow).Cells(2).Value = cUser.FullName
+                .Rows(intNextGridRow).Cells(3).Value = cUser.EmailAddress
                 ' Blank logged-on and unticked boxes match a freshly loaded row, so the next bulk
                 ' save writes "NONE".
                 .Rows(intNextGridRow).Cells(4).Value = ""
@@ -284,7 +283,7 @@ Public Class frmMaintainUsers
             End With
         End If
 
-        objClass = Nothing
+        cUser = Nothing
 
         ClearItemArea()
 
@@ -320,7 +319,7 @@ Public Class frmMaintainUsers
         dgvUsers.Rows.Clear()
         Dim drLookupRow As DataRow
         For intLoop = 0 To dstLookup.Tables(0).Rows.Count - 1
-            drLookupRow = CType(dstLookup.Tables(0).Rows(intLoop), DataRow)
+            drLookupRow = dstLookup.Tables(0).Rows(intLoop)
             With dgvUsers
                 .Rows.Add()
                 .Rows(intLoop).Cells(0).Value = drLookupRow("USERNAME")
@@ -365,19 +364,19 @@ Public Class frmMaintainUsers
                 txtUserName.Focus()
                 Exit Function
             Else
-                Dim objClass As clsPRWUser
-                objClass = New clsPRWUser
-                objClass.ConnectString = gdl.ConnectString
-                objClass.Username = txtUserName.Text
+                Dim cUser As clsPRWUser
+                cUser = New clsPRWUser
+                cUser.ConnectString = gdl.ConnectString
+                cUser.Username = txtUserName.Text
                 ' Retrieve succeeding means the logon already exists. This is checked only when
                 ' adding, because the logon box is disabled while updating.
-                If objClass.Retrieve Then
+                If cUser.Retrieve Then
                     MessageBox.Show("The user logon you entered is already in use!", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     txtUserName.Focus()
-                    objClass = Nothing
+                    cUser = Nothing
                     Exit Function
                 End If
-                objClass = Nothing
+                cUser = Nothing
             End If
         End If
 

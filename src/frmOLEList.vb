@@ -95,7 +95,7 @@ Public Class frmOLEList
         Dim di As New DirectoryInfo(mstrPath)
 
         'Get files in Requisitions starting with Ref and this number: "Ref 1 *" leaves out "Ref 12 ..."
-        Dim mstrName As String = "Ref " & Me.mintRefNo.ToString & " *.docx"
+        Dim strSearchPattern As String = "Ref " & Me.mintRefNo.ToString & " *.docx"
 
 
         With Me.lstWordfiles
@@ -103,7 +103,7 @@ Public Class frmOLEList
             Dim fi As FileInfo
             ' Only .docx files in the Requisitions folder whose names start with "Ref " and the
             ' reference number are listed, as bare file names without their folder.
-            For Each fi In di.GetFiles(mstrName)
+            For Each fi In di.GetFiles(strSearchPattern)
                 .Items.Add(fi.Name)
             Next
 

@@ -239,13 +239,13 @@ Public Class frmSelectReq
     Handles btnMore.Click
 
     ' Each toggle resets the reference choice to "<?>" before showing or hiding its controls.
-    Dim mblnMoreVisible As Boolean = (btnMore.Text = "More...")
+    Dim blnMoreVisible As Boolean = (btnMore.Text = "More...")
     cboRef.Text = "<?>"
-    lblRef.Visible = mblnMoreVisible
-    cboRef.Visible = mblnMoreVisible
-    lblRefValue.Visible = mblnMoreVisible
-    txtRefValue.Visible = mblnMoreVisible
-    cboRefValue.Visible = mblnMoreVisible
+    lblRef.Visible = blnMoreVisible
+    cboRef.Visible = blnMoreVisible
+    lblRefValue.Visible = blnMoreVisible
+    txtRefValue.Visible = blnMoreVisible
+    cboRefValue.Visible = blnMoreVisible
     If btnMore.Text = "More..." Then btnMore.Text = "Less..." Else btnMore.Text = "More..."
 
   End Sub
@@ -256,8 +256,8 @@ Public Class frmSelectReq
     Handles btnSearch.Click
 
     ' The connection is opened outside the Try, so a connection failure is not caught here.
-    Dim mcnSearch As New SqlClient.SqlConnection
-    Dim mstrSQL As String
+    Dim cnnSearch As New SqlClient.SqlConnection
+    Dim strSQL As String
 
     lvwDocuments.Items.Clear()
     lvwDocItems.Items.Clear()
@@ -288,44 +288,44 @@ Public Class frmSelectReq
 
     'Build Search SQL
     '----------------
-    mcnSearch.ConnectionString = gdl.ConnectString
-    mcnSearch.Open()
+    cnnSearch.ConnectionString = gdl.ConnectString
+    cnnSearch.Open()
 
     Try
 
       Dim myCommand As New SqlCommand
-      myCommand.Connection = mcnSearch
+      myCommand.Connection = cnnSearch
 
-      mstrSQL = "SELECT DOCUMENT_NO," & vbNewLine
-      mstrSQL += " DOCUMENT_DATE," & vbNewLine
-      mstrSQL += " ACCOUNT_TITLE" & vbNewLine
-      mstrSQL += " FROM DSDBA.DOCUMENTS" & vbNewLine
-      mstrSQL += " WHERE COMPANY = @COMPANY" & vbNewLine
+      strSQL = "SELECT DOCUMENT_NO," & vbNewLine
+      strSQL += " DOCUMENT_DATE," & vbNewLine
+      strSQL += " ACCOUNT_TITLE" & vbNewLine
+      strSQL += " FROM DSDBA.DOCUMENTS" & vbNewLine
+      strSQL += " WHERE COMPANY = @COMPANY" & vbNewLine
       myCommand.Parameters.AddWithValue("@COMPANY", gdl.CompanyCode)
 
       If txtRequisitioner.Text <> "" Then
-        mstrSQL += " AND REFERENCE_" & gcRWS.RefForRequisitioner & " = @REQUISITIONER" & vbNewLine
+        strSQL += " AND REFERENCE_" & gcRWS.RefForRequisitioner & " = @REQUISITIONER" & vbNewLine
         myCommand.Parameters.AddWithValue("@REQUISITIONER", txtRequisitioner.Text)
       End If
       If txtUserReference.Text <> "" Then
-        mstrSQL += " AND REFERENCE_" & gcRWS.RefForUserRef & " = @USER_REF" & vbNewLine
+        strSQL += " AND REFERENCE_" & gcRWS.RefForUserRef & " = @USER_REF" & vbNewLine
         myCommand.Parameters.AddWithValue("@USER_REF", txtUserReference.Text)
       End If
 
       If cboTemplates.SelectedIndex > 0 Then
-        mstrSQL += " AND PROTOTYPE_NO = @PROTOTYPE_NO" & vbNewLine
+        strSQL += " AND PROTOTYPE_NO = @PROTOTYPE_NO" & vbNewLine
         myCommand.Parameters.AddWithValue("@PROTOTYPE_NO", CStr(cboTemplates.SelectedValue))
         ' The requisition number alone is not the stored document number. It is prefixed with the
         ' retrieved prototype's DocumentLabel, so a label "RQ" and number 123 search for "RQ123".
         ' That is why it is used only when a template is chosen.
         If Not txtReqNo.Text = "" And IsNumeric(txtReqNo.Text) Then
-          mstrSQL += " AND DOCUMENT_NO = @DOCUMENT_NO" & vbNewLine
+          strSQL += " AND DOCUMENT_NO = @DOCUMENT_NO" & vbNewLine
           myCommand.Parameters.AddWithValue("@DOCUMENT_NO", mcPT.DocumentLabel & txtReqNo.Text)
         End If
       End If
 
       If cboSupplier.SelectedIndex > 0 Then
-        mstrSQL += " AND ACCOUNT = @ACCOUNT" & vbNewLine
+        strSQL += " AND ACCOUNT = @ACCOUNT" & vbNewLine
         myCommand.Parameters.AddWithValue("@ACCOUNT", CStr(cboSupplier.SelectedValue))
       End If
 
@@ -336,7 +336,7 @@ Public Class frmSelectReq
           Call txtDatesFrom.Focus()
           Exit Sub
         Else
-          mstrSQL += " AND DOCUMENT_DATE >= @DATE_FROM" & vbNewLine
+          strSQL += " AND DOCUMENT_DATE >= @DATE_FROM" & vbNewLine
           myCommand.Parameters.AddWithValue("@DATE_FROM", ssSQLDateString(txtDatesFrom.Text))
         End If
       End If
@@ -346,7 +346,7 @@ Public Class frmSelectReq
           Call txtDatesTo.Focus()
           Exit Sub
         Else
-          mstrSQL += " AND DOCUMENT_DATE <= @DATE_TO" & vbNewLine
+          strSQL += " AND DOCUMENT_DATE <= @DATE_TO" & vbNewLine
           myCommand.Parameters.AddWithValue("@DATE_TO", ssSQLDateString2359(txtDatesTo.Text))
         End If
       End If
@@ -355,19 +355,19 @@ Public Class frmSelectReq
         If txtRefValue.Visible And txtRefValue.Text <> "" Then
           ' cboRef.Text must be a reference number here. CInt of "<?>" would throw, and the search
           ' would end with its error shown.
-          mstrSQL += " AND REFERENCE_" & CInt(cboRef.Text) & " = @REF_VALUE" & vbNewLine
+          strSQL += " AND REFERENCE_" & CInt(cboRef.Text) & " = @REF_VALUE" & vbNewLine
           myCommand.Parameters.AddWithValue("@REF_VALUE", txtRefValue.Text)
         End If
         If cboRefValue.Visible And cboRefValue.Text <> "" Then
-          mstrSQL += " AND REFERENCE_" & CInt(cboRef.Text) & " = @REF_LIST_VALUE" & vbNewLine
+          strSQL += " AND REFERENCE_" & CInt(cboRef.Text) & " = @REF_LIST_VALUE" & vbNewLine
           myCommand.Parameters.AddWithValue("@REF_LIST_VALUE", cboRefValue.Text)
         End If
       End If
 
       ' Ordinals refer to the select list: supplier title, then date, then document number.
-      mstrSQL += " ORDER BY 3, 2, 1"
+      strSQL += " ORDER BY 3, 2, 1"
 
-      myCommand.CommandText = mstrSQL
+      myCommand.CommandText = strSQL
 
       Dim myDataAdapter As New SqlDataAdapter
       Dim myDataSet As New DataSet("dsLookup")
@@ -379,13 +379,13 @@ Public Class frmSelectReq
 
       Dim myRow As DataRow
 
-      For mintItem = 0 To myDataSet.Tables(0).Rows.Count - 1
+      For intItem = 0 To myDataSet.Tables(0).Rows.Count - 1
 
-        myRow = myDataSet.Tables(0).Rows(mintItem)
+        myRow = myDataSet.Tables(0).Rows(intItem)
         ' Item indexes match the row indexes because the list was cleared before the query.
         lvwDocuments.Items.Add(myRow(0))
-        lvwDocuments.Items(mintItem).SubItems.Add(Format(myRow(1), "dd/MM/yyyy"))
-        lvwDocuments.Items(mintItem).SubItems.Add(myRow(2).ToString)
+        lvwDocuments.Items(intItem).SubItems.Add(Format(myRow(1), "dd/MM/yyyy"))
+        lvwDocuments.Items(intItem).SubItems.Add(myRow(2).ToString)
 
       Next
 
@@ -396,7 +396,7 @@ Public Class frmSelectReq
       MessageBox.Show("Error searching:" & vbNewLine & ex.Message, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
     Finally
       ' Also reached when an invalid date ends the search early.
-      mcnSearch.Close()
+      cnnSearch.Close()
     End Try
 
   End Sub
@@ -444,21 +444,21 @@ Public Class frmSelectReq
         ByVal strLabel As String, _
         ByVal intRef As Integer)
 
-    Dim mcnSearch As New SqlClient.SqlConnection
-    Dim mstrSQL As String
-    Dim mstrType As String
+    Dim cnnSearch As New SqlClient.SqlConnection
+    Dim strSQL As String
+    Dim strRefDataType As String
 
-    mcnSearch.ConnectionString = gdl.ConnectString
-    mcnSearch.Open()
+    cnnSearch.ConnectionString = gdl.ConnectString
+    cnnSearch.Open()
 
-    mstrSQL = "SELECT DISPLAY_TYPE," & vbNewLine
+    strSQL = "SELECT DISPLAY_TYPE," & vbNewLine
     ' A field with no heading falls back to "REFERENCE n".
-    mstrSQL += " ISNULL(HEADING, 'REFERENCE " & intRef.ToString & "')" & vbNewLine
-    mstrSQL += " FROM DSDBA.TEXT_FIELDS" & vbNewLine
-    mstrSQL += " WHERE DOCUMENT_LABEL = @LABEL" & vbNewLine
-    mstrSQL += " AND FIELD_NAME = 'REFERENCE_" & intRef.ToString & "'"
+    strSQL += " ISNULL(HEADING, 'REFERENCE " & intRef.ToString & "')" & vbNewLine
+    strSQL += " FROM DSDBA.TEXT_FIELDS" & vbNewLine
+    strSQL += " WHERE DOCUMENT_LABEL = @LABEL" & vbNewLine
+    strSQL += " AND FIELD_NAME = 'REFERENCE_" & intRef.ToString & "'"
 
-    Dim myCommand As New SqlCommand(mstrSQL, mcnSearch)
+    Dim myCommand As New SqlCommand(strSQL, cnnSearch)
     myCommand.Parameters.AddWithValue("@LABEL", strLabel)
     Dim myDataAdapter As New SqlDataAdapter
     Dim myDataSet As New DataSet("dsLookup1")
@@ -471,23 +471,23 @@ Public Class frmSelectReq
     ' With no TEXT_FIELDS row the type stays empty, both value controls are shown and the UDI step
     ' treats it as free text.
     If myDataSet.Tables(0).Rows.Count = 0 Then
-      mstrType = ""
+      strRefDataType = ""
       cboRefValue.Visible = True
       txtRefValue.Visible = True
       lblRefValue.Text = "Reference " + intRef.ToString
     Else
       Dim drTF As DataRow = myDataSet.Tables(0).Rows(0)
-      mstrType = drTF(0)
-      Select Case mstrType
+      strRefDataType = drTF(0)
+      Select Case strRefDataType
         Case "LB"
           cboRefValue.Visible = True
           txtRefValue.Visible = False
           lblRefValue.Text = drTF(1)
-          mstrSQL = "SELECT VALUE FROM DSDBA.TEXT_FIELD_LOOKUPS" & vbNewLine
-          mstrSQL += " WHERE DOCUMENT_LABEL = @LABEL" & vbNewLine
-          mstrSQL += " AND FIELD_NAME = 'REFERENCE_" & intRef.ToString & "'" & vbNewLine
-          mstrSQL += " ORDER BY VALUE" & vbNewLine
-          Dim myCommand1 As New SqlCommand(mstrSQL, mcnSearch)
+          strSQL = "SELECT VALUE FROM DSDBA.TEXT_FIELD_LOOKUPS" & vbNewLine
+          strSQL += " WHERE DOCUMENT_LABEL = @LABEL" & vbNewLine
+          strSQL += " AND FIELD_NAME = 'REFERENCE_" & intRef.ToString & "'" & vbNewLine
+          strSQL += " ORDER BY VALUE" & vbNewLine
+          Dim myCommand1 As New SqlCommand(strSQL, cnnSearch)
           myCommand1.Parameters.AddWithValue("@LABEL", strLabel)
           Dim myDataAdapter1 As New SqlDataAdapter
           Dim myDataSet1 As New DataSet("dsLookup2")
@@ -516,12 +516,12 @@ Public Class frmSelectReq
       End Select
     End If
 
-    mstrSQL = "SELECT ACCESS_ALLOWED FROM DSDBA.UDI" & vbNewLine
-    mstrSQL += " WHERE FIELD_NAME = 'REFERENCE_" & intRef.ToString & "'" & vbNewLine
-    mstrSQL += " AND PROTOTYPE_NO = " & intProto & vbNewLine
-    mstrSQL += " AND INPUT_METHOD = 'STANDARD'" & vbNewLine
+    strSQL = "SELECT ACCESS_ALLOWED FROM DSDBA.UDI" & vbNewLine
+    strSQL += " WHERE FIELD_NAME = 'REFERENCE_" & intRef.ToString & "'" & vbNewLine
+    strSQL += " AND PROTOTYPE_NO = " & intProto & vbNewLine
+    strSQL += " AND INPUT_METHOD = 'STANDARD'" & vbNewLine
 
-    Dim myCommand2 As New SqlCommand(mstrSQL, mcnSearch)
+    Dim myCommand2 As New SqlCommand(strSQL, cnnSearch)
     Dim myDataAdapter2 As New SqlDataAdapter
     Dim myDataSet2 As New DataSet("dsLookup2")
 
@@ -533,7 +533,7 @@ Public Class frmSelectReq
     ' Only whether a UDI row exists makes a difference: with one, the value control's back colour
     ' is reset to the normal window colour.
     If myDataSet2.Tables(0).Rows.Count = 0 Then
-      Select Case mstrType
+      Select Case strRefDataType
         Case "LB"
           cboRefValue.Visible = True
         Case "CB"
@@ -544,7 +544,7 @@ Public Class frmSelectReq
       lblRefValue.Visible = True
     Else
       Dim drUDI As DataRow = myDataSet2.Tables(0).Rows(0)
-      Select Case mstrType
+      Select Case strRefDataType
         Case "LB"
           cboRefValue.Visible = True
           cboRefValue.BackColor = System.Drawing.Color.FromKnownColor(Drawing.KnownColor.Window)
@@ -563,7 +563,7 @@ Public Class frmSelectReq
     myDataAdapter2 = Nothing
     myDataSet2 = Nothing
 
-    mcnSearch.Close()
+    cnnSearch.Close()
 
   End Sub
 
@@ -573,33 +573,33 @@ Public Class frmSelectReq
   ''' </summary>
   Private Sub PopulateDocItems()
 
-    Dim mcnSearch As New SqlClient.SqlConnection
-    Dim mstrSQL As String
+    Dim cnnSearch As New SqlClient.SqlConnection
+    Dim strSQL As String
 
     lvwDocItems.Items.Clear()
 
     'Build Search SQL
     '----------------
-    mcnSearch.ConnectionString = gdl.ConnectString
-    mcnSearch.Open()
+    cnnSearch.ConnectionString = gdl.ConnectString
+    cnnSearch.Open()
 
     Try
 
-      mstrSQL = "SELECT DI.ITEM_ID," & vbNewLine
+      strSQL = "SELECT DI.ITEM_ID," & vbNewLine
       ' Quantities are shown in the line's own unit: a stored quantity of 24 with a CONV_FACTOR of
       ' 12 displays as 2. A zero factor raises an error, which the catch below shows, leaving
       ' the item list empty.
-      mstrSQL += " DI.QUANTITY / U.CONV_FACTOR," & vbNewLine
-      mstrSQL += " U.DESCRIPTION," & vbNewLine
-      mstrSQL += " DI.DESCRIPTION" & vbNewLine
-      mstrSQL += " FROM DSDBA.DOCUMENT_ITEMS DI" & vbNewLine
-      mstrSQL += " INNER JOIN DSDBA.UNITS_OF_MEASURE U" & vbNewLine
-      mstrSQL += " ON DI.UOM_CODE = U.UOM_CODE" & vbNewLine
-      mstrSQL += " WHERE DI.COMPANY = @COMPANY" & vbNewLine
-      mstrSQL += " AND DI.DOCUMENT_NO = @DOCUMENT_NO" & vbNewLine
-      mstrSQL += " ORDER BY DI.ITEM_ID, DI.REPLICA_ITEM_SEQ"
+      strSQL += " DI.QUANTITY / U.CONV_FACTOR," & vbNewLine
+      strSQL += " U.DESCRIPTION," & vbNewLine
+      strSQL += " DI.DESCRIPTION" & vbNewLine
+      strSQL += " FROM DSDBA.DOCUMENT_ITEMS DI" & vbNewLine
+      strSQL += " INNER JOIN DSDBA.UNITS_OF_MEASURE U" & vbNewLine
+      strSQL += " ON DI.UOM_CODE = U.UOM_CODE" & vbNewLine
+      strSQL += " WHERE DI.COMPANY = @COMPANY" & vbNewLine
+      strSQL += " AND DI.DOCUMENT_NO = @DOCUMENT_NO" & vbNewLine
+      strSQL += " ORDER BY DI.ITEM_ID, DI.REPLICA_ITEM_SEQ"
 
-      Dim myCommand As New SqlCommand(mstrSQL, mcnSearch)
+      Dim myCommand As New SqlCommand(strSQL, cnnSearch)
       myCommand.Parameters.AddWithValue("@COMPANY", gdl.CompanyCode)
       myCommand.Parameters.AddWithValue("@DOCUMENT_NO", mstrSelectedDocument)
 
@@ -613,12 +613,12 @@ Public Class frmSelectReq
 
       Dim myRow As DataRow
 
-      For mintItem = 0 To myDataSet.Tables(0).Rows.Count - 1
-        myRow = myDataSet.Tables(0).Rows(mintItem)
+      For intItem = 0 To myDataSet.Tables(0).Rows.Count - 1
+        myRow = myDataSet.Tables(0).Rows(intItem)
         lvwDocItems.Items.Add(myRow(0))
-        lvwDocItems.Items(mintItem).SubItems.Add(myRow(1))
-        lvwDocItems.Items(mintItem).SubItems.Add(myRow(2))
-        lvwDocItems.Items(mintItem).SubItems.Add(myRow(3))
+        lvwDocItems.Items(intItem).SubItems.Add(myRow(1))
+        lvwDocItems.Items(intItem).SubItems.Add(myRow(2))
+        lvwDocItems.Items(intItem).SubItems.Add(myRow(3))
       Next
 
       myDataAdapter = Nothing
@@ -631,7 +631,7 @@ Public Class frmSelectReq
       MessageBox.Show("Error loading the requisition's items:" & vbNewLine & ex.Message, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
     End Try
 
-    mcnSearch.Close()
+    cnnSearch.Close()
 
   End Sub
 
