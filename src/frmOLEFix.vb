@@ -17,8 +17,6 @@ Public Class frmOLEFix
     Private mcPT As clsPrototype
 
     Private Sub Me_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim strPath As String
-
         mstrMyRegistryKey = gstrSystemKeys(2) & "\OLE Fix"
         ssCreateKeyInHKCU(mstrMyRegistryKey)
 
@@ -52,8 +50,7 @@ Public Class frmOLEFix
         txtDateFrom.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date From", Format(ssFirstOfThisMonth(Date.Today), "d"), False)
         txtDateTo.Text = ssReadKeyInHKCU(mstrMyRegistryKey, "Date To", Format(Date.Today, "d"), False)
 
-        strPath = ssFolderAppDataMelviza("Requisitions")
-        mstrTempFileName = strPath & "TempWordFile.docx"
+        mstrTempFileName = ssFolderAppDataMelviza("Requisitions") & "TempWordFile.docx"
 
         ' Search stays off until a reference value is typed or All requisitions is checked.
         Me.DisableOKButton()
@@ -121,14 +118,9 @@ Public Class frmOLEFix
     End Sub
 
     Private Sub chkAllReqs_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAllReqs.CheckedChanged
-        Dim blnEnablled As Boolean
-
         ' Checking forces Search on. Unchecking leaves it as it was.
-        blnEnablled = btnSearch.Enabled
         If chkAllReqs.Checked Then
             btnSearch.Enabled = True
-        Else
-            btnSearch.Enabled = blnEnablled
         End If
 
         ' With All requisitions the search skips the prototype and reference clauses, so their
@@ -204,12 +196,6 @@ Public Class frmOLEFix
         ssWriteKeyInHKCU(mstrMyRegistryKey, "Date From", txtDateFrom.Text)
         ssWriteKeyInHKCU(mstrMyRegistryKey, "Date To", txtDateTo.Text)
 
-
-        If chkUnPriced.Checked Then
-            ssWriteKeyInHKCU(mstrMyRegistryKey, "UnPriced Template", CStr(cboTemplates.SelectedValue))
-        Else
-            ssWriteKeyInHKCU(mstrMyRegistryKey, "Priced Template", CStr(cboTemplates.SelectedValue))
-        End If
 
         If chkUnPriced.Checked Then
             ssWriteKeyInHKCU(mstrMyRegistryKey, "UnPriced Template", CStr(cboTemplates.SelectedValue))
@@ -348,7 +334,7 @@ Public Class frmOLEFix
     ''' warned and no selection is restored.
     ''' </summary>
     Private Sub PopulatePrototypes()
-        Dim strRequisitionType As String
+        Dim strTorP As String
         Dim lngPrototypesFound As Integer
         Dim blnShowAll As Boolean
 
@@ -356,12 +342,12 @@ Public Class frmOLEFix
         blnShowAll = Not chkUnPriced.Checked
 
         If rbTemplates.Checked Then
-            strRequisitionType = "T"
+            strTorP = "T"
         Else
-            strRequisitionType = "P"
+            strTorP = "P"
         End If
 
-        lngPrototypesFound = CInt(clsTaltavelPopulate.PopulateUserPrototypesCombo(clsGlobals.gdl, cboTemplates, "PU", "RQ", strRequisitionType, False, Nothing, "", "", "", False, True, blnShowAll, False))
+        lngPrototypesFound = clsTaltavelPopulate.PopulateUserPrototypesCombo(clsGlobals.gdl, cboTemplates, "PU", "RQ", strTorP, False, Nothing, "", "", "", False, True, blnShowAll, False)
 
         If lngPrototypesFound = 0 Then
             MessageBox.Show("You don't have access to any Requisition templates. Cannot Continue.", clsGlobals.gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
