@@ -380,24 +380,19 @@ Partial Public Class frmWizard
         ' fails.
         mstrItemID = lstTransferItems.SelectedValue
 
-        Dim strNominal As String, strAccount As String, strAccount2 As String
+        Dim cItem As New clsItem
+        cItem.ConnectString = gdl.ConnectString
+        cItem.Company = gdl.CompanyCode
+        cItem.ItemId = mstrItemID
 
-        Dim mcItm As New clsItem
-        mcItm.ConnectString = gdl.ConnectString
-        mcItm.Company = gdl.CompanyCode
-        mcItm.ItemId = mstrItemID
-
-        If mcItm.Retrieve(False, False) Then
-            lblUoMTF.Text = mcItm.StockUoMName
+        If cItem.Retrieve(False, False) Then
+            lblUoMTF.Text = cItem.StockUoMName
             txtQtyTF.Text = "" ' clear quantity
             txtQtyTF.Focus()   ' wait for user to type in quantity
 
-            strNominal = mcItm.StockNominal
-            strAccount = mcItm.StockAccount
-            strAccount2 = mcItm.StockAccount2
-            txtNominal.Text = strNominal
-            txt1Acc.Text = strAccount
-            txt2Acc.Text = strAccount2
+            txtNominal.Text = cItem.StockNominal
+            txt1Acc.Text = cItem.StockAccount
+            txt2Acc.Text = cItem.StockAccount2
 
             ' Got them all ? continue ...
             If CompleteMasks() Then
@@ -446,7 +441,7 @@ Partial Public Class frmWizard
         If mblnPopping Then Exit Sub
 
         Dim strDescription As String, dblPrice As Double
-        Dim mcAI As clsAccountItem = Nothing
+        Dim cAccItem As clsAccountItem = Nothing
 
         ' Index 0 skips the lookup and falls through to the reset block at the end.
         If cboItems.SelectedIndex <> 0 Then
@@ -475,22 +470,22 @@ Partial Public Class frmWizard
                 If chkSuppItems.Checked Then
                     ' Defined for the supplier, so override the default description and prices
                     ' with supplier's versions
-                    mcAI = New clsAccountItem
-                    mcAI.ConnectString = gdl.ConnectString
-                    mcAI.Company = gdl.CompanyCode
-                    mcAI.ItemId = mstrItemID
-                    mcAI.Ledger = cboLedgers.SelectedValue
-                    mcAI.Account = lstSupplier.SelectedValue
-                    If Not mcAI.RetrieveCurrent() Then
+                    cAccItem = New clsAccountItem
+                    cAccItem.ConnectString = gdl.ConnectString
+                    cAccItem.Company = gdl.CompanyCode
+                    cAccItem.ItemId = mstrItemID
+                    cAccItem.Ledger = cboLedgers.SelectedValue
+                    cAccItem.Account = lstSupplier.SelectedValue
+                    If Not cAccItem.RetrieveCurrent() Then
                         MessageBox.Show("Can't retrieve account item " & mstrItemID & "!" & vbNewLine & _
                             "Please contact support, quoting:" & vbNewLine & _
-                            mcAI.ErrorMessage, _
+                            cAccItem.ErrorMessage, _
                             gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         Exit Sub
                     End If
 
                     ' Set description 
-                    strDescription = mcAI.Description
+                    strDescription = cAccItem.Description
                     If strDescription = "" Then
                         strDescription = mcI.PurchaseDescription
                     End If
@@ -511,9 +506,9 @@ Partial Public Class frmWizard
                 ' Default catalogue num
                 txtCatNo.Text = ""
 
-                ' mcAI was created above under the same chkSuppItems condition.
+                ' cAccItem was created above under the same chkSuppItems condition.
                 If chkSuppItems.Checked Then
-                    dblPrice = mcAI.ItemPrice
+                    dblPrice = cAccItem.ItemPrice
                 Else
                     ' Set price using standard price
                     dblPrice = clsTaltavelLookups.GetStandardItemPrice(gdl, mstrItemID, "PU")
@@ -555,7 +550,7 @@ Partial Public Class frmWizard
                         txtDescription.ReadOnly = True
                     End If
                     txtQty.Focus()
-                    mcAI = Nothing
+                    cAccItem = Nothing
                     Exit Sub
                 End If
             End If

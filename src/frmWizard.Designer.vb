@@ -8,7 +8,7 @@ Partial Class frmWizard
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmWizard))
         Me.gbWizInfo = New System.Windows.Forms.GroupBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.cmdGetAttachment = New System.Windows.Forms.Button()
         Me.chkStraightToItems = New System.Windows.Forms.CheckBox()
         Me.chkQuickStart = New System.Windows.Forms.CheckBox()
         Me.txtRequisitioner = New System.Windows.Forms.TextBox()
@@ -103,7 +103,7 @@ Partial Class frmWizard
         Me.lbl1Acc = New System.Windows.Forms.Label()
         Me.txtNominal = New System.Windows.Forms.TextBox()
         Me.lblNominal = New System.Windows.Forms.Label()
-        Me.lnlNext5 = New System.Windows.Forms.Label()
+        Me.lblNextItems = New System.Windows.Forms.Label()
         Me.txtItemRef = New System.Windows.Forms.TextBox()
         Me.lblItemReference = New System.Windows.Forms.Label()
         Me.txtItemComments = New System.Windows.Forms.TextBox()
@@ -176,7 +176,7 @@ Partial Class frmWizard
         '
         'gbWizInfo
         '
-        Me.gbWizInfo.Controls.Add(Me.Button1)
+        Me.gbWizInfo.Controls.Add(Me.cmdGetAttachment)
         Me.gbWizInfo.Controls.Add(Me.chkStraightToItems)
         Me.gbWizInfo.Controls.Add(Me.chkQuickStart)
         Me.gbWizInfo.Controls.Add(Me.txtRequisitioner)
@@ -188,14 +188,14 @@ Partial Class frmWizard
         Me.gbWizInfo.TabStop = False
         Me.gbWizInfo.Text = "Information"
         '
-        'Button1
+        'cmdGetAttachment
         '
-        Me.Button1.Location = New System.Drawing.Point(482, 31)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 23)
-        Me.Button1.TabIndex = 3
-        Me.Button1.Text = "Button1"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.cmdGetAttachment.Location = New System.Drawing.Point(482, 31)
+        Me.cmdGetAttachment.Name = "cmdGetAttachment"
+        Me.cmdGetAttachment.Size = New System.Drawing.Size(75, 23)
+        Me.cmdGetAttachment.TabIndex = 3
+        Me.cmdGetAttachment.Text = "Button1"
+        Me.cmdGetAttachment.UseVisualStyleBackColor = True
         '
         'chkStraightToItems
         '
@@ -1054,7 +1054,7 @@ Partial Class frmWizard
         Me.gbWizItems.Controls.Add(Me.lbl1Acc)
         Me.gbWizItems.Controls.Add(Me.txtNominal)
         Me.gbWizItems.Controls.Add(Me.lblNominal)
-        Me.gbWizItems.Controls.Add(Me.lnlNext5)
+        Me.gbWizItems.Controls.Add(Me.lblNextItems)
         Me.gbWizItems.Controls.Add(Me.txtItemRef)
         Me.gbWizItems.Controls.Add(Me.lblItemReference)
         Me.gbWizItems.Controls.Add(Me.txtItemComments)
@@ -1172,14 +1172,14 @@ Partial Class frmWizard
         Me.lblNominal.TabIndex = 33
         Me.lblNominal.Text = "Nominal mask"
         '
-        'lnlNext5
+        'lblNextItems
         '
-        Me.lnlNext5.AutoSize = True
-        Me.lnlNext5.Location = New System.Drawing.Point(327, 320)
-        Me.lnlNext5.Name = "lnlNext5"
-        Me.lnlNext5.Size = New System.Drawing.Size(223, 13)
-        Me.lnlNext5.TabIndex = 32
-        Me.lnlNext5.Text = "When you've added all your items, click 'Next'"
+        Me.lblNextItems.AutoSize = True
+        Me.lblNextItems.Location = New System.Drawing.Point(327, 320)
+        Me.lblNextItems.Name = "lblNextItems"
+        Me.lblNextItems.Size = New System.Drawing.Size(223, 13)
+        Me.lblNextItems.TabIndex = 32
+        Me.lblNextItems.Text = "When you've added all your items, click 'Next'"
         '
         'txtItemRef
         '

@@ -7,7 +7,7 @@ Partial Public Class frmWizard
         On Error GoTo NotFound
 
         'Almost exactly the inverse of Sub AddToGrid
-        Dim strEditLineNo As String, lngEditRowNo As Integer, lngItemRowNo As Integer
+        Dim strEditLineNo As String, lngEditLineNo As Integer, lngItemRowNo As Integer
         Dim intOldRow As Integer = mintRow, dblOldTotal As Double = mdblRunningTotal
         Dim xlApp As Microsoft.Office.Interop.Excel.Application
 
@@ -19,7 +19,7 @@ Partial Public Class frmWizard
 
             strEditLineNo = InputBox("Enter the Line number of the item you want to edit (as shown in column A)", gdl.AppAndVersion(2), mintRow - 9)
             If strEditLineNo = "" Then Exit Sub
-            lngEditRowNo = Convert.ToInt16(strEditLineNo)
+            lngEditLineNo = Convert.ToInt16(strEditLineNo)
 
             'Check that the row is not blank
             lngItemRowNo = 8
@@ -29,12 +29,12 @@ Partial Public Class frmWizard
                 lngItemRowNo = lngItemRowNo + 1
             End While
 
-            If lngEditRowNo < 1 OrElse lngItemRowNo <= lngEditRowNo + 8 Then
-                MessageBox.Show("There is nothing to edit on Line " & lngEditRowNo, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            If lngEditLineNo < 1 OrElse lngItemRowNo <= lngEditLineNo + 8 Then
+                MessageBox.Show("There is nothing to edit on Line " & lngEditLineNo, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
 
-            mintRow = lngEditRowNo + 8
+            mintRow = lngEditLineNo + 8
 
             UnLockWorksheet()
 
@@ -117,7 +117,7 @@ NotFound:
         MessageBox.Show("Can't retrieve item for editing. The item on this line might not be in the items drop-down for some reason.", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Sub
     Private Sub DeleteItemFromExcel()
-        Dim strDeleteLineNo As String, lngDeleteRowNo As Integer, lngItemRowNo As Integer, lngBlankRowNo As Integer, i As Integer
+        Dim strDeleteLineNo As String, lngDeleteLineNo As Integer, lngItemRowNo As Integer, lngBlankRowNo As Integer, i As Integer
         Dim xlApp As Microsoft.Office.Interop.Excel.Application
 
         If MessageBox.Show("This will delete an item from the requisition. Are you sure?", gdl.AppAndVersion(2), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
@@ -128,7 +128,7 @@ NotFound:
 
             If strDeleteLineNo = "" Then Exit Sub
 
-            If Not Integer.TryParse(strDeleteLineNo, lngDeleteRowNo) Then lngDeleteRowNo = 0
+            If Not Integer.TryParse(strDeleteLineNo, lngDeleteLineNo) Then lngDeleteLineNo = 0
 
             xlApp = Globals.ThisAddIn.Application
             'Check that the row is not blank
@@ -137,7 +137,7 @@ NotFound:
                 lngItemRowNo = lngItemRowNo + 1
             End While
 
-            If lngDeleteRowNo < 1 OrElse lngItemRowNo <= lngDeleteRowNo + 8 Then
+            If lngDeleteLineNo < 1 OrElse lngItemRowNo <= lngDeleteLineNo + 8 Then
                 MessageBox.Show("There is nothing to delete on Line " & strDeleteLineNo, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
@@ -146,15 +146,15 @@ NotFound:
 
             'Update the running total
             If rbTransfer.Checked = False Then
-                mdblRunningTotal -= xlApp.Cells(lngDeleteRowNo + 8, 8).Value
+                mdblRunningTotal -= xlApp.Cells(lngDeleteLineNo + 8, 8).Value
                 xlApp.Cells(4, 11) = mdblRunningTotal
                 Me.txtRunTot.Text = Format(mdblRunningTotal, "£0.00")
             End If
 
-            xlApp.Rows(lngDeleteRowNo + 8).Select()
+            xlApp.Rows(lngDeleteLineNo + 8).Select()
             ' Rows below move up, so every later line drops one row and is renumbered below.
             xlApp.Selection.Delete(shift:=Microsoft.Office.Interop.Excel.XlDirection.xlUp)
-            xlApp.Cells(lngDeleteRowNo + 8, 1).Select()
+            xlApp.Cells(lngDeleteLineNo + 8, 1).Select()
 
             If rbTransfer.Checked = False Then
                 If Me.chkDefItem.Checked = True Then Me.chkDefItem.Checked = False

@@ -21,7 +21,7 @@ Partial Public Class frmWizard
     Private mstrOldUoM(2) As String
 
     'WinEd Workflow Walk-through 1
-    Private mcgReqNo As Integer = 18
+    Private mgcReqNo As Integer = 18
 
     'WinEd Workflow Walk-through 1
     Private mgcInfo As Integer = 0

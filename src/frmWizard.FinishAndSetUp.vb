@@ -493,11 +493,11 @@ Partial Public Class frmWizard
         Dim strText1 As String
         Dim strText2 As String
 
-        Dim trnsPriceInput As SqlConnection
+        Dim cnLookup As SqlConnection
 
-        trnsPriceInput = New SqlConnection
-        trnsPriceInput.ConnectionString = gdl.ConnectString
-        trnsPriceInput.Open()
+        cnLookup = New SqlConnection
+        cnLookup.ConnectionString = gdl.ConnectString
+        cnLookup.Open()
 
         ' Case Else in the Select below covers reference 6.
         For intRef As Short = 1 To 6
@@ -563,7 +563,7 @@ Partial Public Class frmWizard
             strText1 = strText1 + " WHERE DOCUMENT_LABEL = @DocumentLabel" + vbNewLine
             strText1 = strText1 + " AND FIELD_NAME = 'REFERENCE_" + intRef.ToString + "'"
 
-            Dim sCmd As New SqlCommand(strText1, trnsPriceInput)
+            Dim sCmd As New SqlCommand(strText1, cnLookup)
             ' If() sends an empty label instead of Nothing, because ADO.NET does not send a
             ' parameter whose value is null and the query would then fail.
             sCmd.Parameters.AddWithValue("@DocumentLabel", If(strLabel, ""))
@@ -604,7 +604,7 @@ Partial Public Class frmWizard
                         ' Lookup values are added to the combo in the ORDER BY VALUE order.
                         strText2 = strText2 + " ORDER BY VALUE" + vbNewLine
 
-                        sCmd2 = New SqlCommand(strText2, trnsPriceInput)
+                        sCmd2 = New SqlCommand(strText2, cnLookup)
                         sCmd2.Parameters.AddWithValue("@DocumentLabel", If(strLabel, ""))
                         sDA2 = New SqlDataAdapter
                         sDS2 = New DataSet("dsLookup2")
@@ -640,7 +640,7 @@ Partial Public Class frmWizard
             strText2 = strText2 + " AND PROTOTYPE_NO = " + intProto.ToString + vbNewLine
             strText2 = strText2 + " AND INPUT_METHOD = 'STANDARD'" + vbNewLine
 
-            sCmd2 = New SqlCommand(strText2, trnsPriceInput)
+            sCmd2 = New SqlCommand(strText2, cnLookup)
             sDA2 = New SqlDataAdapter
             sDS2 = New DataSet("dsLookup2")
 
@@ -735,7 +735,7 @@ Partial Public Class frmWizard
 
 
         Next
-        trnsPriceInput.Close()
+        cnLookup.Close()
     End Sub
 
     ''' <summary>

@@ -19,7 +19,6 @@ Partial Public Class frmWizard
         Dim lngCount As Integer = 0
         Dim cnLookup As New SqlClient.SqlConnection
         Dim strSQL As String
-        Dim intIndex As Integer = 0
         ' The connection is opened outside the Try, so a failure to connect reaches the caller,
         ' while a failing query is shown and leaves the count at 0.
         cnLookup.ConnectionString = gdl.ConnectString
@@ -309,7 +308,7 @@ Partial Public Class frmWizard
 
         UnLockWorksheet()
 
-        Dim wksW As Microsoft.Office.Interop.Excel.Application = Globals.ThisAddIn.Application
+        Dim xlApp As Microsoft.Office.Interop.Excel.Application = Globals.ThisAddIn.Application
         ' With no task selected, SelectedValue converts to 0.
         intTaskID = CType(cboTasks.SelectedValue, Integer)
 
@@ -351,21 +350,21 @@ Partial Public Class frmWizard
             ' Items that fail to load are skipped, so neither mintRow nor the line number advances
             ' for them.
             If itmN.Retrieve(False, False) Then
-                wksW.Cells(mintRow, 1) = gintItemCount + 1
+                xlApp.Cells(mintRow, 1) = gintItemCount + 1
                 ' The leading apostrophe makes Excel store the code as text, so codes that look
                 ' like numbers or dates keep their exact form. Column 20 does the same for the
                 ' unit code.
-                wksW.Cells(mintRow, 2).Formula = "'" & sRow.Item(0)
-                wksW.Cells(mintRow, 3) = (itmN.PurchaseDescription)
+                xlApp.Cells(mintRow, 2).Formula = "'" & sRow.Item(0)
+                xlApp.Cells(mintRow, 3) = (itmN.PurchaseDescription)
                 ' The task quantity is scaled by the factor UoMConvPUST returns for "ST". For
                 ' example, a quantity of 2 with a factor of 12 writes 24.
-                wksW.Cells(mintRow, 4) = sRow.Item(1) * UoMConvPUST(sRow.Item(0), "ST")
-                wksW.Cells(mintRow, 5) = (itmN.PurchaseUoMName)
-                wksW.Cells(mintRow, 20) = "'" & itmN.PurchUom
-                wksW.Cells(mintRow, 6) = "Unpriced"
-                wksW.Cells(mintRow, 8) = "Unpriced"
+                xlApp.Cells(mintRow, 4) = sRow.Item(1) * UoMConvPUST(sRow.Item(0), "ST")
+                xlApp.Cells(mintRow, 5) = (itmN.PurchaseUoMName)
+                xlApp.Cells(mintRow, 20) = "'" & itmN.PurchUom
+                xlApp.Cells(mintRow, 6) = "Unpriced"
+                xlApp.Cells(mintRow, 8) = "Unpriced"
 
-                If CType(Me.chkTaskComments.Checked, Boolean) Then wksW.Cells(mintRow, 10) = Me.cboTasks.Text
+                If Me.chkTaskComments.Checked Then xlApp.Cells(mintRow, 10) = Me.cboTasks.Text
                 ' mintRow must point at the next free line on entry. It is left pointing past the
                 ' last line written.
                 mintRow += 1
@@ -378,9 +377,9 @@ Partial Public Class frmWizard
         Next
 
         ' This is written once after the loop, even when no line was added.
-        wksW.Cells(4, 11) = "Unpriced"
+        xlApp.Cells(4, 11) = "Unpriced"
 
-        wksW = Nothing
+        xlApp = Nothing
         LockWorksheet()
 
     End Sub

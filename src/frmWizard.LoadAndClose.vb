@@ -10,7 +10,7 @@ Imports FenbeNix.Net
 Partial Public Class frmWizard
     Inherits FenbeNix.Net.frmMasterWizardForm
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdGetAttachment.Click
         Dim sOleObjectPath As String
         sOleObjectPath = ssFolderMyDocuments(True)
 
@@ -26,14 +26,14 @@ Partial Public Class frmWizard
         If theDoc.Retrieve = False Then
             MessageBox.Show("Error getting document attachment:" & vbNewLine & theDoc.ErrorMessage, gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
-        Dim spreadBytes() As Byte
-        spreadBytes = theDoc.OleObject
-        If spreadBytes Is Nothing Then
+        Dim bytAttachment() As Byte
+        bytAttachment = theDoc.OleObject
+        If bytAttachment Is Nothing Then
         Else
             ' FileMode.Create overwrites any file with the same name. Nothing is written when no
             ' attachment bytes came back.
             Dim fs As New System.IO.FileStream(sOleObjectPath & sOleObjectFilename, IO.FileMode.Create)
-            fs.Write(spreadBytes, 0, spreadBytes.Length)
+            fs.Write(bytAttachment, 0, bytAttachment.Length)
             fs.Close()
         End If
         theDoc = Nothing
@@ -42,7 +42,7 @@ Partial Public Class frmWizard
     Private Sub Me_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Called by FormLoad
         Dim rowIndex As Short
-        Dim sNameOfPayments As String
+        Dim strTorP As String
 
         mstrMyRegistryKey = gstrSystemKeys(2) & "\" & "Wizard"
 
@@ -204,12 +204,12 @@ Partial Public Class frmWizard
                             ' comparison ignores case.
                             If .Cells(6, 3).Text.ToUpper = "TRUE" Then
                                 mblnCopyingWithRefs = True
-                                sNameOfPayments = mcPT.TemplatePrototype
-                                Select Case sNameOfPayments
+                                strTorP = mcPT.TemplatePrototype
+                                Select Case strTorP
                                     Case "T" : rbTemplates.Checked = True
                                     Case "P" : rbPrototypes.Checked = True
                                 End Select
-                                PopulatePrototypes(sNameOfPayments)
+                                PopulatePrototypes(strTorP)
                                 If mstrFormMode = "New" Then
                                     If cboTemplates.SelectedIndex <= 0 Then
                                         MessageBox.Show(mstrFormMode & "ing a requisition with references isn't possible, as no template has been saved as 'last used'," & vbNewLine & "Please set up this requisition from scratch.", gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -20,74 +20,74 @@ Partial Public Class frmWizard
         Dim strExtComments As String
         Dim dblReqValue As Double
 
-        Dim objWksheet As Excel.Application
+        Dim xlApp As Excel.Application
 
         Dim intSubRow As Integer
 
-        Dim intLineNo As Integer = 9
+        Dim intItemRow As Integer = 9
         Dim intUserRefNo As Integer
 
         '*** Item uom parameters
-        Dim atrUoM(2) As String
+        Dim astrUoM(2) As String
         Dim adblConv(2) As Double
         '*** Item uom parameters
         Dim arrUoMs() As String
 
         LoadDocument = False
 
-        objWksheet = Globals.ThisAddIn.Application
+        xlApp = Globals.ThisAddIn.Application
 
         '*** If user is Requisitioner, ensure only short name is displayed
         '****************************************************************
         '*** Load current user name
-        objWksheet.Cells(1, 4) = "User:"
+        xlApp.Cells(1, 4) = "User:"
         ' Requisitioners get an "R:" prefix and their requisition user name only. Other users get
         ' "P:" and their title alongside the name.
         If clsGlobals.gdl.UserName = "REQUISITIONER" Then
-            objWksheet.Cells(1, 5) = "R:" & clsGlobals.gdl.ReqUserName
-            objWksheet.Cells(1, 11) = clsGlobals.gdl.ReqUserName
+            xlApp.Cells(1, 5) = "R:" & clsGlobals.gdl.ReqUserName
+            xlApp.Cells(1, 11) = clsGlobals.gdl.ReqUserName
         Else
-            objWksheet.Cells(1, 5) = "P:" & clsGlobals.gdl.UserName
-            objWksheet.Cells(1, 11) = clsGlobals.gdl.UserName & ": " & clsGlobals.gdl.UserTitle
+            xlApp.Cells(1, 5) = "P:" & clsGlobals.gdl.UserName
+            xlApp.Cells(1, 11) = clsGlobals.gdl.UserName & ": " & clsGlobals.gdl.UserTitle
         End If
-        objWksheet.Cells(1, 11).HorizontalAlignment = Excel.Constants.xlRight
+        xlApp.Cells(1, 11).HorizontalAlignment = Excel.Constants.xlRight
 
         '*** Load current date if creating new document
-        objWksheet.Cells(2, 10) = "Doc Date:"
+        xlApp.Cells(2, 10) = "Doc Date:"
         If mstrFormMode = "Edit" Then
             ' The leading apostrophe stores the date as text, so Excel keeps the dd/MM/yyyy form
             ' instead of reinterpreting it.
-            objWksheet.Cells(2, 11) = "'" & Format$(cDoc.DocumentDate, "dd/MM/yyyy")
+            xlApp.Cells(2, 11) = "'" & Format$(cDoc.DocumentDate, "dd/MM/yyyy")
         Else
-            objWksheet.Cells(2, 11) = "'" & Format$(Date.Today, "dd/MM/yyyy")
+            xlApp.Cells(2, 11) = "'" & Format$(Date.Today, "dd/MM/yyyy")
         End If
-        objWksheet.Cells(2, 11).HorizontalAlignment = Excel.Constants.xlRight
+        xlApp.Cells(2, 11).HorizontalAlignment = Excel.Constants.xlRight
 
-        objWksheet.Cells(2, 4) = "Temp:"
+        xlApp.Cells(2, 4) = "Temp:"
         ' This shows the prototype number and the first four characters of the document number.
-        objWksheet.Cells(2, 5) = CStr(CInt(cDoc.Prototype)) & " : " & Microsoft.VisualBasic.Left(mstrDocumentNo, 4)
+        xlApp.Cells(2, 5) = CStr(CInt(cDoc.Prototype)) & " : " & Microsoft.VisualBasic.Left(mstrDocumentNo, 4)
 
-        objWksheet.Cells(3, 4) = "Dept:"
-        objWksheet.Cells(3, 5) = "'" & cDoc.Department
-        objWksheet.Cells(1, 6) = "Ref 1:"
-        objWksheet.Cells(1, 7) = cDoc.Reference1
-        objWksheet.Cells(2, 6) = "Ref 2:"
-        objWksheet.Cells(2, 7) = cDoc.Reference2
-        objWksheet.Cells(3, 6) = "Ref 3:"
-        objWksheet.Cells(3, 7) = cDoc.Reference3
-        objWksheet.Cells(4, 6) = "Ref 4:"
-        objWksheet.Cells(4, 7) = cDoc.Reference4
-        objWksheet.Cells(5, 6) = "Ref 5:"
-        objWksheet.Cells(5, 7) = cDoc.Reference5
-        objWksheet.Cells(6, 6) = "Ref 6:"
-        objWksheet.Cells(6, 7) = cDoc.Reference6
-        objWksheet.Cells(7, 6) = "Comment:"
+        xlApp.Cells(3, 4) = "Dept:"
+        xlApp.Cells(3, 5) = "'" & cDoc.Department
+        xlApp.Cells(1, 6) = "Ref 1:"
+        xlApp.Cells(1, 7) = cDoc.Reference1
+        xlApp.Cells(2, 6) = "Ref 2:"
+        xlApp.Cells(2, 7) = cDoc.Reference2
+        xlApp.Cells(3, 6) = "Ref 3:"
+        xlApp.Cells(3, 7) = cDoc.Reference3
+        xlApp.Cells(4, 6) = "Ref 4:"
+        xlApp.Cells(4, 7) = cDoc.Reference4
+        xlApp.Cells(5, 6) = "Ref 5:"
+        xlApp.Cells(5, 7) = cDoc.Reference5
+        xlApp.Cells(6, 6) = "Ref 6:"
+        xlApp.Cells(6, 7) = cDoc.Reference6
+        xlApp.Cells(7, 6) = "Comment:"
         ' Test mode writes fixed comment text and skips all prompting.
         If gdl.TestMode Then
-            objWksheet.Cells(7, 7) = "New comments for copied requisition."
+            xlApp.Cells(7, 7) = "New comments for copied requisition."
         Else
             If mstrFormMode = "Edit" Then
-                objWksheet.Cells(7, 7) = cDoc.ExtComments
+                xlApp.Cells(7, 7) = cDoc.ExtComments
             Else
                 strComments = cDoc.ExtComments
                 ' This loop ends only through Exit Do. A reply over 250 characters, or No to the
@@ -108,16 +108,16 @@ GetExtCommentsNew:
                                 ' Cancel keeps the comments of the copied document unchanged.
                                 Case Windows.Forms.DialogResult.Cancel
                                     '*** Use copied PO comments
-                                    objWksheet.Cells(7, 7) = strComments
+                                    xlApp.Cells(7, 7) = strComments
                                     Exit Do
                                 Case Windows.Forms.DialogResult.Yes
-                                    objWksheet.Cells(7, 7) = strExtComments
+                                    xlApp.Cells(7, 7) = strExtComments
                                     Exit Do
                                 Case Windows.Forms.DialogResult.No
                                     GoTo GetExtCommentsNew
                             End Select
                         Else
-                            objWksheet.Cells(7, 7) = strExtComments
+                            xlApp.Cells(7, 7) = strExtComments
                             Exit Do
                         End If
 
@@ -127,20 +127,20 @@ GetExtCommentsNew:
             End If
         End If
 
-        objWksheet.Cells(1, 8) = "Account:"
-        objWksheet.Cells(2, 8) = cDoc.Ledger & ":" & cDoc.Account
-        objWksheet.Cells(3, 8) = cDoc.AccountTitle
+        xlApp.Cells(1, 8) = "Account:"
+        xlApp.Cells(2, 8) = cDoc.Ledger & ":" & cDoc.Account
+        xlApp.Cells(3, 8) = cDoc.AccountTitle
 
-        objWksheet.Cells(5, 4) = "Del Add:"
-        objWksheet.Cells(5, 5) = cDoc.DelAddressID
-        objWksheet.Cells(6, 4) = "Inv Add:"
-        objWksheet.Cells(6, 5) = cDoc.InvAddressID
+        xlApp.Cells(5, 4) = "Del Add:"
+        xlApp.Cells(5, 5) = cDoc.DelAddressID
+        xlApp.Cells(6, 4) = "Inv Add:"
+        xlApp.Cells(6, 5) = cDoc.InvAddressID
 
-        objWksheet.Cells(3, 10) = "Delivery Date:"
+        xlApp.Cells(3, 10) = "Delivery Date:"
         ' Test mode writes strDelyDateShort as a formula and skips the date prompt and the
         ' lead-time rule.
         If gdl.TestMode Then
-            objWksheet.Cells(3, 11).Formula = strDelyDateShort
+            xlApp.Cells(3, 11).Formula = strDelyDateShort
         Else
             ' A default lead time of 0 means the user must supply the date. Otherwise it is today
             ' plus the lead time, for example today plus 7 days.
@@ -154,26 +154,26 @@ GetExtCommentsNew:
                     '*** Ensure delivery date is using correct format
                     strComments = Replace(strComments, ".", "/")
                 Loop
-                objWksheet.Cells(3, 11).Formula = "'" & Format$(CDate(strComments), "dd/MM/yyyy")
+                xlApp.Cells(3, 11).Formula = "'" & Format$(CDate(strComments), "dd/MM/yyyy")
             Else
-                objWksheet.Cells(3, 11).Formula = "'" & Format$(DateAdd(DateInterval.Day, clsGlobals.gcRWS.DefLeadTime, Date.Today), "dd/MM/yyyy")
+                xlApp.Cells(3, 11).Formula = "'" & Format$(DateAdd(DateInterval.Day, clsGlobals.gcRWS.DefLeadTime, Date.Today), "dd/MM/yyyy")
             End If
         End If
-        objWksheet.Cells(3, 11).HorizontalAlignment = Excel.Constants.xlRight
+        xlApp.Cells(3, 11).HorizontalAlignment = Excel.Constants.xlRight
 
-        objWksheet.Cells(4, 10) = "Req Value:"
+        xlApp.Cells(4, 10) = "Req Value:"
         If mstrFormMode = "Edit" Then
             '*** Load value of current document
-            objWksheet.Cells(4, 11) = cDoc.HomeNetValue
+            xlApp.Cells(4, 11) = cDoc.HomeNetValue
         Else
-            objWksheet.Cells(4, 11) = 0
+            xlApp.Cells(4, 11) = 0
         End If
         'Temporarily force format to be higher precision and appropriate currency
-        objWksheet.Cells(4, 11).NumberFormat = gdl.Currency & "0.00"
+        xlApp.Cells(4, 11).NumberFormat = gdl.Currency & "0.00"
 
-        objWksheet.Cells(4, 11).HorizontalAlignment = Excel.Constants.xlRight
+        xlApp.Cells(4, 11).HorizontalAlignment = Excel.Constants.xlRight
 
-        objWksheet.Cells(5, 10) = "User's Ref:"
+        xlApp.Cells(5, 10) = "User's Ref:"
 
         If mstrFormMode = "Edit" Then
             '*** Load value of current document
@@ -182,60 +182,60 @@ GetExtCommentsNew:
                 ' Only values 1 to 6 pick a reference. Any other number leaves this cell as it
                 ' was.
                 Select Case intUserRefNo
-                    Case 1 : objWksheet.Cells(5, 11) = cDoc.Reference1
-                    Case 2 : objWksheet.Cells(5, 11) = cDoc.Reference2
-                    Case 3 : objWksheet.Cells(5, 11) = cDoc.Reference3
-                    Case 4 : objWksheet.Cells(5, 11) = cDoc.Reference4
-                    Case 5 : objWksheet.Cells(5, 11) = cDoc.Reference5
-                    Case 6 : objWksheet.Cells(5, 11) = cDoc.Reference6
+                    Case 1 : xlApp.Cells(5, 11) = cDoc.Reference1
+                    Case 2 : xlApp.Cells(5, 11) = cDoc.Reference2
+                    Case 3 : xlApp.Cells(5, 11) = cDoc.Reference3
+                    Case 4 : xlApp.Cells(5, 11) = cDoc.Reference4
+                    Case 5 : xlApp.Cells(5, 11) = cDoc.Reference5
+                    Case 6 : xlApp.Cells(5, 11) = cDoc.Reference6
                 End Select
             End If
         Else
-            objWksheet.Cells(5, 11) = gintMyReqNo
+            xlApp.Cells(5, 11) = gintMyReqNo
         End If
-        objWksheet.Cells(5, 11).HorizontalAlignment = Excel.Constants.xlRight
+        xlApp.Cells(5, 11).HorizontalAlignment = Excel.Constants.xlRight
 
-        objWksheet.Cells(6, 10) = "Reference:"
-        objWksheet.Cells(6, 11) = cDoc.DocumentReference
+        xlApp.Cells(6, 10) = "Reference:"
+        xlApp.Cells(6, 11) = cDoc.DocumentReference
 
-        objWksheet.Cells(7, 4) = "WSID:"
-        objWksheet.Cells(7, 5) = My.Computer.Name
+        xlApp.Cells(7, 4) = "WSID:"
+        xlApp.Cells(7, 5) = My.Computer.Name
 
         '*** Is document allocated to default account
         '*** Load document address if so
         '*****************************************
         If cDoc.Account = clsGlobals.gcRWS.DefaultAccount Then
-            objWksheet.Cells(4, 8) = cDoc.DocAddress.AddressName
+            xlApp.Cells(4, 8) = cDoc.DocAddress.AddressName
 
             ' Non-empty address parts are packed downward from row 1 in column 9, so blank parts
             ' leave no gaps. At most seven rows are used.
             intSubRow = 1
             If cDoc.DocAddress.Address1 <> "" Then
-                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Address1
+                xlApp.Cells(intSubRow, 9) = cDoc.DocAddress.Address1
                 intSubRow += 1
             End If
             If cDoc.DocAddress.Address2 <> "" Then
-                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Address2
+                xlApp.Cells(intSubRow, 9) = cDoc.DocAddress.Address2
                 intSubRow += 1
             End If
             If cDoc.DocAddress.Address3 <> "" Then
-                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Address3
+                xlApp.Cells(intSubRow, 9) = cDoc.DocAddress.Address3
                 intSubRow += 1
             End If
             If cDoc.DocAddress.PostTown <> "" Then
-                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.PostTown
+                xlApp.Cells(intSubRow, 9) = cDoc.DocAddress.PostTown
                 intSubRow += 1
             End If
             If cDoc.DocAddress.County <> "" Then
-                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.County
+                xlApp.Cells(intSubRow, 9) = cDoc.DocAddress.County
                 intSubRow += 1
             End If
             If cDoc.DocAddress.Postcode <> "" Then
-                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Postcode
+                xlApp.Cells(intSubRow, 9) = cDoc.DocAddress.Postcode
                 intSubRow += 1
             End If
             If cDoc.DocAddress.Country <> "" Then
-                objWksheet.Cells(intSubRow, 9) = cDoc.DocAddress.Country
+                xlApp.Cells(intSubRow, 9) = cDoc.DocAddress.Country
                 intSubRow += 1
             End If
 
@@ -243,101 +243,101 @@ GetExtCommentsNew:
 
         '*** Load 'Form Mode' and 'Doc No'
         '**********************************
-        objWksheet.Cells(1, 12) = mstrFormMode
+        xlApp.Cells(1, 12) = mstrFormMode
         ' The document number is written only in Edit mode. Other modes leave the cell empty.
         If mstrFormMode = "Edit" Then
-            objWksheet.Cells(2, 12) = mstrDocumentNo
+            xlApp.Cells(2, 12) = mstrDocumentNo
         End If
 
         '*** Load options
         '*****************
 
-        objWksheet.Cells(4, 3) = chkRouteToBuyer.Checked
-        objWksheet.Cells(4, 4) = chkLgeFormat.Checked
-        objWksheet.Cells(4, 5) = chkCheckStk.Checked
+        xlApp.Cells(4, 3) = chkRouteToBuyer.Checked
+        xlApp.Cells(4, 4) = chkLgeFormat.Checked
+        xlApp.Cells(4, 5) = chkCheckStk.Checked
 
-        objWksheet.Cells(5, 3) = chkShowPrintOptions.Checked
-        objWksheet.Cells(6, 3) = chkShowReferences.Checked
+        xlApp.Cells(5, 3) = chkShowPrintOptions.Checked
+        xlApp.Cells(6, 3) = chkShowReferences.Checked
 
         ' On failure the function returns False with the header already written to the sheet.
         If Not cDoc.LoadItemsFromDatabase(False, False, False) Then Exit Function
 
-        intLineNo = gcFirstItemLine
+        intItemRow = gcFirstItemLine
         dblReqValue = 0
         For Each cDocItem In cDoc.DocumentItems
 
             '*** Store every item uom information
             '*************************************
             arrUoMs = clsTaltavelLookups.GetItemUoMInfo(gdl, cDocItem.ItemID, gPUUomCode)
-            atrUoM(0) = arrUoMs(0)
+            astrUoM(0) = arrUoMs(0)
             adblConv(0) = GetUoMConv(arrUoMs(0))
 
-            objWksheet.Cells(intLineNo, mgcLineNo) = intLineNo - gintHeaderRow
+            xlApp.Cells(intItemRow, mgcLineNo) = intItemRow - gintHeaderRow
             intSubRow = 2
-            objWksheet.Cells(intLineNo, mgcItemID) = cDocItem.ItemID
+            xlApp.Cells(intItemRow, mgcItemID) = cDocItem.ItemID
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcDescription) = cDocItem.Description
+            xlApp.Cells(intItemRow, mgcDescription) = cDocItem.Description
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcQty) = cDocItem.Quantity
+            xlApp.Cells(intItemRow, mgcQty) = cDocItem.Quantity
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcUoMDesc) = cDocItem.UoMName
+            xlApp.Cells(intItemRow, mgcUoMDesc) = cDocItem.UoMName
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcPrice) = cDocItem.Price
+            xlApp.Cells(intItemRow, mgcPrice) = cDocItem.Price
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcPPUoMDesc) = cDocItem.PPUoMName
+            xlApp.Cells(intItemRow, mgcPPUoMDesc) = cDocItem.PPUoMName
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcValue) = cDocItem.Quantity * cDocItem.Price
+            xlApp.Cells(intItemRow, mgcValue) = cDocItem.Quantity * cDocItem.Price
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcDelyDate) = Format$(cDocItem.DeliveryDate, "dd/MM/yyyy")
+            xlApp.Cells(intItemRow, mgcDelyDate) = Format$(cDocItem.DeliveryDate, "dd/MM/yyyy")
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcExtComments) = cDocItem.ExtComments
+            xlApp.Cells(intItemRow, mgcExtComments) = cDocItem.ExtComments
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcReference) = cDocItem.Reference
+            xlApp.Cells(intItemRow, mgcReference) = cDocItem.Reference
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcNominal) = cDocItem.ItemNominal
+            xlApp.Cells(intItemRow, mgcNominal) = cDocItem.ItemNominal
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgcAccount) = cDocItem.ItemAccount
+            xlApp.Cells(intItemRow, mgcAccount) = cDocItem.ItemAccount
             intSubRow += 1
-            objWksheet.Cells(intLineNo, mgc2Account) = cDocItem.Item2Account
+            xlApp.Cells(intItemRow, mgc2Account) = cDocItem.Item2Account
 
             '*** Write uom factors
             '*****************************
-            atrUoM(1) = cDocItem.UoMCode
+            astrUoM(1) = cDocItem.UoMCode
             ' The apostrophe keeps unit codes as text, so codes that look numeric are not
             ' converted by Excel.
-            objWksheet.Cells(intLineNo, mgcUoMCode) = "'" & atrUoM(1)
-            adblConv(1) = GetUoMConv(atrUoM(1))
-            atrUoM(2) = cDocItem.PricePerUomCode
+            xlApp.Cells(intItemRow, mgcUoMCode) = "'" & astrUoM(1)
+            adblConv(1) = GetUoMConv(astrUoM(1))
+            astrUoM(2) = cDocItem.PricePerUomCode
             ' "none" marks an item with no separate price-per unit. Its code cell is then left
             ' unwritten.
-            If atrUoM(2) <> "none" Then
-                objWksheet.Cells(intLineNo, mgcPPUoMCode) = "'" & atrUoM(2)
-                adblConv(2) = GetUoMConv(atrUoM(2))
+            If astrUoM(2) <> "none" Then
+                xlApp.Cells(intItemRow, mgcPPUoMCode) = "'" & astrUoM(2)
+                adblConv(2) = GetUoMConv(astrUoM(2))
             End If
 
             '*** Reset UOM Conv to lowest level
             '***************************************
-            objWksheet.Cells(intLineNo, 4).Value = (objWksheet.Cells(intLineNo, 4).Value / adblConv(1)) * adblConv(0)
+            xlApp.Cells(intItemRow, 4).Value = (xlApp.Cells(intItemRow, 4).Value / adblConv(1)) * adblConv(0)
             ' With no separate price-per unit ("none"), column 6 is rescaled by the line unit's
             ' conversion. Otherwise it uses the price-per unit's conversion.
-            If atrUoM(2) = "none" Then
-                objWksheet.Cells(intLineNo, 6).Value = (objWksheet.Cells(intLineNo, 6).Value * adblConv(1)) / adblConv(0)
+            If astrUoM(2) = "none" Then
+                xlApp.Cells(intItemRow, 6).Value = (xlApp.Cells(intItemRow, 6).Value * adblConv(1)) / adblConv(0)
             Else
-                objWksheet.Cells(intLineNo, 6).Value = (objWksheet.Cells(intLineNo, 6).Value * adblConv(2)) / adblConv(0)
+                xlApp.Cells(intItemRow, 6).Value = (xlApp.Cells(intItemRow, 6).Value * adblConv(2)) / adblConv(0)
             End If
 
             '*** Add item value to requisition value
             '****************************************
             dblReqValue += cDocItem.Quantity * cDocItem.Price
 
-            intLineNo += 1
+            intItemRow += 1
         Next
 
         ' A copy's value (0 above) is the total of its lines; Edit keeps the document's value.
-        If mstrFormMode <> "Edit" Then objWksheet.Cells(4, 11) = dblReqValue
+        If mstrFormMode <> "Edit" Then xlApp.Cells(4, 11) = dblReqValue
         LoadDocument = True
 
-        objWksheet = Nothing
+        xlApp = Nothing
 
     End Function
 
@@ -432,12 +432,10 @@ GetExtCommentsNew:
 
     Private Function CanEditDescription() As Boolean
 
-        Dim strGeneralItem As String
         Dim blnGeneral As Boolean
         Dim cUP As clsTaltavelUserPrototype
 
-        strGeneralItem = mcI.GenericItem
-        If strGeneralItem = "Y" Then blnGeneral = True
+        If mcI.GenericItem = "Y" Then blnGeneral = True
 
         '*** Check to see if user can edit actual description
         '*****************************************************

@@ -34,7 +34,7 @@ Partial Class frmWizard
     Friend WithEvents lbl1Acc As System.Windows.Forms.Label
     Friend WithEvents txtNominal As System.Windows.Forms.TextBox
     Friend WithEvents lblNominal As System.Windows.Forms.Label
-    Friend WithEvents lnlNext5 As System.Windows.Forms.Label
+    Friend WithEvents lblNextItems As System.Windows.Forms.Label
     Friend WithEvents txtItemRef As System.Windows.Forms.TextBox
     Friend WithEvents lblItemReference As System.Windows.Forms.Label
     Friend WithEvents lblItemDelDate As System.Windows.Forms.Label

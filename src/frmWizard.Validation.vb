@@ -425,7 +425,7 @@ Done:
 
         Dim strNom As String, strAcc1 As String, strAcc2 As String
         Dim sqlConn As New SqlClient.SqlConnection
-        Dim str(1) As String
+        Dim astrLedger(1) As String
         Dim sqlCmd As SqlClient.SqlCommand
         Dim sqlAdpt As SqlClient.SqlDataAdapter
         Dim ds As DataSet
@@ -491,12 +491,12 @@ Done:
 
             dr = ds.Tables(0).Rows(0)
 
-            str(0) = dr(0)
-            str(1) = dr(1)
+            astrLedger(0) = dr(0)
+            astrLedger(1) = dr(1)
 
             'If no ledger is required then do nothing.
 
-            If str(0) = "None" Then
+            If astrLedger(0) = "None" Then
                 If strAcc1 = "" Then
                     If strAcc2 = "" Then
                         Return 20
@@ -515,7 +515,7 @@ Done:
                     strCmd = strCmd & " WHERE LEDGER = @Ledger"
 
                     sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-                    sqlCmd.Parameters.AddWithValue("@Ledger", str(0))
+                    sqlCmd.Parameters.AddWithValue("@Ledger", astrLedger(0))
                     sqlAdpt = New SqlClient.SqlDataAdapter
                     ds = New DataSet("dsLookup")
 
@@ -543,7 +543,7 @@ Done:
                 strCmd = strCmd & " AND ACCOUNT = @Account"
 
                 sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-                sqlCmd.Parameters.AddWithValue("@Ledger", str(0))
+                sqlCmd.Parameters.AddWithValue("@Ledger", astrLedger(0))
                 sqlCmd.Parameters.AddWithValue("@Account", strAcc1)
                 sqlAdpt = New SqlClient.SqlDataAdapter
                 ds = New DataSet("dsLookup")
@@ -569,7 +569,7 @@ Done:
 
             'If no ledger is required then do nothing.
 
-            If str(1) = "None" Then
+            If astrLedger(1) = "None" Then
                 If strAcc2 = "" Then
                     Return 20
                 Else
@@ -584,7 +584,7 @@ Done:
                     strCmd = strCmd & " WHERE LEDGER = @Ledger"
 
                     sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-                    sqlCmd.Parameters.AddWithValue("@Ledger", str(1))
+                    sqlCmd.Parameters.AddWithValue("@Ledger", astrLedger(1))
                     sqlAdpt = New SqlClient.SqlDataAdapter
                     ds = New DataSet("dsLookup")
 
@@ -610,7 +610,7 @@ Done:
                 strCmd = strCmd & " AND ACCOUNT = @Account"
 
                 sqlCmd = New SqlClient.SqlCommand(strCmd, sqlConn)
-                sqlCmd.Parameters.AddWithValue("@Ledger", str(1))
+                sqlCmd.Parameters.AddWithValue("@Ledger", astrLedger(1))
                 sqlCmd.Parameters.AddWithValue("@Account", strAcc2)
                 sqlAdpt = New SqlClient.SqlDataAdapter
                 ds = New DataSet("dsLookup")

@@ -93,7 +93,7 @@ Partial Public Class frmWizard
     Friend WithEvents gbWizTasks As System.Windows.Forms.GroupBox
     Friend WithEvents chkTaskComments As System.Windows.Forms.CheckBox
     Friend WithEvents cmdOLEitem As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents cmdGetAttachment As System.Windows.Forms.Button
     Friend WithEvents dtpDocDelDate As System.Windows.Forms.DateTimePicker
     Friend WithEvents dtpDocDelDateConf As System.Windows.Forms.DateTimePicker
     Friend WithEvents dtpItemDelDate As System.Windows.Forms.DateTimePicker
