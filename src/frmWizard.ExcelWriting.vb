@@ -8,7 +8,7 @@ Partial Public Class frmWizard
         UnLockWorksheet()
         Dim xlApp As Microsoft.Office.Interop.Excel.Application = Globals.ThisAddIn.Application
 
-        ' Each wizard step writes only its own header cells. The Items, Complete and 6 steps write
+        ' Each wizard step writes only its own header cells. The Items, Complete and Transfer steps write
         ' nothing but still unlock and relock the sheet.
         Select Case clsGlobals.gintWizStep
             Case mgcInfo
@@ -137,7 +137,7 @@ Partial Public Class frmWizard
 
             Case mgcItems
             Case mgcComplete
-            Case 6
+            Case mgcTransfer
 
         End Select
 
@@ -350,7 +350,7 @@ Partial Public Class frmWizard
                         ' lines down so the new item does not overwrite them.
                         .Rows(mintRow).Select
                         .Selection.Insert(Shift:=Microsoft.Office.Interop.Excel.XlDirection.xlDown)
-                        .Cells(mintRow, 1).Select
+                        .Cells(mintRow, mgcLineNo).Select
                     End If
                     .Cells(mintRow, mgcLineNo) = clsGlobals.gintItemCount + 1
                     .Cells(mintRow, mgcLineNo).HorizontalAlignment = Microsoft.Office.Interop.Excel.Constants.xlLeft

@@ -122,15 +122,15 @@ Partial Public Class frmWizard
                 Dim lngLastRow As Long = CLng(.Selection.Row)
                 Dim intEachRecord As Integer
 
-                For intEachRecord = 9 To lngLastRow
+                For intEachRecord = gcFirstItemLine To lngLastRow
                     .Rows(intEachRecord).RowHeight = 25
                 Next
 
-                .Range(.Cells(9, 1), .Cells(lngLastRow, 7)).Select()
+                .Range(.Cells(gcFirstItemLine, 1), .Cells(lngLastRow, 7)).Select()
                 grCells = CType(.Selection, Excel.Range)
                 ' The third argument is True only when row 9 is the last row, which means there is
                 ' a single item row.
-                BoxEachCell(grCells, False, lngLastRow = 9)
+                BoxEachCell(grCells, False, lngLastRow = gcFirstItemLine)
 
                 Call LockWorksheet()
 

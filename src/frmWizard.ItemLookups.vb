@@ -350,21 +350,21 @@ Partial Public Class frmWizard
             ' Items that fail to load are skipped, so neither mintRow nor the line number advances
             ' for them.
             If itmN.Retrieve(False, False) Then
-                xlApp.Cells(mintRow, 1) = gintItemCount + 1
+                xlApp.Cells(mintRow, mgcLineNo) = gintItemCount + 1
                 ' The leading apostrophe makes Excel store the code as text, so codes that look
                 ' like numbers or dates keep their exact form. Column 20 does the same for the
                 ' unit code.
-                xlApp.Cells(mintRow, 2).Formula = "'" & sRow.Item(0)
-                xlApp.Cells(mintRow, 3) = (itmN.PurchaseDescription)
+                xlApp.Cells(mintRow, mgcItemID).Formula = "'" & sRow.Item(0)
+                xlApp.Cells(mintRow, mgcDescription) = (itmN.PurchaseDescription)
                 ' The task quantity is scaled by the factor UoMConvPUST returns for "ST". For
                 ' example, a quantity of 2 with a factor of 12 writes 24.
-                xlApp.Cells(mintRow, 4) = sRow.Item(1) * UoMConvPUST(sRow.Item(0), "ST")
-                xlApp.Cells(mintRow, 5) = (itmN.PurchaseUoMName)
-                xlApp.Cells(mintRow, 20) = "'" & itmN.PurchUom
-                xlApp.Cells(mintRow, 6) = "Unpriced"
-                xlApp.Cells(mintRow, 8) = "Unpriced"
+                xlApp.Cells(mintRow, mgcQty) = sRow.Item(1) * UoMConvPUST(sRow.Item(0), "ST")
+                xlApp.Cells(mintRow, mgcUoMDesc) = (itmN.PurchaseUoMName)
+                xlApp.Cells(mintRow, mgcUoMCode) = "'" & itmN.PurchUom
+                xlApp.Cells(mintRow, mgcPrice) = "Unpriced"
+                xlApp.Cells(mintRow, mgcValue) = "Unpriced"
 
-                If Me.chkTaskComments.Checked Then xlApp.Cells(mintRow, 10) = Me.cboTasks.Text
+                If Me.chkTaskComments.Checked Then xlApp.Cells(mintRow, mgcExtComments) = Me.cboTasks.Text
                 ' mintRow must point at the next free line on entry. It is left pointing past the
                 ' last line written.
                 mintRow += 1

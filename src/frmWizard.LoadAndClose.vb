@@ -104,7 +104,7 @@ Partial Public Class frmWizard
             mblnRefsPopped = False
             gblnFinished = False
 
-            mintRow = 9
+            mintRow = gcFirstItemLine
 
             ' No items loaded in doc so far
             gintItemCount = 0

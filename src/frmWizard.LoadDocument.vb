@@ -24,7 +24,7 @@ Partial Public Class frmWizard
 
         Dim intSubRow As Integer
 
-        Dim intItemRow As Integer = 9
+        Dim intItemRow As Integer = gcFirstItemLine
         Dim intUserRefNo As Integer
 
         '*** Item uom parameters
@@ -317,13 +317,13 @@ GetExtCommentsNew:
 
             '*** Reset UOM Conv to lowest level
             '***************************************
-            xlApp.Cells(intItemRow, 4).Value = (xlApp.Cells(intItemRow, 4).Value / adblConv(1)) * adblConv(0)
-            ' With no separate price-per unit ("none"), column 6 is rescaled by the line unit's
+            xlApp.Cells(intItemRow, mgcQty).Value = (xlApp.Cells(intItemRow, mgcQty).Value / adblConv(1)) * adblConv(0)
+            ' With no separate price-per unit ("none"), the price column is rescaled by the line unit's
             ' conversion. Otherwise it uses the price-per unit's conversion.
             If astrUoM(2) = "none" Then
-                xlApp.Cells(intItemRow, 6).Value = (xlApp.Cells(intItemRow, 6).Value * adblConv(1)) / adblConv(0)
+                xlApp.Cells(intItemRow, mgcPrice).Value = (xlApp.Cells(intItemRow, mgcPrice).Value * adblConv(1)) / adblConv(0)
             Else
-                xlApp.Cells(intItemRow, 6).Value = (xlApp.Cells(intItemRow, 6).Value * adblConv(2)) / adblConv(0)
+                xlApp.Cells(intItemRow, mgcPrice).Value = (xlApp.Cells(intItemRow, mgcPrice).Value * adblConv(2)) / adblConv(0)
             End If
 
             '*** Add item value to requisition value

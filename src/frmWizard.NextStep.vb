@@ -306,18 +306,18 @@ Partial Public Class frmWizard
 
                         'start 29-07-22
                         'NAVIGATE TO THE END OF ANY DOCUMENT THAT'S BEING AMENDED.
-                        lngMyCount = 8
+                        lngMyCount = gintHeaderRow
 
                         ' Column A is scanned from row 8 down to the first cell whose displayed
                         ' text is empty. The rows must be filled without gaps, because any blank
                         ' cell ends the scan early.
-                        Do Until pobjExcel.Cells(lngMyCount, 1).Text = ""
+                        Do Until pobjExcel.Cells(lngMyCount, mgcLineNo).Text = ""
                             'LOOKS FOR THE FIRST CELL WITH NO TEXT IN IT...IN AN EXISTING ORDER.
                             lngMyCount = lngMyCount + 1
                         Loop
 
                         'USE RUNNING HISTORY TO SET UP NO OF ITEMS ALREADY WRITTEN INTO SHEET.
-                        gintItemCount = lngMyCount - 9
+                        gintItemCount = lngMyCount - gcFirstItemLine
 
                         ' With rows 8 to 12 filled, the scan stops at 13. That gives gintItemCount
                         ' = 13 - 9 = 4 and mintRow = 13, so row 8 is not counted as an item.

@@ -233,7 +233,7 @@ Public Module modProactisHelpers
 
     ''' <summary>The factor of the item's purchase unit: document lines hold quantities and prices per it.</summary>
     Private Function PurchaseUnitConv(ByVal strItemID As String) As Double
-        Return GetUoMConv(clsTaltavelLookups.GetItemUoMInfo(gdl, strItemID, "PU")(0))
+        Return GetUoMConv(clsTaltavelLookups.GetItemUoMInfo(gdl, strItemID, gPUUomCode)(0))
     End Function
 
     Private Function CellText(ByVal ws As Excel.Worksheet, ByVal intRow As Integer, ByVal intCol As Integer) As String
