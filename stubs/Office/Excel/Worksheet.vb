@@ -20,8 +20,8 @@ Namespace Microsoft.Office.Interop.Excel
         Public InteriorColor As Integer = &HFFFFFF
         Public InteriorColorIndex As Integer = Constants.xlNone
         ''' <summary>Line style per edge: left, top, bottom, right.</summary>
-        Public Border As Integer() = {-4142, -4142, -4142, -4142}
-        Public BorderWeight As Integer() = {2, 2, 2, 2}
+        Public Border As Integer() = {XlLineStyle.xlLineStyleNone, XlLineStyle.xlLineStyleNone, XlLineStyle.xlLineStyleNone, XlLineStyle.xlLineStyleNone}
+        Public BorderWeight As Integer() = {XlBorderWeight.xlThin, XlBorderWeight.xlThin, XlBorderWeight.xlThin, XlBorderWeight.xlThin}
         Public BorderColor As Integer
 
         Public Function Clone() As Fmt
@@ -44,7 +44,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Zoom As Object = 100
         Public Property FitToPagesWide As Object = 1
         Public Property FitToPagesTall As Object = 1
-        Public Property PaperSize As Object = 9
+        Public Property PaperSize As Object = CInt(XlPaperSize.xlPaperA4)
         Public Property PrintArea As String = ""
         Public Property PrintTitleRows As String = ""
         Public Property PrintTitleColumns As String = ""
