@@ -36,7 +36,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Private Function NetDate(f As String) As String
             Dim s = Regex.Replace(f, "\[[^\]]*\]", "").ToLowerInvariant()
-            Dim bln12 = s.Contains("am/pm")
+            Dim bln12Hour = s.Contains("am/pm")
             s = s.Replace("am/pm", "tt")
             s = Regex.Replace(s, "m+", Function(m)
                                            Dim strBefore = s.Substring(0, m.Index).TrimEnd(":"c)
@@ -44,7 +44,7 @@ Namespace Microsoft.Office.Interop.Excel
                                            If strBefore.EndsWith("h") OrElse strAfter.StartsWith("s") Then Return m.Value
                                            Return m.Value.ToUpperInvariant()
                                        End Function)
-            If Not bln12 Then s = s.Replace("h", "H")
+            If Not bln12Hour Then s = s.Replace("h", "H")
             Return s.Replace("/", "\/")
         End Function
 
@@ -137,7 +137,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Do While Pos < Src.Length AndAlso Src(Pos) = " "c : Pos += 1 : Loop
             End Sub
 
-            Private Function Peek(ch As Char) As Boolean
+            Private Function Accept(ch As Char) As Boolean
                 SkipWs()
                 If Pos < Src.Length AndAlso Src(Pos) = ch Then Pos += 1 : Return True
                 Return False
@@ -162,7 +162,7 @@ Namespace Microsoft.Office.Interop.Excel
 
             Public Function Expr() As Object
                 Dim v = Sum()
-                Do While Peek("&"c)
+                Do While Accept("&"c)
                     v = FormatText(If(TypeOf v Is Range, CellValue(DirectCast(v, Range)), v), "General") & FormatText(ValueOnly(Sum()), "General")
                 Loop
                 Return v
@@ -175,9 +175,9 @@ Namespace Microsoft.Office.Interop.Excel
             Private Function Sum() As Object
                 Dim v = Product()
                 Do
-                    If Peek("+"c) Then
+                    If Accept("+"c) Then
                         v = Num(v) + Num(Product())
-                    ElseIf Peek("-"c) Then
+                    ElseIf Accept("-"c) Then
                         v = Num(v) - Num(Product())
                     Else
                         Return v
@@ -188,9 +188,9 @@ Namespace Microsoft.Office.Interop.Excel
             Private Function Product() As Object
                 Dim v = Unary()
                 Do
-                    If Peek("*"c) Then
+                    If Accept("*"c) Then
                         v = Num(v) * Num(Unary())
-                    ElseIf Peek("/"c) Then
+                    ElseIf Accept("/"c) Then
                         Dim d = Num(Unary())
                         If d = 0 Then Throw New FormulaError("#DIV/0!")
                         v = Num(v) / d
@@ -201,10 +201,10 @@ Namespace Microsoft.Office.Interop.Excel
             End Function
 
             Private Function Unary() As Object
-                If Peek("-"c) Then Return -Num(Unary())
-                If Peek("+"c) Then Return Num(Unary())
+                If Accept("-"c) Then Return -Num(Unary())
+                If Accept("+"c) Then Return Num(Unary())
                 Dim v = Primary()
-                Do While Peek("^"c)
+                Do While Accept("^"c)
                     v = Math.Pow(Num(v), Num(Primary()))
                 Loop
                 Return v
@@ -212,12 +212,12 @@ Namespace Microsoft.Office.Interop.Excel
 
             Private Function Primary() As Object
                 SkipWs()
-                If Peek("("c) Then
+                If Accept("("c) Then
                     Dim v = Expr()
-                    If Not Peek(")"c) Then Throw New FormulaError("#NAME?")
+                    If Not Accept(")"c) Then Throw New FormulaError("#NAME?")
                     Return v
                 End If
-                If Peek(""""c) Then
+                If Accept(""""c) Then
                     Dim i = Src.IndexOf(""""c, Pos)
                     If i < 0 Then Throw New FormulaError("#NAME?")
                     Dim s = Src.Substring(Pos, i - Pos)
@@ -233,11 +233,11 @@ Namespace Microsoft.Office.Interop.Excel
                 If m.Success Then
                     Pos += m.Length
                     Dim args As New List(Of Object)
-                    If Not Peek(")"c) Then
+                    If Not Accept(")"c) Then
                         Do
                             args.Add(Expr())
-                        Loop While Peek(","c)
-                        If Not Peek(")"c) Then Throw New FormulaError("#NAME?")
+                        Loop While Accept(","c)
+                        If Not Accept(")"c) Then Throw New FormulaError("#NAME?")
                     End If
                     Return CallFunction(m.Groups(1).Value.ToUpperInvariant(), args)
                 End If
