@@ -1,5 +1,5 @@
 ' Stand-in for Microsoft SQL Server: one TDS 7.4 client connection, served by its own PostgreSQL connection (Npgsql).
-' Protocol facts: notes/TDS.md (PRELOGIN, LOGIN7, SQL batch, RPC sp_executesql, attention; typed result sets).
+' Messages served: PRELOGIN, LOGIN7, SQL batch, RPC sp_executesql, attention; typed result sets.
 Imports System.Globalization
 Imports System.IO
 Imports System.Net.Sockets
@@ -76,7 +76,7 @@ Friend Class TdsSession
         Do
             If mcStream.ReadAtLeast(abytHead, 8, False) < 8 Then Return False
             bytType = abytHead(0)
-            Dim abytBody(CInt(abytHead(2)) * 256 + abytHead(3) - 9) As Byte
+            Dim abytBody(abytHead(2) * 256 + abytHead(3) - 9) As Byte
             mcStream.ReadExactly(abytBody)
             ms.Write(abytBody)
         Loop While (abytHead(1) And 1) = 0
@@ -392,7 +392,7 @@ Friend Class TdsSession
 
 #Region "Result sets"
 
-    ''' <summary>COLMETADATA and ROWs; types follow the .NET type Npgsql reports (TDS.md section 5).</summary>
+    ''' <summary>COLMETADATA and ROWs; types follow the .NET type Npgsql reports.</summary>
     Private Sub WriteResult(rd As NpgsqlDataReader, lstRows As List(Of Object()), lstWords As List(Of String))
         Dim n = rd.FieldCount
         Dim aintType(n - 1) As Integer, aintSize(n - 1) As Integer, aintScale(n - 1) As Integer, ablnMax(n - 1) As Boolean

@@ -1,5 +1,5 @@
 -- Stand-in for Microsoft SQL Server: objects created once per database (by its owner) so PostgreSQL accepts
--- the project's T-SQL unchanged (notes/TDS.md section 9). LIKE is made case-insensitive by the stand-in (-> ILIKE).
+-- the project's T-SQL unchanged. LIKE is made case-insensitive by the stand-in (-> ILIKE).
 CREATE SCHEMA IF NOT EXISTS dbo;
 
 -- ISNULL(a, b)
