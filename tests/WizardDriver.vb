@@ -121,8 +121,7 @@ Public Module WizardDriver
     Public Function Choose(strCode As String) As Func(Of Form, Boolean)
         Return Function(frm As Form)
                    If frm.Controls.Find("lvwResults", True).Length = 0 Then Return False
-                   Dim lvw As ListView = CType(frm.Controls.Find("lvwResults", True)(0), ListView)
-                   lvw.Items.Cast(Of ListViewItem).First(Function(lvi) lvi.Text = strCode).Selected = True
+                   CType(frm.Controls.Find("lvwResults", True)(0), ListView).Items.Cast(Of ListViewItem).First(Function(lvi) lvi.Text = strCode).Selected = True
                    frm.DialogResult = DialogResult.OK
                    Return True
                End Function
@@ -154,7 +153,7 @@ Public Module WizardDriver
 
     ''' <summary>Selects the combo or list entry whose value (CODE) is objValue.</summary>
     Public Sub Pick(frm As frmWizard, strName As String, objValue As Object)
-        CType(Ctl(Of Control)(frm, strName), ListControl).SelectedValue = objValue
+        Ctl(Of ListControl)(frm, strName).SelectedValue = objValue
     End Sub
 
     ''' <summary>The page shown: the visible group box named gbWiz....</summary>

@@ -26,10 +26,6 @@ Public Class WizardModesTests
         Next
     End Sub
 
-    Private Shared Function Doc(strSQL As String, ParamArray objValues() As Object) As Object
-        Return Scalar(strSQL, objValues)
-    End Function
-
 #Region "Select Requisition"
 
     <Test>
@@ -139,16 +135,16 @@ Public Class WizardModesTests
         Assert.That(blnDone, [Is].True, String.Join(" | ", Messages))
         Assert.That(strPage, [Is].EqualTo("gbWizItems"))
         Assert.That(Messages, Has.Some.Contains("KREQ100 has been updated"), String.Join(" | ", Messages))
-        Assert.That(Doc("SELECT COUNT(*) FROM DSDBA.DOCUMENTS"), [Is].EqualTo(1))
-        Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(36))
-        Assert.That(Doc("SELECT DELIVERY_DATE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(Date.Today.AddDays(2)))
+        Assert.That(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENTS"), [Is].EqualTo(1))
+        Assert.That(Scalar("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(36))
+        Assert.That(Scalar("SELECT DELIVERY_DATE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(Date.Today.AddDays(2)))
         Assert.That(gintMyReqNo, [Is].EqualTo(7))
     End Sub
 
     ''' <summary>Flour (bought by the box of 12) on a line of eaches, and eggs (bought singly) on a line of eaches priced per box.</summary>
     <Test>
     Public Sub EditShowsAFinishedRequisitionAsEnteredAndFinishSavesItUnchanged()
-        Dim fnStored As Func(Of String()) = Function() {"FLOUR", "EGGS"}.Select(Function(strItem) CStr(Doc("SELECT UOM_CODE + ' ' + CAST(QUANTITY AS VARCHAR)" &
+        Dim fnStored As Func(Of String()) = Function() {"FLOUR", "EGGS"}.Select(Function(strItem) CStr(Scalar("SELECT UOM_CODE + ' ' + CAST(QUANTITY AS VARCHAR)" &
             " + ' @ ' + CAST(PRICE AS VARCHAR) FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1' AND ITEM_ID = @p0", strItem))).ToArray
         Run("New", Sub(frm)
                        ToItems(frm)
@@ -208,13 +204,13 @@ Public Class WizardModesTests
             End Sub, DialogAnswerer.Press(DialogResult.Yes), DialogAnswerer.Press(DialogResult.OK))
 
         Assert.That(Messages, Has.Some.Contains("has been added"), String.Join(" | ", Messages))
-        Dim strNew As String = CStr(Doc("SELECT MAX(DOCUMENT_NO) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO <> 'KREQ100'"))
+        Dim strNew As String = CStr(Scalar("SELECT MAX(DOCUMENT_NO) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO <> 'KREQ100'"))
         Assert.That(Messages, Has.Some.Contains(strNew & " has been added"), String.Join(" | ", Messages))
-        Assert.That(Doc("SELECT EXT_COMMENTS FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @p0", strNew), [Is].EqualTo("Copied"))
+        Assert.That(Scalar("SELECT EXT_COMMENTS FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @p0", strNew), [Is].EqualTo("Copied"))
         Assert.That(dblShown, [Is].EqualTo(dblLines).And.GreaterThan(0))
-        Assert.That(Doc("SELECT HOME_NET_VALUE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @p0", strNew), [Is].EqualTo(dblShown))
-        Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = @p0 AND ITEM_ID = 'EGGS' AND UOM_CODE = 'BOX'", strNew), [Is].EqualTo(24))
-        Assert.That(Doc("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(24))
+        Assert.That(Scalar("SELECT HOME_NET_VALUE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @p0", strNew), [Is].EqualTo(dblShown))
+        Assert.That(Scalar("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = @p0 AND ITEM_ID = 'EGGS' AND UOM_CODE = 'BOX'", strNew), [Is].EqualTo(24))
+        Assert.That(Scalar("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(24))
     End Sub
 
     ''' <summary>Also a second wizard in the session: it starts on Info, and its items are listed without ticking.</summary>
@@ -248,8 +244,8 @@ Public Class WizardModesTests
         Assert.That(File.Exists(strFile), [Is].True)
         Assert.That({Sheet.Cells(9, 2).Text, Sheet.Cells(10, 1).Text, Sheet.Cells(10, 2).Text, Sheet.Cells(4, 11).Value}, [Is].EqualTo({"FLOUR", "2", "EGGS", 39}))
         Assert.That(Messages, Has.Some.Contains("KREQ1 has been updated"), String.Join(" | ", Messages))
-        Assert.That(Doc("SELECT COUNT(*) FROM DSDBA.DOCUMENTS"), [Is].EqualTo(1))
-        Assert.That(Doc("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1'"), [Is].EqualTo(2))
+        Assert.That(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENTS"), [Is].EqualTo(1))
+        Assert.That(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ1'"), [Is].EqualTo(2))
     End Sub
 
 #End Region

@@ -211,14 +211,13 @@ Namespace FenbeNix.Common
         ''' <summary>SqlClient connect string of the logon (the SQL login actually used, the stored timeout).</summary>
         Public ReadOnly Property ConnectString As String
             Get
-                Dim csb As New SqlConnectionStringBuilder With {
+                Return New SqlConnectionStringBuilder With {
                     .DataSource = mstrServer,
                     .InitialCatalog = mstrDatabase,
                     .UserID = If(UseReqUser, ReqLogin, mstrUserName),
                     .Password = mstrPassword,
                     .ConnectTimeout = mintTimeout
-                }
-                Return csb.ConnectionString
+                }.ConnectionString
             End Get
         End Property
 

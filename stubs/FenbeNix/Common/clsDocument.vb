@@ -199,8 +199,7 @@ Namespace FenbeNix.Common
                 Using cn = OpenConnection()
                     Dim cmd As New SqlCommand("SELECT COUNT(*) FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = @DOCUMENT_NO", cn)
                     cmd.Parameters.AddWithValue("@DOCUMENT_NO", DocumentNumber)
-                    Dim blnExists As Boolean = CInt(cmd.ExecuteScalar()) > 0
-                    If blnExists Then
+                    If CInt(cmd.ExecuteScalar()) > 0 Then
                         cmd.CommandText = "UPDATE DSDBA.DOCUMENTS SET COMPANY = @COMPANY, DOCUMENT_TYPE = @DOCUMENT_TYPE, STATUS = @STATUS," &
                             " PROTOTYPE_NO = @PROTOTYPE_NO, DOCUMENT_DATE = @DOCUMENT_DATE, LEDGER = @LEDGER, ACCOUNT = @ACCOUNT," &
                             " ACCOUNT_TITLE = @ACCOUNT_TITLE, DEPARTMENT = @DEPARTMENT, EXT_COMMENTS = @EXT_COMMENTS," &
