@@ -48,7 +48,7 @@ Partial Public Class frmWizard
 
         ssCreateKeyInHKCU(mstrMyRegistryKey)
 
-        ' This object variable will control for the first time: a stored size replaces it below.
+        ' The wizard's size the first time it opens: a stored size replaces it below.
         Me.Width = 360
         Me.Height = 480
 

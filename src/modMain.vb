@@ -295,7 +295,6 @@ NotTestMode:
     ''' </summary>
     Public Function SetUpCurrentUser() As Boolean
         'See set up options modeless screen
-        Dim blnFailed As Boolean
 
         If ssTesting.AllowTestMode Then
             Return True
@@ -312,7 +311,6 @@ NotTestMode:
             End Try
         End If
 
-        blnFailed = False
         If gdl.ProactisVersion >= 2101 Then
             gcCU = New clsProactisCurrentUser With {
                 .ConnectString = gdl.ConnectString,
