@@ -10,7 +10,7 @@ Imports FenbeNix.Net
 Partial Public Class frmWizard
     Inherits FenbeNix.Net.frmMasterWizardForm
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdGetAttachment.Click
+    Private Sub cmdGetAttachment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdGetAttachment.Click
         Dim sOleObjectPath As String
         sOleObjectPath = ssFolderMyDocuments(True)
 
