@@ -8,8 +8,8 @@ Partial Public Class frmWizard
         UnLockWorksheet()
         Dim xlApp As Microsoft.Office.Interop.Excel.Application = Globals.ThisAddIn.Application
 
-        ' Each wizard step writes only its own header cells. The Items, Complete and Transfer steps write
-        ' nothing but still unlock and relock the sheet.
+        ' Each wizard step writes only its own header cells. The Items, Complete and Transfer steps
+        ' write nothing but still unlock and relock the sheet.
         Select Case clsGlobals.gintWizStep
             Case mgcInfo
                 xlApp.Cells(1, 4) = "User:"

@@ -318,8 +318,8 @@ GetExtCommentsNew:
             '*** Reset UOM Conv to lowest level
             '***************************************
             xlApp.Cells(intItemRow, mgcQty).Value = (xlApp.Cells(intItemRow, mgcQty).Value / adblConv(1)) * adblConv(0)
-            ' With no separate price-per unit ("none"), the price column is rescaled by the line unit's
-            ' conversion. Otherwise it uses the price-per unit's conversion.
+            ' With no separate price-per unit ("none"), the price column is rescaled by the line
+            ' unit's conversion. Otherwise it uses the price-per unit's conversion.
             If astrUoM(2) = "none" Then
                 xlApp.Cells(intItemRow, mgcPrice).Value = (xlApp.Cells(intItemRow, mgcPrice).Value * adblConv(1)) / adblConv(0)
             Else
