@@ -901,8 +901,9 @@ Partial Public Class frmWizard
         '==========================
 
         If rbTransfer.Checked Then
-            ' Only transfers with a real template (index above 0) set locations.
-            If cboTemplates.SelectedIndex <= 0 Then Exit Sub
+            ' Only transfers with a real template (index above 0) set locations, once the main
+            ' location combo is filled: the Info step picks a remembered template before filling it.
+            If cboTemplates.SelectedIndex <= 0 OrElse cboMainLoc.Items.Count = 0 Then Exit Sub
             ' Resetting to index 0 first means the handler exits early. Applying the template or
             ' registry value then refills the sub-locations.
             cboMainLoc.SelectedIndex = 0

@@ -365,6 +365,15 @@ Public Class WizardModesTests
         Assert.That(Scalar("SELECT DOCUMENT_TYPE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KTFR1'"), [Is].EqualTo("TF"))
         Assert.That(Scalar("SELECT EXT_COMMENTS FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KTFR1'"), Does.Contain("from CELLAR to KITCHEN"))
         Assert.That(Scalar("SELECT QUANTITY * PRICE FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KTFR1' AND ITEM_ID = 'FLOUR'"), [Is].EqualTo(5))
+
+        Dim strSecond As String = Nothing      ' the next transfer: its remembered template is chosen before the locations are listed
+        Run("New", Sub(frm)
+                       Tick(frm, "rbTransfer")
+                       Press(frm, "btnNext")
+                       strSecond = Page(frm) & " " & Ctl(Of ComboBox)(frm, "cboMainLoc").SelectedValue & " " & Ctl(Of ComboBox)(frm, "cboLocTo").SelectedValue
+                       Press(frm, "btnCancel")
+                   End Sub, DialogAnswerer.Press(DialogResult.Yes))
+        Assert.That(strSecond, [Is].EqualTo("gbWizEssentials MAIN KITCHEN"))
     End Sub
 
 #End Region
