@@ -43,7 +43,7 @@ Public Module modProactisHelpers
 
         If blnEdit Then
             cDoc.DocumentNumber = CellText(ws, 2, 12)
-            If Not cDoc.LoadFromDatabase(False, "") Then
+            If Not cDoc.LoadFromDatabase(False, "") OrElse Not cDoc.LoadItemsFromDatabase(False, False, False) Then
                 MessageBox.Show("Cannot read requisition " & cDoc.DocumentNumber & ":" & vbCrLf & cDoc.ErrorMessage,
                                 gdl.AppAndVersion(2), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
@@ -93,17 +93,23 @@ Public Module modProactisHelpers
             End If
         End With
 
-        ' Lines: quantity and price per the item's purchase unit (the price from its price-per unit, else the line's)
+        ' Lines: quantity and price per the item's purchase unit (the price from its price-per unit, else the line's).
+        ' A line keeps OBJECTS "Y" when its item and replica had it: attachments are stored under those, and the save
+        ' numbers the repeats of an item in order, as it did before.
+        Dim lstWithObjects As List(Of String) = (From cItem In cDoc.DocumentItems Where cItem.Objects = "Y"
+                                                 Select cItem.ItemID & vbTab & cItem.ReplicaItemSeq).ToList()
         cDoc.DocumentItems.Clear()
         Dim intRow As Integer = gcFirstItemLine
         While CellText(ws, intRow, 1) <> ""
+            Dim strItemID As String = CellText(ws, intRow, mcItemID)
+            Dim intReplica As Integer = cDoc.DocumentItems.Where(Function(cItem) cItem.ItemID = strItemID).Count
             Dim strPPUoM As String = CellText(ws, intRow, mcPPUoMCode)
-            Dim dblPUConv As Double = PurchaseUnitConv(CellText(ws, intRow, mcItemID))
+            Dim dblPUConv As Double = PurchaseUnitConv(strItemID)
             Dim dblUoMConv As Double = GetUoMConv(CellText(ws, intRow, mcUoMCode))
             Dim str2Account As String = CellText(ws, intRow, mc2Account)
             cDoc.DocumentItems.Add(New clsDocItem With {
                 .LineNo = intRow - gintHeaderRow,
-                .ItemID = CellText(ws, intRow, mcItemID),
+                .ItemID = strItemID,
                 .Description = CellText(ws, intRow, mcDescription),
                 .UoMCode = CellText(ws, intRow, mcUoMCode),
                 .UoMName = CellText(ws, intRow, mcUoMDesc),
@@ -115,7 +121,8 @@ Public Module modProactisHelpers
                 .Reference = CellText(ws, intRow, mcReference),
                 .ItemNominal = CellText(ws, intRow, mcNominal),
                 .ItemAccount = CellText(ws, intRow, mcAccount),
-                .Item2Account = If(str2Account = "*", "", str2Account)})
+                .Item2Account = If(str2Account = "*", "", str2Account),
+                .Objects = If(lstWithObjects.Contains(strItemID & vbTab & intReplica), "Y", "")})
             intRow += 1
         End While
 

@@ -119,6 +119,7 @@ Public Class WizardModesTests
     <Test>
     Public Sub EditChangesAQuantityInTheSameDocument()
         AddDocument("KREQ100", "Anne Smith", "7", "ZEN001", Date.Today, "EGGS", 24, "BOX", 3)
+        Scalar("UPDATE DSDBA.DOCUMENT_ITEMS SET OBJECTS = 'Y'")          ' the line has an attachment
         Dim strPage As String = Nothing
         Dim blnDone As Boolean = Run("Edit", "KREQ100", {Format(Date.Today.AddDays(2), "dd/MM/yyyy")},
             Sub(frm)
@@ -137,6 +138,7 @@ Public Class WizardModesTests
         Assert.That(Messages, Has.Some.Contains("KREQ100 has been updated"), String.Join(" | ", Messages))
         Assert.That(Scalar("SELECT COUNT(*) FROM DSDBA.DOCUMENTS"), [Is].EqualTo(1))
         Assert.That(Scalar("SELECT QUANTITY FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(36))
+        Assert.That(Scalar("SELECT OBJECTS FROM DSDBA.DOCUMENT_ITEMS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo("Y"))
         Assert.That(Scalar("SELECT DELIVERY_DATE FROM DSDBA.DOCUMENTS WHERE DOCUMENT_NO = 'KREQ100'"), [Is].EqualTo(Date.Today.AddDays(2)))
         Assert.That(gintMyReqNo, [Is].EqualTo(7))
     End Sub
